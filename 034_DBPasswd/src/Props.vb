@@ -1,0 +1,56 @@
+Option Compare Text
+Imports SQLconnect
+
+Public Class Props
+    Public Property DBpath As String
+        Get
+            Return mDBpath
+        End Get
+        Set(value As String)
+            mDBpath = value
+        End Set
+    End Property
+
+    Public ReadOnly Property CurrentPassword As String
+        Get
+            Dim licence As Short = GetPnWOpt("misc", "licencetype", 0)
+            Select Case licence
+                Case 6  'license level
+                    Return GetPasswordFromSQL()
+                Case Else
+                    Return GetPasswordFromLocalFile()
+
+            End Select
+        End Get
+    End Property
+
+    Private Function GetPasswordFromSQL() As String
+        Try
+            Dim sql As New SQLConnect.SQLconnect
+            Dim pw As String = sql.ReadAnyRecord("Security", "purpose", "save to sql", "password")
+            sql.CloseConnection()
+            Return pw
+        Catch ex As Exception
+        End Try
+    End Function
+    Private Function GetPasswordFromLocalFile()
+        resfile = IO.Path.GetDirectoryName(mDBpath) & "\dbpassword.res"
+        If IO.File.Exists(resfile) Then
+            cl.Clear()
+            Dim sr As New IO.StreamReader(resfile)
+            Dim pw As String = Decrypt(sr.ReadToEnd)
+            sr.Close()
+            Dim lines As String() = Split(pw, vbCrLf)
+            For Each line As String In lines
+                If line.Length > 0 Then
+                    Dim pair As String() = line.Split("=")
+                    cl.Add(pair(0), pair(1))
+                End If
+            Next
+
+            Return cl("password")
+        Else
+            Return "invalid attempt"
+        End If
+    End Function
+End Class

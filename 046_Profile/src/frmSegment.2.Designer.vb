@@ -1,0 +1,59 @@
+Partial Class frmSegment
+    Inherits System.Windows.Forms.Form
+    Implements System.ComponentModel.INotifyPropertyChanged
+
+    Friend WithEvents BindingNavigator1 As System.Windows.Forms.BindingNavigator
+    Friend WithEvents BindingNavigatorAddNewItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorCountItem As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents BindingNavigatorDeleteItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMoveFirstItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMovePreviousItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BindingNavigatorPositionItem As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents BindingNavigatorSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BindingNavigatorMoveNextItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMoveLastItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents frmAttachDetail As System.Windows.Forms.GroupBox
+    Public WithEvents _optBelow_4 As System.Windows.Forms.RadioButton
+    Public WithEvents _optBelow_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _optBelow_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optBelow_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optBelow_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _txtOptBelow_1 As System.Windows.Forms.TextBox
+    Public WithEvents _txtOptBelow_2 As System.Windows.Forms.TextBox
+    Public WithEvents _txtOptBelow_3 As System.Windows.Forms.TextBox
+    Public WithEvents lblDBLCct As System.Windows.Forms.Label
+    Public WithEvents cmbFinishPole As ComboBox
+    Public WithEvents cmbStartPole As ComboBox
+    Public WithEvents lblList As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Color1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents BindS1 As System.Windows.Forms.BindingSource
+    Friend WithEvents SaveToolStripButton As ToolStripButton
+    Friend WithEvents toolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents txtHts As TextBox
+    Friend WithEvents txtTemps As TextBox
+    Friend WithEvents dgPoles As DataGridView
+    Public WithEvents txtStrSect As TextBox
+    Public WithEvents Label3 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents radInd As RadioButton
+    Friend WithEvents radSpec As RadioButton
+    Friend WithEvents radMES As RadioButton
+    Public WithEvents Label5 As Label
+    Friend WithEvents dgTemps As DataGridView
+    Public WithEvents txtCondCode As TextBox
+    Public WithEvents Label4 As Label
+    Public WithEvents txtNumConds As TextBox
+    Public WithEvents Label7 As Label
+    Friend WithEvents cmbSegs As ToolStripComboBox
+    Friend WithEvents ToolStripLabel1 As ToolStripLabel
+    Friend WithEvents txtTensUnits As TextBox
+    Friend WithEvents txtMEStype As TextBox
+    Public WithEvents lblTemps As Label
+    Friend WithEvents ToolStripLabel2 As ToolStripLabel
+    Friend WithEvents cmbFns As ToolStripComboBox
+    Friend WithEvents btnConstr As Button
+End Class
