@@ -10,10 +10,10 @@ using System.Xml.Serialization;
 
 namespace JalriMex
 {
-    public class DORVINEXSagCalcController
+    public class ACCCSagCalcController
     {
 
-        DORVINEXSagCalc myModel;
+        ACCCSagCalc myModel;
 
         CalcHaHbH mySagCalculation;
         
@@ -190,7 +190,7 @@ namespace JalriMex
         /// The connection is built from the application setting but is not opened here. The data
         /// adapters open it when they fill.
         /// </summary>
-        public DORVINEXSagCalcController()
+        public ACCCSagCalcController()
         {
             coductorDB = new SqlCeConnection(Properties.Settings.Default.SagConductorCEDBConnectionString);
             
@@ -1041,7 +1041,7 @@ namespace JalriMex
         /// model object filled in. The output directory is created if needed, and each run opens
         /// its own log writer.
         /// </summary>
-        public DORVINEXSagCalc performCalc(DORVINEXSagCalc modelin)
+        public ACCCSagCalc performCalc(ACCCSagCalc modelin)
         {
             myModel = modelin;
             LogFileOutFullPath = modelin.OutputDirectory;
@@ -1611,7 +1611,7 @@ namespace JalriMex
 
 
         // compareing look at the above code which has been in use for a longtime
-        public DORVINEXSagCalc performCalc_orig(DORVINEXSagCalc modelin)
+        public ACCCSagCalc performCalc_orig(ACCCSagCalc modelin)
         {
             myModel = modelin;
             LogFileOutFullPath = modelin.OutputDirectory;

@@ -17,9 +17,9 @@ namespace updateDB2
 		static string dbpath;
 
 		[STAThread]
-		public static void main()
+		public static void Main()
 		{
-			modOptions.OptsPAth = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + @"\PowerMation\polesnwires";
+			modOptions.OptsPAth = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + @"\SylaVia\polesnwires";
 			modOptions.LoadOpts();
 
 			Getdatabasepath();
