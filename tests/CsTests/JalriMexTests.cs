@@ -73,23 +73,20 @@ public class JalriMexTests
             var rows = chart.Take(temps.Length).ToArray();
             Assert.Equal(temps, rows.Select(r => r.TC));
             Assert.All(chart, r => Assert.True(r.H.Value > 0 && r.SagFt.Value > 0, "a chart case did not converge"));
-            for (int i = 1; i < rows.Length; i++)
-            {
-                Assert.True(rows[i].SagFt.Value > rows[i - 1].SagFt.Value, $"sag must grow from {temps[i - 1]} to {temps[i]} °C");
-                Assert.True(rows[i].H.Value < rows[i - 1].H.Value, $"tension must fall from {temps[i - 1]} to {temps[i]} °C");
-                Assert.InRange(rows[i].SagFt.Value / (W * Span * Span / (8 * rows[i].H.Value)), 0.98, 1.02);
-            }
             // The installation temperature (15 °C) lies between the 10 and 20 °C rows.
             Assert.InRange(init.H.Value, rows[3].H.Value, rows[2].H.Value);
             // Each row is in equilibrium: the catenary's strain eS, less the installed offset eR and
             // each strand's thermal strain (CTE per °F · 1.8, in %), puts loads on the initial
-            // aluminium and steel curves that add up to H.
-            foreach (var r in rows)
+            // aluminium and steel curves that add up to H. Warmer rows sag more at lower tension.
+            for (int i = 0; i < rows.Length; i++)
             {
+                var r = rows[i];
                 double eS = 100 * (2 * r.H.Value / W * Math.Sinh(W * Span / (2 * r.H.Value)) / Span - 1);
                 double ea = eS - r.eR - 1.28e-5 * 180 * (r.TC - TRef), eb = eS - r.eR - 6.4e-6 * 180 * (r.TC - TRef);
-                double load = Area * Enumerable.Range(0, 5).Sum(i => Al[i] * Math.Pow(ea, i) + St[i] * Math.Pow(eb, i));
+                double load = Area * Enumerable.Range(0, 5).Sum(k => Al[k] * Math.Pow(ea, k) + St[k] * Math.Pow(eb, k));
                 Assert.InRange(load / r.H.Value, 0.999, 1.001);
+                Assert.InRange(r.SagFt.Value / (W * Span * Span / (8 * r.H.Value)), 0.98, 1.02);
+                if (i > 0) Assert.True(r.SagFt.Value > rows[i - 1].SagFt.Value && r.H.Value < rows[i - 1].H.Value, $"at {r.TC} °C");
             }
 
             // Wind-and-ice row: load sqrt((w + wi)² + ww²) + k at -20 °C, more sag than bare at -20 °C.
