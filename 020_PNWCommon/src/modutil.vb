@@ -5,6 +5,7 @@ Public Module Util
 
     Public ProfOpen As Boolean
     Public LicenceFileValues As New Collection
+    Private apiM As New PnWModel.clspnwmodel
 
     ''' <summary>
     ''' Returns the option value from a dictionary of options, or a default value in case key is not in the dictionary
@@ -22,11 +23,11 @@ Public Module Util
     ''' <summary>
     ''' Obsolete. Uses modular option value getter
     ''' </summary>
-    Public Function GetIniOption(ByRef IniFile As iniReader.Inireader, ByRef section As String, ByRef key As String) As String
+    Public Function GetIniOption(ByRef IniFile As Global.iniReader.Inireader, ByRef section As String, ByRef key As String) As String
         Return GetPnWOpt(section, key, "")
     End Function
 
-    Public Sub SetIniOption(ByRef IniFile As iniReader.Inireader, ByRef section As String, ByRef key As String, ByRef Value As String)
+    Public Sub SetIniOption(ByRef IniFile As Global.iniReader.Inireader, ByRef section As String, ByRef key As String, ByRef Value As String)
         SetPnWOpt(section, key, Value)
     End Sub
 

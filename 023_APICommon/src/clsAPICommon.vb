@@ -345,7 +345,7 @@ Partial Public Class clsAPICommon
     Public Function Calc_Twostays(Tipld As Single, PoleHt As Single, TipDir As Single,
                                   Stay1 As modStructures.aStay, Stay2 As modStructures.aStay, PoleGndDiam As Single,
                                   PoleClass As String, PoleType As String, Optional PoleID As String = "") As _
-        (Single, Single, Single, Boolean)
+        (dir1Load As Single, dir2Load As Single, vertLoad As Single, valid As Boolean)
 
         Dim What, PoleLabel As String
         PoleLabel = ""

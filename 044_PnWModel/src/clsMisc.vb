@@ -321,7 +321,7 @@ Public Class clsMisc
                 sFile = sfd.FileName
                 Dim F = New ExcelWrapper.ExcelFile(sFile, True)
                 ' An empty SheetName falls back to the file name without its extension.
-                Dim Sheet = New ExcelWrapper.WBSheet(If(SheetName = "", IO.Path.GetFileNameWithoutExtension(sFile), SheetName))
+                Dim Sheet = New ExcelWrapper.WBSheet(If(SheetName = "", System.IO.Path.GetFileNameWithoutExtension(sFile), SheetName))
                 F.AddSheet(Sheet)
                 Sheet.AddDataTable(DT)
                 Sheet.HeaderBackColour = System.Drawing.Color.LawnGreen

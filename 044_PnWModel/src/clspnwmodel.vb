@@ -503,7 +503,7 @@ Public Class clspnwmodel
         End Try
     End Sub
     Public Sub New()
-        mAPICommon = New APICommon.clsAPICommon
+        If mAPICommon Is Nothing Then mAPICommon = New APICommon.clsAPICommon
     End Sub
 
     Private Sub LoadDefaults()
@@ -527,7 +527,7 @@ Public Class clspnwmodel
 
         Return Conv_kN2lbs(mActTensCalc(Conv_lbs2kN(StdTens, True), Conv_ft2m(MES, True), Conv_F2C(Temperature),
                              Conv_in22mm2(CSA), Conv_perF2perC(ExpCoeff), Conv_psi2pa(ModElast),
-                             Conv_lbsp10002kgpm(mass), Conv_lbsp10002kgpm(InitMass), Conv_in2mm(diam, True),
+                             Conv_lbsp10002kgpm(mass), Conv_in2mm(diam, True), Conv_lbsp10002kgpm(InitMass),
                              Conv_lbsft22pa(WindPress), Conv_ft2m(SpanforSRF, True), 0.0))
 
     End Function
@@ -673,7 +673,7 @@ Public Class clspnwmodel
 
                 numCircs = collCcts.Item("rowcount")
                 LoadinCCTS(collCcts)
-                mLoadUpPoleData(Pole1, aPole)
+                mAPICommon.LoadUpPoleData(Pole1, aPole)
             End If
 
         Catch ex As Exception

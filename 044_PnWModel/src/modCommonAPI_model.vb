@@ -25,7 +25,7 @@ Public Module modCommonAPI_model
     Friend Function TopographicMultEX() As Single
         Dim bIsCritImportant As Boolean = False
         If Not api.Loading = "" AndAlso Not api.Loading = "none" Then bIsCritImportant = True
-        TopographicMultEX = TopoMult.modTopo.TopographicMult(CurrentWindDirection, bIsCritImportant)
+        TopographicMultEX = modTopo.TopographicMult(CurrentWindDirection, bIsCritImportant)
 
     End Function
     Public mSRF As String

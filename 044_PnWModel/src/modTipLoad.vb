@@ -307,6 +307,7 @@ Public Module modTipLoad
         dt_Tip = dtf.TipTable
         dt_Tip.Columns.Add("std tens", GetType(Single))
         ds_Tip.Tables.Add(dt_Tip)
+        DataTablesFunctions.XarmLoadsCreate()
     End Sub
     ''' <summary>
     ''' Collection keys are a two-digit row number, "_" and the column name, e.g. row 3 gives
