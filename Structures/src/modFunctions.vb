@@ -16,10 +16,10 @@ Public Module modFunctions
     End Function
 
     Public Function EncodeXMLname(sName As String) As String
-        Return Xml.XmlConvert.EncodeLocalName(sName)
+        Return EncodeFilePath(sName)
     End Function
 
     Public Function DecodeXMLname(sName As String) As String
-        Return Xml.XmlConvert.DecodeName(sName)
+        Return DecodeFilePath(sName)
     End Function
 End Module

@@ -38,4 +38,18 @@ Public Module ModelSetup
         PnWModel.clspnwmodel.PnWDB = CStr(PnWModel.clspnwmodel.CommonInfo("dbpath"))
         APICommon.clsAPICommon.LoadDBThread.Join()
     End Sub
+
+    ''' <summary>Runs body with pnw.ini in the program's data folder holding json, then puts back the file that was there.</summary>
+    Public Sub WithDataFolderIni(json As String, body As Action)
+        Dim dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "SylaVia", "polesnwires")
+        IO.Directory.CreateDirectory(dir)
+        Dim ini = IO.Path.Combine(dir, "pnw.ini")
+        Dim saved = If(IO.File.Exists(ini), IO.File.ReadAllText(ini), Nothing)
+        Try
+            IO.File.WriteAllText(ini, json)
+            body()
+        Finally
+            If saved Is Nothing Then IO.File.Delete(ini) Else IO.File.WriteAllText(ini, saved)
+        End Try
+    End Sub
 End Module

@@ -267,21 +267,14 @@ End Class
 Public Class DBPasswordTests
     <Fact>
     Public Sub ThePasswordIsReadFromTheFileBesideTheDatabase()
-        Dim dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "SylaVia", "polesnwires")
-        IO.Directory.CreateDirectory(dir)
-        Dim ini = IO.Path.Combine(dir, "pnw.ini")
-        Dim saved = If(IO.File.Exists(ini), IO.File.ReadAllText(ini), Nothing)
         Dim dbDir = IO.Path.Combine(IO.Path.GetTempPath, "pnwpw_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dbDir)
-        Try
-            IO.File.WriteAllText(ini, "{""misc"":{""licencetype"":""0""}}")
-            Dim props As New DBPasswd.Props With {.DBpath = IO.Path.Combine(dbDir, "pnwdata.xml")}
-            Assert.Equal("invalid attempt", props.CurrentPassword)
-            IO.File.WriteAllText(IO.Path.Combine(dbDir, "dbpassword.res"), DBPasswd.modEncry.Encrypt("password=secret" & vbCrLf))
-            Assert.Equal("secret", props.CurrentPassword)
-        Finally
-            If saved Is Nothing Then IO.File.Delete(ini) Else IO.File.WriteAllText(ini, saved)
-            IO.Directory.Delete(dbDir, True)
-        End Try
+        ModelSetup.WithDataFolderIni("{""misc"":{""licencetype"":""0""}}",
+            Sub()
+                Dim props As New DBPasswd.Props With {.DBpath = IO.Path.Combine(dbDir, "pnwdata.xml")}
+                Assert.Equal("invalid attempt", props.CurrentPassword)
+                IO.File.WriteAllText(IO.Path.Combine(dbDir, "dbpassword.res"), DBPasswd.modEncry.Encrypt("password=secret" & vbCrLf))
+                Assert.Equal("secret", props.CurrentPassword)
+            End Sub)
     End Sub
 End Class
