@@ -12,6 +12,7 @@ Public Class clsMisc
     ''' </summary>
     Public Sub DefineStyles(ByVal adocument As MigraDoc.DocumentObjectModel.Document)
         Dim style As Style
+        PNWReports.Fonts.SetFontResolver()
 
         Try
             ' Get the predefined style Normal.

@@ -22,4 +22,15 @@ Public Module modFunctions
     Public Function DecodeXMLname(sName As String) As String
         Return DecodeFilePath(sName)
     End Function
+
+    ''' <summary>
+    ''' The options pages appended to a report: OptionsWPF's API.Report for the named option tabs
+    ''' (all tabs when none are named). OptionsWPF references this part, so it is reached by name;
+    ''' where it is not beside the program there are no options pages (Nothing).
+    ''' </summary>
+    Public Function OptionsReport(Optional sections As String() = Nothing) As PNWReports.Structures.Section
+        Dim api As Type = Type.GetType("OptionsWPF.API, OptionsWPF")
+        If api Is Nothing Then Return Nothing
+        Return api.GetMethod("Report").Invoke(Nothing, New Object() {False, sections})
+    End Function
 End Module
