@@ -44,13 +44,120 @@ Public Module ProfileObjects
         Private drcnt As Short
 
 
+        ''' <summary>
+        ''' The profile's vertical exaggeration: Draw puts a level at level times this.
+        ''' </summary>
+        Public VerticalScale As Single = 10
+
         Public Sub New()
 
         End Sub
 
+        ''' <summary>
+        ''' Draws the ground line, and each clearance line through the rows that give that clearance, as
+        ''' polylines on the ground layer. The angle types start at chainage 0, level 0.
+        ''' </summary>
         Public Overrides Sub Draw()
-
+            Try
+                Dim lines As New List(Of List(Of Double())) From {New List(Of Double()), New List(Of Double()), New List(Of Double())}
+                If _gndType = GroundType.SlopeDistanceAngle Or _gndType = GroundType.ChainageAngle Then lines(0).Add({0, 0})
+                For Each r As DataRow In GlTable.Select(Nothing, "chainage")
+                    lines(0).Add({r("chainage"), r("level")})
+                    For c As Integer = 1 To 2
+                        If Val(r("clearance" & c).ToString) > 0 Then lines(c).Add({r("chainage"), r("level") + r("clearance" & c)})
+                    Next
+                Next
+                Dim g As New GUI.clsGUI
+                g.SetToLayer(GUI.GUIcommon.lgnd)
+                For Each pts In lines.Where(Function(l) l.Count > 1)
+                    Dim hLine As IntPtr = g.PolylineAdd(0, False, False)
+                    For Each p In pts
+                        g.PolylineVertex(hLine, IntPtr.Zero, p(0), p(1) * VerticalScale)
+                    Next
+                Next
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
+            End Try
         End Sub
+
+        ''' <summary>
+        ''' Makes the ground table if there is none, and gives an empty one flat ground at level 0 from
+        ''' chainage 0 to 200 (for the angle types, one level reading 200 long).
+        ''' </summary>
+        Public Sub InitialiseGroundTable()
+            If glTableEX Is Nothing Then
+                glTableEX = New DataTable
+                For Each col In {"distance", "slope", "chainage", "level", "clearance1", "clearance2"}
+                    glTableEX.Columns.Add(col, GetType(Single))
+                Next
+                glTableEX.Columns.Add("easting", GetType(Double))
+                glTableEX.Columns.Add("northing", GetType(Double))
+                glTableEX.Columns.Add("comment", GetType(String))
+            End If
+            If glTableEX.Rows.Count = 0 Then
+                If _gndType = GroundType.SlopeDistanceAngle Or _gndType = GroundType.ChainageAngle Then
+                    RecalcAllChLevelEN()
+                Else
+                    For Each ch In {0, 200}
+                        Dim r As DataRow = glTableEX.NewRow
+                        r("chainage") = ch : r("level") = 0 : r("easting") = ch : r("northing") = 0
+                        r("clearance1") = 0 : r("clearance2") = 0
+                        glTableEX.Rows.Add(r)
+                    Next
+                End If
+            End If
+        End Sub
+
+        ''' <summary>The first and last chainage, and the lowest and highest level, of the ground; 0 with no ground.</summary>
+        Public ReadOnly Property Xmin As Single
+            Get
+                Return Extreme("Min(chainage)")
+            End Get
+        End Property
+        Public ReadOnly Property Xmax As Single
+            Get
+                Return Extreme("Max(chainage)")
+            End Get
+        End Property
+        Public ReadOnly Property Ymin As Single
+            Get
+                Return Extreme("Min(level)")
+            End Get
+        End Property
+        Public ReadOnly Property YMax As Single
+            Get
+                Return Extreme("Max(level)")
+            End Get
+        End Property
+
+        Private Function Extreme(Aggregate As String) As Single
+            Dim v As Object = GlTable.Compute(Aggregate, "")
+            Return If(IsDBNull(v), 0, CSng(v))
+        End Function
+
+        ''' <summary>
+        ''' The easting and northing of the ground line at a chainage, rounded to 2 places: between the
+        ''' ground points on either side, in proportion; before the first or past the last point, on due
+        ''' east from it. With no ground the chainage is the easting and the northing 0.
+        ''' </summary>
+        Public Function GetENfromChainage(Chainage As Single) As Structures.XY
+            Dim rows() As DataRow = GlTable.Select(Nothing, "chainage")
+            Dim before = rows.Where(Function(r) r("chainage") < Chainage).ToArray
+            Dim after = rows.Where(Function(r) r("chainage") >= Chainage).ToArray
+            Dim E As Double = Chainage, N As Double = 0
+            If after.Length = 0 AndAlso before.Length > 0 Then
+                Dim lo = before.Last
+                E = lo("easting") + (Chainage - lo("chainage")) : N = lo("northing")
+            ElseIf before.Length = 0 AndAlso after.Length > 0 Then
+                Dim hi = after(0)
+                E = hi("easting") - (hi("chainage") - Chainage) : N = hi("northing")
+            ElseIf after.Length > 0 Then
+                Dim lo = before.Last, hi = after(0)
+                Dim f As Double = (Chainage - lo("chainage")) / (hi("chainage") - lo("chainage"))
+                E = lo("easting") + f * (hi("easting") - lo("easting")) : N = lo("northing") + f * (hi("northing") - lo("northing"))
+            End If
+            Return New Structures.XY With {.X = Math.Round(E, 2), .Y = Math.Round(N, 2)}
+        End Function
 
 
         Public Property GlTable As DataTable

@@ -16,6 +16,11 @@ Public Module module2
         SOLNOTRA = 2
         SlopeDistanceAngle = 3
         ChainageAngle = 4
+        ''' <summary>
+        ''' Chainage and level from a survey, with easting and northing: the chainage-level ground,
+        ''' which moving the profile shifts along with its poles.
+        ''' </summary>
+        RTK = ChainageLevel
     End Enum
 
 End Module

@@ -29,4 +29,12 @@ namespace GUI
 		public static int hBLock;
 		
 	}
+	
+	/// <summary>
+	/// Where multi-line text hangs from its insertion point (the Align of clsGUI.AddMtext).
+	/// </summary>
+	public enum CTextAttachmentPoint
+	{
+		AttachTopLeft = (int)Lcad.acConstants.LC_TR_TOP_LEFT
+	}
 }

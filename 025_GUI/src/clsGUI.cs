@@ -240,7 +240,7 @@ public class clsGUI
 
 		
 	}
-	public System.IntPtr AddText2(string Txt, double X, double Y, int Align, double Ht, double Scale, double Rot, double Obliq)
+	public System.IntPtr AddText2(string Txt, double X, double Y, int Align = 0, double Ht = 0, double Scale = 1, double Rot = 0, double Obliq = 0)
 	{
 		
 		return (System.IntPtr) Lcad.BlockAddText2(GUIcommon.hBLock, ref Txt, X, Y, Align, Ht, Scale, Rot, Obliq);
@@ -265,20 +265,166 @@ public class clsGUI
 		
 	}
 	
-	public System.IntPtr AddMtext(string txt, double x, double Y, double WrapWidth, int Align, double Rot, double Ht, double Wscale)
+	public System.IntPtr AddMtext(string txt, double x, double Y, double WrapWidth, int Align, double Rot, double Ht, double Wscale = 1)
 	{
 		
 		return (System.IntPtr) Lcad.BlockAddMText(GUIcommon.hBLock, ref txt, x, Y, WrapWidth, Align, Rot, Ht, Wscale);
 
 		
 	}
-	public System.IntPtr AddCircle(double X, double Y, double Radius, bool bFilled)
+	public System.IntPtr AddCircle(double X, double Y, double Radius, bool bFilled = false)
 	{
 		
 		// The filled flag is passed as -1 or 0, the same as in PolylineAdd.
 		return (System.IntPtr) Lcad.BlockAddCircle(GUIcommon.hBLock, X, Y, Radius, -(bFilled == true ? 1: 0));
 		
 	}
+	
+	//------------------------Window set-up and events
+
+	// The engine's callbacks are kept in fields so that they stay referenced while it holds them.
+	private Lcad.F_MOUSEMOVE EventMouseMove;
+	private Lcad.F_MOUSEDOWN EventMouseDown;
+	private Lcad.F_GRIPMOVE EventGripMove;
+	// The view kept by SaveCurrentWindow for RestoreWindow: left, bottom, right, top.
+	private double ViewLeft, ViewBottom, ViewRight, ViewTop;
+	
+	/// <summary>
+	/// Puts a drawing window on the host window's handle, with a new drawing and the profile's layers,
+	/// and sets the GUIcommon handles and layer numbers.
+	/// </summary>
+	public void ResetGUI(System.IntPtr handle)
+	{
+		
+		Lcad.Initialize();
+		GUIcommon.hLcWnd = Lcad.CreateWindow(handle, 3, 0, GUIcommon.Hmenu, 100, 100);
+		Lcad.GetClientSize(handle, ref GUIcommon.Wfrm, ref GUIcommon.Hfrm);
+		Lcad.WndResize(GUIcommon.hLcWnd, 0, GUIcommon.Hmenu, GUIcommon.Wfrm, GUIcommon.Hfrm - GUIcommon.Hmenu);
+		GUIcommon.hLcDrw = Lcad.CreateDrawing();
+		Lcad.DrwNew(GUIcommon.hLcDrw, "", GUIcommon.hLcWnd);
+		int hView = Lcad.PropGetHandle(GUIcommon.hLcDrw, (int)Lcad.acProp.LC_DRW_PROP_HND_ACTIVEVIEW);
+		Lcad.PropPutBool(hView, (int)Lcad.acProp.LC_VIEW_PROP_BOOL_FOG_ENABLE, false);
+		GUIcommon.hBLock = Lcad.PropGetHandle(GUIcommon.hLcDrw, (int)Lcad.acProp.LC_DRW_PROP_HND_ENTS_MODEL);
+		GUIcommon.lgnd = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "ground", "red", 0, 5);
+		GUIcommon.Lpole = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "poles", "blue", 0, 30);
+		GUIcommon.Lpole_thick = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "poles_thick", "blue", 0, 30);
+		Lcad.PropPutBool(GUIcommon.Lpole_thick, 1133, true); // plotted by layer
+		GUIcommon.lPts = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "pts", "blue", 0, 30);
+		GUIcommon.LGrid = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "grid", "green", 0, 5);
+		GUIcommon.lNotes = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "notes", "white", 0, 5);
+		GUIcommon.lCCTLabels = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "cctlabels", "white", 0, 5);
+		GUIcommon.lObjects = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "objects", "blue", 0, 30);
+		GUIcommon.Lccts = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "circuits", "green", 0, 5);
+		GUIcommon.Lccts_thick = Lcad.DrwAddLayer(GUIcommon.hLcDrw, "circuits_thick", "green", 0, 5);
+		Lcad.PropPutBool(GUIcommon.Lccts_thick, 1133, true);
+		string ByLayer = "ByLayer";
+		Lcad.PropPutStr(GUIcommon.hLcDrw, (int)Lcad.acProp.LC_DRW_PROP_STR_CLAYER, ref ByLayer);
+		
+	}
+	
+	public int AddLineType(string Name, string Pattern)
+	{
+		
+		return Lcad.DrwAddLinetype(GUIcommon.hLcDrw, Name, Pattern);
+		
+	}  //Pattern: dash lengths, negative for gaps, e.g. "5,-3"
+	
+	/// <summary>
+	/// Hands the engine's mouse and grip events to this class, which sets MouseXY (X, Y, entity under
+	/// the cursor or moved, then button and flags, or grip and drag state) and raises its events.
+	/// </summary>
+	public void LitecadHandlers()
+	{
+		
+		EventMouseMove = new Lcad.F_MOUSEMOVE(ProcMouseMove);
+		Lcad.OnEventMouseMove(EventMouseMove);
+		EventMouseDown = new Lcad.F_MOUSEDOWN(ProcMouseDown);
+		Lcad.OnEventMouseDown(EventMouseDown);
+		EventGripMove = new Lcad.F_GRIPMOVE(ProcGripMove);
+		Lcad.OnEventGripMove(EventGripMove);
+		
+	}
+	
+	private void ProcMouseMove(int hWnd, int Button, int Flags, int Xwin, int Ywin, double X, double Y)
+	{
+		
+		MouseXY = System.Tuple.Create(X, Y, (System.IntPtr) Lcad.WndGetEntByPoint(hWnd, Xwin, Ywin), (int?) Button, (int?) Flags);
+		MouseMovedEvent?.Invoke();
+		
+	}
+	
+	private void ProcMouseDown(int hWnd, int Button, int Flags, int Xwin, int Ywin, double X, double Y)
+	{
+		
+		if (Button != 1) return; // left button only; 2 is the right one
+		MouseXY = System.Tuple.Create(X, Y, (System.IntPtr) Lcad.WndGetEntByPoint(hWnd, Xwin, Ywin), (int?) Button, (int?) Flags);
+		MouseLBdownEvent?.Invoke();
+		
+	}
+	
+	private void ProcGripMove(int hEnt, int iGrip, ref double X, ref double Y, ref double Angle, int bDrag)
+	{
+		
+		// Raised once, when the drag ends (bDrag 0), not for every step of it.
+		if (bDrag != 0) return;
+		MouseXY = System.Tuple.Create(X, Y, (System.IntPtr) hEnt, (int?) iGrip, (int?) bDrag);
+		GripMovedEvent?.Invoke();
+		
+	}
+	
+	public void SaveCurrentWindow()
+	{
+		
+		int hView = Lcad.PropGetHandle(GUIcommon.hLcDrw, (int)Lcad.acProp.LC_DRW_PROP_HND_ACTIVEVIEW);
+		ViewLeft = Lcad.PropGetFloat(hView, (int)Lcad.acProp.LC_VIEW_PROP_DOUBLE_LEFT);
+		ViewBottom = Lcad.PropGetFloat(hView, (int)Lcad.acProp.LC_VIEW_PROP_DOUBLE_BOTTOM);
+		ViewRight = Lcad.PropGetFloat(hView, (int)Lcad.acProp.LC_VIEW_PROP_DOUBLE_RIGHT);
+		ViewTop = Lcad.PropGetFloat(hView, (int)Lcad.acProp.LC_VIEW_PROP_DOUBLE_TOP);
+		
+	}
+	
+	public void RestoreWindow()
+	{
+		
+		// A view never saved (all zero) zooms to the extents.
+		SetZoomWindow(ViewLeft, ViewBottom, ViewRight, ViewTop);
+		
+	}
+	
+	public void UpdateGUI()
+	{
+		
+		Lcad.DrwRegenViews(GUIcommon.hLcDrw, 0);
+		Lcad.WndRedraw(GUIcommon.hLcWnd);
+		
+	}
+	
+	public void ClearDrawing()
+	{
+		
+		// Erases every entity; the layers and line types stay.
+		int hEnt = Lcad.BlockGetFirstEnt(GUIcommon.hBLock);
+		while (hEnt != 0)
+		{
+			Lcad.EntErase(hEnt, -1);
+			hEnt = Lcad.BlockGetNextEnt(GUIcommon.hBLock, hEnt);
+		}
+		
+	}
+	
+	public void MagnifierVisible(bool Visible)
+	{
+		
+		Lcad.PropPutBool(GUIcommon.hLcWnd, (int)Lcad.acProp.LC_WND_PROP_BOOL_MAGNIFIER, Visible);
+		
+	}
+	
+	public void NavigatorVisibility(bool Visible)
+	{
+		
+		Lcad.PropPutBool(GUIcommon.hLcWnd, (int)Lcad.acProp.LC_WND_PROP_BOOL_NAVIGATOR, Visible);
+		
+	}  //the aerial view
 	
 	public delegate void GripMovedEventHandler();
 	
