@@ -150,7 +150,7 @@ Public Class topomult
             For i As Int16 = 1 To 8
                 PnWModel.clspnwmodel.SetPnWOpt("topomult", i.ToString, theTextBoxes(i).Text)
             Next i
-            PnWModel.clspnwmodel.SetPnWOpt("topomult", "windonly", WindOnly)
+            PnWModel.clspnwmodel.SetPnWOpt("topomult", "windonly", If(WindOnly, 2, 1))
 
 
             MsgBox("Saved", MsgBoxStyle.Information, "Save Factors")
@@ -176,8 +176,8 @@ Public Class topomult
                 ' Sectors never stored show 1.0.
                 theTextBoxes(i).Text = PnWModel.clspnwmodel.GetPnWOpt("topomult", i.ToString, 1.0!)
             Next i
-            ' Unset means all wind cases.
-            Dim LoadedTopo As Boolean = PnWModel.clspnwmodel.GetPnWOpt("topomult", "windonly", False)
+            ' Stored as TopographicMult reads it: 1 is all wind cases, 2 (or unset) wind only.
+            Dim LoadedTopo As Boolean = PnWModel.clspnwmodel.GetPnWOpt("topomult", "windonly", 2) <> 1
             radWindOnly.IsChecked = LoadedTopo
             radAllWind.IsChecked = Not LoadedTopo
             WindOnly = LoadedTopo

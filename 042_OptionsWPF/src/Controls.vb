@@ -72,7 +72,7 @@ Module Controls
                 t.AddHeading(data("title"))
             End If
 
-            For Each val In data("options")
+            For Each val As Object In data("options")
                 Dim w As String
                 ' The current value is read by section and id only, not by file.
                 w = PnWModel.clspnwmodel.GetPnWOpt(val("ini")(1), val("id"))

@@ -12,7 +12,7 @@ Imports Structures
 Imports PnWModel
 Imports PNWCommon
 Imports System.Windows.Documents
-Public Module OptionsAPI
+Public Module API
 	Dim PNWVersion As String
 	Friend pnwmodel1 As New PnWModel.clspnwmodel
 	Friend Form As New OptionsPage
@@ -33,7 +33,7 @@ Public Module OptionsAPI
 			OptionsIni = New iniReader.Inireader(OptionsPath)
 			PNWVersion = Vers
 
-			Dim jsonsource = Application.GetResourceStream(New Uri("OptionsWPF;component/options.json", UriKind.Relative))
+			Dim jsonsource = System.Windows.Application.GetResourceStream(New Uri("OptionsWPF;component/options.json", UriKind.Relative))
 			Dim j As New StreamReader(jsonsource.Stream)
 			JSONOptions = New System.Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(j.ReadToEnd)
 
@@ -257,8 +257,8 @@ Public Module OptionsAPI
 		Try
 			' The tab key is not used. Only the ini section and option names are passed to
 			' SetPnWOpt.
-			For Each tab In SaveData
-				For Each section In tab.Value
+			For Each tab As Object In SaveData
+				For Each section As Object In tab.Value
 					For Each Opt In section.Value
 						clspnwmodel.SetPnWOpt(section.Key, Opt.Key, Opt.Value)
 					Next
@@ -269,7 +269,7 @@ Public Module OptionsAPI
 
 			If ShowMsg Then
 				MsgBox("Options have been saved", vbInformation, "Options")
-				Dim allpnwoptions As New Inireader(Options("optionsinipath"))
+				Dim allpnwoptions As New iniReader.Inireader(Options("optionsinipath"))
 				Dim currentoptionsfile As String = allpnwoptions.ReadString("misc", "currentoptionsfile", "")
 				If currentoptionsfile.Length > 0 Then
 					Dim currentoptionsfilepath As String = allpnwoptions.ReadString("misc", "currentoptionsfilepath", "")
