@@ -737,7 +737,7 @@ Partial Public Class DBUI
 
                         ' obtain details of the current construction
 
-                        Dim frm As New Constructions_details
+                        Dim frm As New BririRex.frmConstructions
                         frm.IsUnlocked = HasBeenUnlocked
 
                         ' check it isn't a blank row

@@ -5,8 +5,7 @@ Imports System.Globalization
 Imports Structures.modDBs
 Imports Structures.modVariables
 Imports Structures.modStructures
-Imports APICommon.clsAPICommon
-Imports APICommon.modAPICommon
+Imports PnWModel.modFns
 Public Class clsBririRex
     'Demo API for Poles 'n' Wires
     'Uses the Poles'n'Wires access file

@@ -210,7 +210,7 @@ Module modConv
 		'must consider the Water Mass and the Density
 		Dim tmpObj As New clsBririRex
 		If clsBririRex.Metric = True Then
-			If tmpObj.WU = "ms" Then
+			If tmpObj.WU = "m/s" Then
 				Return CSng(Math.Round(0.613 * what ^ 2, 3))
 			Else
 				Return what

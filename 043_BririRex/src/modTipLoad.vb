@@ -1,15 +1,15 @@
 Option Compare Text
 
 Imports System.Math
-Imports APICommon.modAPI
+Imports PnWModel.modFns
 Imports Structures.modStructures
 Imports BririRex.CommonDataTables
 Imports PnWCommon2
 
 Module modTipLoad
+    Dim ds_Tip As New DataSet
     Friend clsAPI As BririRex.clsBririRex = New BririRex.clsBririRex(mSecurityCode)
     Private dt_Tip As DataTable
-    Dim ds_Tip As New DataSet
     ''' <summary>
     ''' Only slots 1 and 2 are used; ExtractStayDetails fills them in order.
     ''' </summary>

@@ -32,6 +32,11 @@ Public Class Inireader
         Return defaultValue
     End Function
 
+    ''' <summary>ReadString under the name the callers of IniFile (an alias of this class) use.</summary>
+    Public Function GetString(ByVal section As String, ByVal key As String, ByVal defaultValue As String) As String
+        Return ReadString(section, key, defaultValue)
+    End Function
+
     ''' <summary>
     ''' Returns the leading number of the value as a whole number ("12.7" gives 12, "abc" gives
     ''' 0), or defaultValue when the key is missing.
