@@ -16,12 +16,33 @@ Public Class frmMain
   Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     Try
 
-      Call LoadConds()
-      Call LoadLoads()
+      ' Nothing is listed until a stored table is opened (File, Open).
+      If ds IsNot Nothing Then
+        Call LoadConds()
+        Call LoadLoads()
+      End If
       lblLimit.Text = ""
 
     Catch ex As Exception
       MsgBox(ex.Message, MsgBoxStyle.Information, "Load")
+    End Try
+  End Sub
+  Private Sub OpenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
+    Try
+      Using dlg As New OpenFileDialog With {.Filter = "Stored stringing tables (*.xml)|*.xml"}
+        If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        mXMLf = dlg.FileName
+      End Using
+      ' The load cases of the tables are kept beside them, in <name>.loads.xml.
+      mLoadsxml = IO.Path.ChangeExtension(mXMLf, ".loads.xml")
+      ds = New DataSet
+      ds.ReadXml(mXMLf)
+      dsloads = New DataSet
+      dsloads.ReadXml(mLoadsxml)
+      Call LoadConds()
+      Call LoadLoads()
+    Catch ex As Exception
+      MsgBox(ex.Message, MsgBoxStyle.Information, "Open")
     End Try
   End Sub
   Private Sub LoadConds()
@@ -74,7 +95,7 @@ Public Class frmMain
       Dim rows() As DataRow
       Dim table As String
       Dim sdata() As String = {"Temp.", "Ice", "Wind", "k", "Weight", "Final sag", "Final tension", "Initial sag", "Initial tension"}
-      For Each val In sdata
+      For Each val As String In sdata
         dt.Columns.Add(val)
       Next
       ' Bound before rows are added so the grid columns exist for sizing. Rows added later still

@@ -88,11 +88,13 @@ Friend Class Calculate
             ' The styles must be defined before AddContent runs, because the content refers to
             ' "Title", "norm-bold" and "norm-c" by name.
             misc.DefineStyles(adoc)
-            adoc.DefaultPageSetup.PageFormat = PageFormat.A4
-            adoc.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2)
-            adoc.DefaultPageSetup.RightMargin = Unit.FromCentimeter(1)
             'Build the content
             asec = adoc.AddSection
+            ' MigraDoc keeps the document's default page setup fixed, so the section gets a copy.
+            asec.PageSetup = adoc.DefaultPageSetup.Clone()
+            asec.PageSetup.PageFormat = PageFormat.A4
+            asec.PageSetup.LeftMargin = Unit.FromCentimeter(2)
+            asec.PageSetup.RightMargin = Unit.FromCentimeter(1)
 
             AddContent(asec)
 
@@ -100,6 +102,7 @@ Friend Class Calculate
             ' True makes the renderer use Unicode, so the ° in the test temperature is drawn.
             printer = New PdfDocumentRenderer(True)
             printer.Document = adoc
+            PNWReports.Fonts.SetFontResolver()
             printer.RenderDocument()
             printer.PdfDocument.Save(afile)
 

@@ -43,14 +43,14 @@ Public MustInherit Class PrintObject
             ' Styles are defined before any content is added, so named styles such as "Title"
             ' already exist when paragraphs use them.
             clsm.DefineStyles(mdDocument)
-            ' These are document-wide defaults. The section added below sets no page setup of its
-            ' own, so it takes A4 and these margins.
-            mdDocument.DefaultPageSetup.PageFormat = PageFormat.A4
-            mdDocument.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2.0)
-            mdDocument.DefaultPageSetup.RightMargin = "1cm"
-
             'Add a section to the mdDocument
             aSection = mdDocument.AddSection()
+            ' MigraDoc keeps the document's default page setup fixed, so the section gets a copy
+            ' set to A4 and these margins.
+            aSection.PageSetup = mdDocument.DefaultPageSetup.Clone()
+            aSection.PageSetup.PageFormat = PageFormat.A4
+            aSection.PageSetup.LeftMargin = Unit.FromCentimeter(2.0)
+            aSection.PageSetup.RightMargin = "1cm"
 
             'Add the content
             AddContent(aSection)

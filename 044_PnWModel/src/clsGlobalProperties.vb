@@ -4,4 +4,13 @@
 ''' </summary>
 Public Class clsGlobalProperties
     Public Shared LicenceFileValues As New Dictionary(Of String, String)
+
+    ''' <summary>
+    ''' The ways a conductor tension can be given, as the tension object (APICommon) reads them.
+    ''' </summary>
+    Public ReadOnly Property Tensiontypes As String()
+        Get
+            Return APICommon.clsTensionObject.TensionTypes
+        End Get
+    End Property
 End Class

@@ -1,0 +1,103 @@
+Imports clsstrtable3
+
+''' <summary>
+''' The stored-table viewer (006) with the sample tables shipped in 006_clsstrtable3/data: two
+''' conductors, ruling spans 60 and 100 m, load cases "Still air" and "Wind 500 Pa".
+''' </summary>
+Public Class StoredTablesTests
+    Private Shared ReadOnly Sample As String = SampleFile()
+
+    Private Shared Function SampleFile() As String
+        Dim dir = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(dir, "006_clsstrtable3", "data", "strtable.xml"))
+            dir = IO.Path.GetDirectoryName(dir.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        Return IO.Path.Combine(dir, "006_clsstrtable3", "data", "strtable.xml")
+    End Function
+
+    ''' <summary>Answers the next file dialog (Mono's own form) with the file given.</summary>
+    Private Shared Function AnswerFileDialog(file As String) As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "DialogForm")
+                               If dlg Is Nothing Then Return
+                               t.Stop()
+                               Dim all = AllControls(dlg)
+                               all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                               all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    Private Shared Function AllControls(c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
+        For Each child As Control In c.Controls
+            l.Add(child)
+            l.AddRange(AllControls(child))
+        Next
+        Return l
+    End Function
+
+    <Fact>
+    Public Sub OpenPickAndInterpolateBetweenStoredRulingSpans()
+        Using closer As New ModalCloser, f As New frmMain
+            f.Show()
+            Using AnswerFileDialog(Sample)
+                f.OpenToolStripMenuItem.PerformClick()
+            End Using
+            Assert.Equal({"AAAC7/4.50", "ACSR6/1/3.00"}, f.cmbConds.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            Assert.Equal({"Still air", "Wind 500 Pa"}, f.cmbLoads.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            f.cmbConds.Text = "AAAC7/4.50"
+            f.cmbLoads.SelectedIndex = 0
+
+            ' A stored ruling span shows its rows as stored.
+            f.txtRS.Text = "100"
+            f.Button1.PerformClick()
+            Dim grid = CType(f.dgv1.DataSource, DataTable)
+            Assert.Equal(3, grid.Rows.Count)
+            Assert.Equal({"1.52", "2440", "1.30", "2858*"}, {grid.Rows(0)(5), grid.Rows(0)(6), grid.Rows(0)(7), grid.Rows(0)(8)})
+
+            ' 80 m lies halfway between 60 and 100: the tensions are blended (3295 and 2858 give
+            ' 3076.5, rounded to even 3076) and the sags worked from them, 2.962·80²/(8·3076).
+            f.txtRS.Text = "80"
+            f.Button1.PerformClick()
+            grid = CType(f.dgv1.DataSource, DataTable)
+            Assert.Equal(3, grid.Rows.Count)
+            Assert.Equal({"2440", "0.97", "3076*", "0.77"}, {grid.Rows(0)(6), grid.Rows(0)(5), grid.Rows(0)(8), grid.Rows(0)(7)})
+            Assert.Equal({"50", "1336"}, {grid.Rows(2)(0), grid.Rows(2)(6)})
+            Assert.StartsWith("Limit: initial tension 3295", f.lblLimit.Text)
+            Assert.Empty(closer.Titles)
+        End Using
+    End Sub
+
+    ' The load-case table shows the rows of the load case picked (its own number is the combo's
+    ' zero-based index).
+    <Fact>
+    Public Sub LoadCaseTableShowsTheRowsOfTheLoadCase()
+        Using closer As New ModalCloser, f As New frmMain
+            f.Show()
+            Using AnswerFileDialog(Sample)
+                f.OpenToolStripMenuItem.PerformClick()
+            End Using
+            f.cmbLoads.SelectedIndex = 1
+            Dim usages As New List(Of String)
+            Using t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       Dim lt = Application.OpenForms.OfType(Of frmLoadtable).FirstOrDefault
+                                       If lt Is Nothing OrElse Not lt.Visible Then Return
+                                       t.Stop()
+                                       Assert.Equal("Wind 500 Pa", lt.Text)
+                                       For Each r As DataGridViewRow In lt.dgv1.Rows
+                                           usages.Add(CStr(r.Cells("usage").Value) & "@" & CStr(r.Cells("wind").Value))
+                                       Next
+                                       lt.Close()
+                                   End Sub
+                t.Start()
+                f.Button2.PerformClick()
+            End Using
+            Assert.Equal({"Cold@500", "Hot@500", "Stringing@500"}, usages.OrderBy(Function(u) u))
+            Assert.Empty(closer.Titles)
+        End Using
+    End Sub
+End Class
