@@ -186,9 +186,27 @@ Public Class LicenceClient
     End Function
 
     Public Async Sub InitialSend()
+        If ServerPort = 443 Then ConnectWithSSL() : Return
         UniqueID = GetUniqueSessionID()
         RaiseEvent SessionIDAssigned()
+        Await CreateAndConnectNewClient()
         Dim b = Await SendMsgToServer("start^" & CommonMsg())
+        If b Then ReceiveReplies()
+    End Sub
+
+    ''' <summary>
+    ''' Hands each reply of the server to ProcessInMsg until the connection ends or is closed.
+    ''' </summary>
+    Private Async Sub ReceiveReplies()
+        Try
+            Dim stream As NetworkStream = client.GetStream()
+            Do
+                Dim m As XProtocol.XMessage = Await XProtocol.XMessage.ReadAsync(stream)
+                If m Is Nothing Then Exit Do
+                ProcessInMsg(m.Element.@text1)
+            Loop
+        Catch ex As Exception
+        End Try
     End Sub
 
     Public Async Function SendStopMessage() As Task(Of Boolean)

@@ -25,7 +25,7 @@ Friend Sub ProcessSend(ToEmail As String, ID As String, Company As String)
             s1 &= vbNewLine & s2 & vbNewLine & GenerateRandomString(Int(Rnd() * 200 + 200), False)
 
             ' Only the padded drive code is encrypted; company, ID and email stay plain text.
-            s1 = clsStartup.modEncry.Encrypt(s1)
+            s1 = PnWModel.modEncry.Encrypt(s1)
 
             ' build the message
             Data = "PnW7 rego, " & Join(New String() {Versioning.Item1.ToString(), Versioning.Item2.ToString(), Versioning.Item3.ToString()}, ".") &

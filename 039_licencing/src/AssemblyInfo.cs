@@ -10,6 +10,7 @@ using System.Runtime.CompilerServices;
 [assembly: AssemblyProduct("licencingWPF")]
 [assembly: AssemblyCopyright("Copyright © Northwind Engineering. 2019.")]
 [assembly: AssemblyTrademark("")]
+[assembly: InternalsVisibleTo("LicenceTypes")]
 
 // Version information for an assembly consists of the following four values:
 //

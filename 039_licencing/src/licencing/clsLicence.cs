@@ -3,7 +3,6 @@ using System.IO;
 using System.Management;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using licencing.My;
 namespace licencing
 {
 	/// <summary>
@@ -70,7 +69,7 @@ namespace licencing
 					case 7:
 						
 						// USB - compare usb serial no.
-						foreach (DriveInfo Di in My.MyProject.Computer.FileSystem.Drives)
+						foreach (DriveInfo Di in DriveInfo.GetDrives())
 						{
 							if (Di.DriveType == DriveType.Removable)
 							{

@@ -1,0 +1,90 @@
+Imports PnWModel
+
+Public Class StartTests
+    ''' <summary>
+    ''' Start_WPF as the host runs it, on a copy of the data folder that pnw.ini in the program's data
+    ''' folder names. No file made here could pass: none has an activation code ("hd") or a version.
+    ''' </summary>
+    <Fact>
+    Public Sub StartRefusesWithoutALicenceAndRefusesBadAndExpiredFiles()
+        ModelSetup.Api()
+        Dim ini = IO.Path.Combine(DataDir, "pnw.ini")
+        Dim json = IO.File.ReadAllText(ini).Replace("/usr/share/SylaVia/polesnwires", DataDir)
+        IO.File.WriteAllText(ini, json)
+        Dim licence = IO.Path.Combine(DataDir, "licence.dat")
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            WithDataFolderIni(json,
+                Sub()
+                    Using closer As New ModalCloser
+                        ' No licence file: the options and the database load, the trial values
+                        ' are set, and the start refuses without a message.
+                        Assert.False(StartOnce())
+                        Assert.True(GlobalProperties.Trialmode)
+                        Assert.Equal("TRIAL MODE", clsGlobalProperties.LicenceFileValues("company"))
+                        Assert.Equal(IO.Path.Combine(DataDir, "pnw.ini"), CStr(clspnwmodel.CommonInfo("polesnwiresinipath")).Replace("\", "/"))
+                        Assert.True(Structures.modDBs.CondDB.Contains("AAAC7/4.50"))
+                        Assert.Empty(closer.Titles)
+                        ' A file that does not decrypt gives no values and is refused.
+                        IO.File.WriteAllText(licence, "this is not a licence file")
+                        Assert.False(StartOnce())
+                        Assert.False(GlobalProperties.Trialmode)
+                        Assert.Empty(clsGlobalProperties.LicenceFileValues)
+                        ' One whose expiry date is past is refused with the expiry message.
+                        closer.Titles.Clear()
+                        IO.File.WriteAllText(licence, modEncry.Encrypt(Join({"", "program=pnw", "company=test", "serial=test", "licenceexpires=01/01/2000", ""}, vbCrLf)))
+                        Assert.False(StartOnce())
+                        Assert.Equal("01/01/2000", clsGlobalProperties.LicenceFileValues("licenceexpires"))
+                        Assert.Equal({clsStartup.Start_WPF.AppName}, closer.Titles)
+                    End Using
+                End Sub)
+        Finally
+            IO.File.Delete(licence)
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    Private Function StartOnce() As Boolean
+        clsGlobalProperties.LicenceFileValues.Clear()
+        ' each start loads the database again, into the collections of the one before
+        modCommonAPI_model.ClearCollections()
+        Dim ok = New clsStartup.Start_WPF("7;0;0").OnStart()
+        APICommon.clsAPICommon.LoadDBThread.Join()
+        Return ok
+    End Function
+
+    ''' <summary>
+    ''' The floating-licence client reads the server from client.ini (127.0.0.1) and the stand-in
+    ''' server there refuses it.
+    ''' </summary>
+    <Fact>
+    Public Sub FloatingLicenceClientIsRefusedByTheServer()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim server = licenceserver.LicenceServer.Start(CInt(IO.File.ReadAllLines("client.ini")(1)))
+        Try
+            Dim answered As New Threading.ManualResetEventSlim
+            Dim client As New clsNetworkClient.LicenceClient
+            AddHandler client.InitialResponseFromServerReceived, Sub() answered.Set()
+            Assert.Equal("127.0.0.1", client.ServerHostName)
+            client.InitialSend()
+            Assert.True(answered.Wait(10000))
+            Assert.False(client.LicenceAvailable)
+            Assert.Contains("sending:start^", client.MsgText.Text)
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The activation request carries this machine's drive code, and the start checks a licence's
+    ''' code against it: here there is no drive serial, so no code passes (licence type 0), and no
+    ''' removable drive holds a licence (types 1 and 7).
+    ''' </summary>
+    <Fact>
+    Public Sub ActivationCodesBindToNoMachineHere()
+        ModelSetup.Api()
+        Assert.ThrowsAny(Of Exception)(Function() LicenceTypes.modTypeChecks.GetCodeFromHardDrive(IO.Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory)))
+        Assert.False(LicenceTypes.modTypeChecks.CheckLicenceByType(""))
+        Assert.Equal("", LicenceTypes.modTypeChecks.USBLicence())
+    End Sub
+End Class
