@@ -13,11 +13,11 @@ Public Class PoleStrengthWPF
     ''' <summary>
     ''' Backed by a shared field, so every instance of this form reads and writes the same api.
     ''' </summary>
-    Public Property api As PnWModel.PnWModelApi
+    Public Property api As PnWModel.clspnwmodel
         Get
             Return PoleStrengthGlobals._api
         End Get
-        Set(value As PnWModel.PnWModelApi)
+        Set(value As PnWModel.clspnwmodel)
             PoleStrengthGlobals._api = value
         End Set
     End Property
@@ -30,7 +30,7 @@ Public Class PoleStrengthWPF
     Friend Ground_section As Short
 
 
-    Public Sub New(ByRef TheApi As PnWModel.PnWModelApi)
+    Public Sub New(ByRef TheApi As PnWModel.clspnwmodel)
         InitializeComponent()
         api = TheApi
         WPFController = New clsWPFController(Me)
@@ -64,7 +64,7 @@ Public Class PoleStrengthWPF
                 Call AddHandlers()
 
                 ' Any stored value other than "20" selects the 50-year life.
-                If PnWModel.PnWModelApi.GetPnWOpt("polestrength", "defyears", "20") = "20" Then
+                If PnWModel.clspnwmodel.GetPnWOpt("polestrength", "defyears", "20") = "20" Then
                     rad20.IsChecked = True
                 Else
                     rad50.IsChecked = True
@@ -75,16 +75,16 @@ Public Class PoleStrengthWPF
                 ' setup below, because ResetForWP and the result display read it.
                 ControllerInit()
 
-                Select Case PnWModel.PnWModelApi.StandardToUse
-                    Case PnWModel.PnWModelApi.Standards.PNW, PnWModel.PnWModelApi.Standards.Lorsalia, PnWModel.PnWModelApi.Standards.Idaho
+                Select Case PnWModel.clspnwmodel.StandardToUse
+                    Case PnWModel.clspnwmodel.Standards.PNW, PnWModel.clspnwmodel.Standards.Lorsalia, PnWModel.clspnwmodel.Standards.Idaho
                         Call ShowLanvevo(False)
-                    Case PnWModel.PnWModelApi.Standards.DraveNex
+                    Case PnWModel.clspnwmodel.Standards.DraveNex
                         ' This selects the limit state tab after ControllerInit has set LSCalc to
                         ' False. The tab handler is already attached, so the switch sets LSCalc
                         ' back to True.
                         Call SetUpFormForDraveNex()
                         Call ShowLanvevo(False)
-                    Case PnWModel.PnWModelApi.Standards.Portland
+                    Case PnWModel.clspnwmodel.Standards.Portland
                         Call ShowLanvevo(True)
                     Case Else
                         MsgBox("Invalid Standard selected", MsgBoxStyle.Information, "Pole Strength")
@@ -198,11 +198,11 @@ Public Class PoleStrengthWPF
 
     Private Sub TextboxDefault()
         Try
-            txtLen.Text = PnWModel.PnWModelApi.GetPnWOpt("poles", "defaultpolelen", "12.5")
+            txtLen.Text = PnWModel.clspnwmodel.GetPnWOpt("poles", "defaultpolelen", "12.5")
             ' Sunk depth is length × sinka + sinkb, rounded to 2 places. With the defaults, 12.5 ×
             ' 0.1 + 0.6 = 1.85 m sunk, which leaves 10.65 m above ground. The text is converted
             ' implicitly, so a non-numeric option or length throws and is reported by the catch.
-            txtSunk.Text = Math.Round((txtLen.Text * PnWModel.PnWModelApi.GetPnWOpt("poles", "sinka", ".1")) + PnWModel.PnWModelApi.GetPnWOpt("poles", "sinkb", ".6"), 2)
+            txtSunk.Text = Math.Round((txtLen.Text * PnWModel.clspnwmodel.GetPnWOpt("poles", "sinka", ".1")) + PnWModel.clspnwmodel.GetPnWOpt("poles", "sinkb", ".6"), 2)
             txtHt.Text = Math.Round(txtLen.Text - txtSunk.Text, 2)
             txtGnd.Text = "300"
             txtk20.Text = "1"
@@ -212,7 +212,7 @@ Public Class PoleStrengthWPF
             txtphi.Text = "0.9"
             txtdur1.Text = 1
             txtdur2.Text = 0.57
-            txtaddLoad.Text = PnWModel.PnWModelApi.GetPnWOpt("polestrength", "addload", "2000").ToString
+            txtaddLoad.Text = PnWModel.clspnwmodel.GetPnWOpt("polestrength", "addload", "2000").ToString
             txtcompress.Text = "1.2"
             txtefflenFactor.Text = "1.15"
             txtID.Text = ""
@@ -740,7 +740,7 @@ Public Class PoleStrengthWPF
 
     Private Sub Window_Closed(sender As Object, e As EventArgs)
         ' Keeps OpenForms limited to windows that are still open.
-        PnWModel.PnWModelApi.OpenForms.Remove(Me)
+        PnWModel.clspnwmodel.OpenForms.Remove(Me)
     End Sub
 
     Private Sub mnuSavePoleTemp_Click(sender As Object, e As RoutedEventArgs)

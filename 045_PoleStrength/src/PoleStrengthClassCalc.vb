@@ -242,10 +242,10 @@ Public Class PoleStrengthClassCalc
     End Property
     Public Property SecondSolidSection() As Single
         Get
-            Return PoleStrengthGlobals.ParametersObj.s2
+            Return PoleStrengthGlobals.ParametersObj.SecondSolidFactor
         End Get
         Set(ByVal value As Single)
-            PoleStrengthGlobals.ParametersObj.s2 = value / 1000
+            PoleStrengthGlobals.ParametersObj.SecondSolidFactor = value / 1000
         End Set
     End Property
     Public ReadOnly Property s2_raw() As Single

@@ -31,7 +31,7 @@ Class ProcessBatchFile
             dr = aDr 'in case calling this routine from a dataRow type iteration
             Is2ndCalc_batch = False
             Is3rdCalc_batch = False
-            ResetForCalc()
+            clsCalcModel.ResetForCalc()
             PushAnyValuesToModel()
 
             If PnWModelApi.SpeciesDB.Contains(dr(4)) Then

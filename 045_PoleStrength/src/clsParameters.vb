@@ -353,7 +353,7 @@ Public Class WPParameters
             Dim f1 As Single = EffectiveLenFactor
             f1 = 1.15
             Dim f2 As Single
-            f2 = If(PoleStrengthGlobals.clsCalcModel.SSP, 2, 1.5)
+            f2 = If(PoleStrengthGlobals.clsCalcModel._singleSpanPole, 2, 1.5)
             'NZSEE 2017 appraisal: for H4 or greater ... for H3 and lower = 1.5
             SecondFactor = f2
             ' Worked example: with L = 11, 300 mm and f2 = 1.5, the result is 1.15 × 1.5 × 10.7 /

@@ -1,6 +1,6 @@
 Option Compare Text
 Imports PnWModel
-Imports PnWModel.PnWModelApi
+Imports PnWModel.clspnwmodel
 Imports PnWCommon2.modMisc
 Imports PNWReports.Structures
 Imports Structures
@@ -48,11 +48,13 @@ Module modPrintReport
                 .Title = "Pole strength report"
             End With
             DefineStyles(aDoc)
-            aDoc.DefaultPageSetup.PageFormat = PageFormat.A4
-            aDoc.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2.0)
-            aDoc.DefaultPageSetup.RightMargin = "1cm"
 
             aSect = aDoc.AddSection()
+            ' MigraDoc keeps the document's default page setup fixed, so the section gets a copy.
+            aSect.PageSetup = aDoc.DefaultPageSetup.Clone()
+            aSect.PageSetup.PageFormat = PageFormat.A4
+            aSect.PageSetup.LeftMargin = Unit.FromCentimeter(2.0)
+            aSect.PageSetup.RightMargin = "1cm"
             AddContent(aSect)
             ' True asks for Unicode rendering, which the Φ in the compression label needs.
             Dim renderer As New PdfDocumentRenderer(True)
