@@ -1567,10 +1567,8 @@ namespace JalriMex
 
                 if (myModel.Conductor.OneCaseOfInstallation.SagAtRatedOperatingTemperature != null && myModel.Conductor.OneCaseOfInstallation.SagAtRatedOperatingTemperature.Iteration > 0)
                 {
-                    // The rated operating temperature column name contains spaces and brackets, so
-                    // it must match the table exactly. One degree is subtracted, as for the
-                    // maximum operating temperature.
-                    mySagCalculation.theSagAtGivenTCalc.TC = Convert.ToDouble(condtrDataRow["Rated Op Temp (C)"])-1.0; //mvp
+                    // One degree is subtracted, as for the maximum operating temperature.
+                    mySagCalculation.theSagAtGivenTCalc.TC = Convert.ToDouble(condtrDataRow["RatedOpTemp_C"])-1.0; //mvp
                     myModel.Conductor.OneCaseOfInstallation.SagAtRatedOperatingTemperature.TC = mySagCalculation.theSagAtGivenTCalc.TC;
                     mySagCalculation.theSagAtGivenTCalc.H = mySagCalculation.theInitialInstallCalc.H;
                     mySagCalculation.theSagAtGivenTCalc.MaxIteration = myModel.Conductor.OneCaseOfInstallation.SagAtRatedOperatingTemperature.Iteration;

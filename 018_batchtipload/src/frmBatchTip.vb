@@ -110,22 +110,10 @@ Public Class frmBatchTip
                 Exit Sub
             End If
 
-            Dim csb As New OleDbConnectionStringBuilder
-            csb.Provider = "Microsoft.ace.OLEDB.12.0"
-            csb.DataSource = txtFile.Text
-            ' HDR=NO makes the first sheet row data, so the sheet must start with a pole header
-            ' and have no heading row. IMEX=1 reads mixed columns as text, hence the CSng and
-            ' CShort conversions below.
-            csb("Extended Properties") = "Excel 12.0;IMEX=1;HDR=NO;"
-            Dim conn1 = New OleDbConnection(csb.ConnectionString)
-            conn1.Open()
-            ' Columns A to R give indexes 0 to 17, and the highest one read is rw(17). Rows beyond
-            ' 20000 are never read.
-            Dim da = New OleDbDataAdapter("select * from [A1:R20000]", conn1)
-            Dim ds = New DataSet
-            da.Fill(ds)
-            dtIn = ds.Tables(0).Copy
-            conn1.Close()
+            ' The first sheet, read through ExcelWrapper with no heading row; columns A to R
+            ' give indexes 0 to 17, and the highest one read is rw(17).
+            dtIn = New ExcelWrapper.ExcelFile(txtFile.Text, False).GetFirstSheet(Nothing)
+            Do While dtIn.Columns.Count < 18 : dtIn.Columns.Add() : Loop
             ' The batch never sets a second stay, so it is cleared once for the whole run.
             apiM.Stay2_attht = 0
             For rwc = 0 To dtIn.Columns.Count - 1
@@ -398,11 +386,10 @@ Public Class frmBatchTip
             End With
             modMisc.DefineStyles(doc1)
 
-            doc1.DefaultPageSetup.PageFormat = PageFormat.A4
-            doc1.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2)
-            doc1.DefaultPageSetup.RightMargin = "1cm"
-
             sec1 = doc1.AddSection
+            sec1.PageSetup.PageFormat = PageFormat.A4
+            sec1.PageSetup.LeftMargin = Unit.FromCentimeter(2)
+            sec1.PageSetup.RightMargin = "1cm"
             With sec1
                 Dim txt As String = "Batch Tipload Report"
                 .AddParagraph(txt, "Title")
@@ -461,7 +448,8 @@ Public Class frmBatchTip
     Private Sub FinishPrintout(ByVal aFile As String)
         Try
 
-            Dim pdfrender As New MigraDoc.Rendering.PdfDocumentRenderer(True, PdfFontEmbedding.Always)
+            PNWReports.Fonts.SetFontResolver()
+            Dim pdfrender As New MigraDoc.Rendering.PdfDocumentRenderer(True)
             pdfrender.Document = doc1
             pdfrender.RenderDocument()
 

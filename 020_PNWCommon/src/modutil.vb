@@ -113,7 +113,7 @@ Public Module Util
     Public Sub SetFonts(Parental As Object, Optional Fontsz As Single = Nothing)
         Dim Fsize As Single
         For Each ctrl In Parental.Controls
-            If TypeOf ctrl Is System.Windows.Forms.GroupBox Or TypeOf ctrl Is System.Windows.Controls.Panel Or TypeOf ctrl Is System.Windows.Controls.TabControl Then
+            If TypeOf ctrl Is System.Windows.Forms.GroupBox Or TypeOf ctrl Is System.Windows.Forms.Panel Or TypeOf ctrl Is System.Windows.Forms.TabControl Then
                 SetFonts(ctrl)
             Else
                 Try

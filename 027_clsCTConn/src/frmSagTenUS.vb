@@ -575,7 +575,7 @@ Public Class frmSagTenUS
                 dgvResults2.Columns(0).ReadOnly = False
                 dgvResults2.Columns(1).ReadOnly = False
                 For j = 0 To dgvResults2.Rows.Count - 1
-                    dgvResults2("label", j).Value = dgvResults2("tc", j).Value.ToString & "d"
+                    dgvResults2("label", j).Value = dgvResults2("TC", j).Value.ToString & "d"
                 Next
             End If
 
@@ -622,7 +622,7 @@ Public Class frmSagTenUS
                     dgvResultsGrid.Columns(1).ReadOnly = False
                     For j = 0 To dgvResultsGrid.Rows.Count - 1
                         ' The label is the tc value plus "d", e.g. 60 gives "60d".
-                        dgvResultsGrid("label", j).Value = dgvResultsGrid("tc", j).Value.ToString & "d"
+                        dgvResultsGrid("label", j).Value = dgvResultsGrid("TC", j).Value.ToString & "d"
                     Next
                 End If
                 ' Runs last, after colouring and labelling.
@@ -778,8 +778,8 @@ Public Class frmSagTenUS
                 ' A checkbox cell that was never clicked holds Nothing, which reads as False here.
                 If dr.Cells("include").Value Then
                     daLine.label = dr.Cells("label").Value
-                    daLine.tension = dr.Cells("h final").Value
-                    daLine.weight = dr.Cells("effectiveweight").Value
+                    daLine.tension = dr.Cells("H final").Value
+                    daLine.weight = dr.Cells("effectiveWeight").Value
                     ' Diameter with ice on both sides, e.g. a conductor of 1.0 with ice of 0.5
                     ' gives 2.0.
                     daLine.diam = 2 * dr.Cells("ice").Value + diam
@@ -796,8 +796,8 @@ Public Class frmSagTenUS
                 diam = Conductor_fake(0)("nominalod_in")
                 If dr.Cells("include").Value Then
                     daLine.label = dr.Cells("label").Value
-                    daLine.tension = dr.Cells("h final").Value
-                    daLine.weight = dr.Cells("effectiveweight").Value
+                    daLine.tension = dr.Cells("H final").Value
+                    daLine.weight = dr.Cells("effectiveWeight").Value
                     daLine.diam = 2 * dr.Cells("ice").Value + diam
                     dDict.Add(daLine.label, daLine)
                 End If

@@ -149,10 +149,10 @@ Public Module modVariables
 
     ''' <summary>
     ''' colname and colDisplayName are matched by index, so both must keep the same length (nine)
-    ''' and order. For example, index 5 maps "sagft final" to "Final sag" and index 8 maps "h" to
+    ''' and order. For example, index 5 maps "sagft final" to "Final sag" and index 8 maps "H" to
     ''' "Initial Tension".
     ''' </summary>
-    Friend colname() As String = New String() {"tc", "wind", "ice", "k", "effectiveweight", "sagft final", "h final", "sagft", "h"}
+    Friend colname() As String = New String() {"TC", "Wind", "ice", "k", "effectiveWeight", "sagft final", "H final", "SagFt", "H"}
     Friend colDisplayName() As String = New String() {"Temp", "Wind", "Ice", "k", "Effective Weight", "Final sag", "Final Tension", "Initial sag", "Initial Tension"}
 
     Friend mUseForSegment As Boolean

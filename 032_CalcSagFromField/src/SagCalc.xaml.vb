@@ -125,15 +125,16 @@ Public Class SagCalc
             ' Styles must exist before AddContent uses the "Title" style.
             m.DefineStyles(doc)
 
-            'Define properties
-            doc.DefaultPageSetup.PageFormat = PageFormat.A4
-            doc.DefaultPageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2) '20mm
-            doc.DefaultPageSetup.RightMargin = "1cm" '10mm
-
             Dim sec As Section = doc.AddSection
+
+            'Define properties
+            sec.PageSetup.PageFormat = PageFormat.A4
+            sec.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2) '20mm
+            sec.PageSetup.RightMargin = "1cm" '10mm
             AddContent(sec)
 
             'Create printer
+            PNWReports.Fonts.SetFontResolver()
             Dim Printer As New PdfDocumentRenderer(True)
 
             'add doc to printer

@@ -496,6 +496,7 @@ namespace SagCalcOneInstalation
             // Must come after every input above is set. The returned object replaces
             // CalcParamsOrig, so the results page and any later Save see the calculated tree, not
             // the inputs alone.
+            helper.controller.ConductorTable = conductorPopertyDataTable;
             helper.CalcParamsOrig = helper.controller.performCalc(helper.CalcParamsOrig);
             // The results page gets the same helper instance, both through the constructor and
             // through setSagCalcHelper, so changes there show up here after navigating back.

@@ -77,7 +77,7 @@ Module modClsCT
     Friend colname() As String = {"tc", "wind", "ice", "k", "effectiveweight", "sagft final", "h final", "sagft", "h"}
   Friend colDisplayName() As String = {"Temp °F", "Wind", "Ice", "k", "Effective Weight", "Final sag", "Final Tension", "Initial sag", "Initial Tension"}
   Friend TrialMode As Boolean
-  Friend apim As clspnwmodel  'a model for solo, that is, no integrated segments
+  Friend apim As New clspnwmodel  'a model for solo, that is, no integrated segments
 
   Public Event LoadingsCustomised()
 
@@ -206,17 +206,18 @@ Module modClsCT
           .Title = "Sag Tension Report"
         End With
         DefineStyles(doc1)
-        doc1.DefaultPageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
-        doc1.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2)
-        doc1.DefaultPageSetup.RightMargin = "1cm"
       End If
       Dim asec As New Section()
       asec = doc1.AddSection
+      asec.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
+      asec.PageSetup.LeftMargin = Unit.FromCentimeter(2)
+      asec.PageSetup.RightMargin = "1cm"
       AddContent(asec)
       ' Non-messenger runs create and render a new document on every call.
       If (IsMessenger And Not (FirsttimeThrough)) Or Not (IsMessenger) Then
         'after all sags generated, or this is the only sag for this project
         Dim render As MigraDoc.Rendering.PdfDocumentRenderer
+        PNWReports.Fonts.SetFontResolver()
         render = New PdfDocumentRenderer(True)
         render.Document = doc1
         render.RenderDocument()

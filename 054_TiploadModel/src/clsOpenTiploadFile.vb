@@ -778,7 +778,7 @@ Public Class clsOpenTiploadFile
         End Try
     End Sub
 
-    Private Sub AddConductorFromv6FileIntoDatabase(ByVal openini As iniReader.Inireader, ByVal condcnt As Short)
+    Friend Sub AddConductorFromv6FileIntoDatabase(ByVal openini As iniReader.Inireader, ByVal condcnt As Short)
         Dim sCode As String
         Dim i As Int16
         Dim clsP As New clspnwmodel

@@ -73,16 +73,16 @@ Public Class clsPDFReport
             Dim MiscClass = New PnWModel.clsMisc
             MiscClass.DefineStyles(myDoc)
 
-            myDoc.DefaultPageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
-            myDoc.DefaultPageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2)
-            myDoc.DefaultPageSetup.RightMargin = "1cm"
-            myDoc.DefaultPageSetup.TopMargin = "1cm"
-
             ' Each MigraDoc document needs at least one section.
             Me.Section0 = myDoc.AddSection()
+            Me.Section0.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
+            Me.Section0.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2)
+            Me.Section0.PageSetup.RightMargin = "1cm"
+            Me.Section0.PageSetup.TopMargin = "1cm"
 
             AddContent()
 
+            PNWReports.Fonts.SetFontResolver()
             Dim PdfRendr = New MigraDoc.Rendering.PdfDocumentRenderer(True)
             PdfRendr.Document = myDoc
             PdfRendr.RenderDocument()

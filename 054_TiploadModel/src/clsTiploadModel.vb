@@ -63,7 +63,7 @@ Public Class clsTiploadModel
     Const CR2 = vbCrLf & vbCrLf
 
     Private collCCTs As Collection
-    Private WithEvents OpenFilesClass As New clsOpenTiploadFile(Me)
+    Friend WithEvents OpenFilesClass As New clsOpenTiploadFile(Me)
 
     Private dictResults As New Dictionary(Of String, Object)
     Public ReadOnly Property ResultsAll As Dictionary(Of String, Object)

@@ -10,7 +10,6 @@ Partial Public Class frmTipLoad
     Public WithEvents m_MruList As PNWCommon.MruList
     Private mSavedStream As New MemoryStream
 
-    Private Const CR As String = ControlChars.CrLf
     Friend CondsDB As New Collection
     Private loadsect() As String = {"loading1", "loading2", "loading3", "loading4", "loading5", "loading6", "loading7"}
 

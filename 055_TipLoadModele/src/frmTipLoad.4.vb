@@ -14,7 +14,6 @@ Imports Structures
 Partial Public Class frmTipLoad
     Inherits System.Windows.Forms.Form
 
-    Const CR As String = vbCrLf
 
     Private Function FootingStrength() As Single
         Try
@@ -414,7 +413,7 @@ Partial Public Class frmTipLoad
 
             ' "version_full" must be present in Options. Otherwise the lookup throws and the whole
             ' save returns Nothing.
-            SaveElem(mainNode, "version", CStr(CType(clsBririRex.Options, Dictionary(Of String, Object))("version_full")))
+            SaveElem(mainNode, "version", CStr(CType(clsBririRex.CommonInfo, Dictionary(Of String, Object))("version_full")))
 
             SaveElem(mainNode, "soiltype", cmbSoil.Text)
             SaveElem(mainNode, "footdiam", txtFooting.Text)

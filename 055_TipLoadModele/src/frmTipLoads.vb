@@ -17,7 +17,7 @@ Partial Public Class frmTipLoad
                 ' cols_Showing, and a name listed twice makes Collection.Add throw.
                 coll.Add(cols_headers(Array.IndexOf(cols_Showing, col)), col)
             Next
-            optINI = New PNWCommon.IniReader(clsBririRex.Options("optionsinipath"))
+            optINI = New PNWCommon.IniReader(clsBririRex.CommonInfo("optionsinipath"))
             CreateDB()  'gather baselines for all cables in database
 
             LoadDataTables()
@@ -65,10 +65,16 @@ Partial Public Class frmTipLoad
             End If
 
 
+            ' Mono's grid binds again when its window is made, dropping the column set-up below, so
+            ' the window is made first.
+            Dim GridWindow As IntPtr = dgCcts.Handle
             ' The grid's columns come from dt_Tip through BS1, so the by-name column lookups below
             ' depend on that table's column names.
             BS1.DataSource = dt_Tip '<-- refers to datatable which I want to bind my dgv.
             dgCcts.DataSource = BS1
+            ' The code names the grid's columns in lower case; Mono's grid finds a column only by
+            ' its exact name.
+            For Each c As DataGridViewColumn In dgCcts.Columns : c.Name = c.Name.ToLower : Next
 
             dgCcts.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
 
@@ -248,7 +254,7 @@ Partial Public Class frmTipLoad
 
     Private Sub PutStaysIntoCombos()
         Try
-            Dim stayItem As Structures.modStructures.aStayItem
+            Dim stayItem As Structures.modStructures.aStayItemFromDB
 
             For Each stayItem In clsBririRex.StaysDB
                 cmbStay1.Items.Add(stayItem.code.ToUpper)
@@ -407,7 +413,7 @@ Partial Public Class frmTipLoad
                             L2ccid = dgCcts("circuit id", e.RowIndex).Value
                         End If
                         Dim ctlocal As clsCTConn.clsCT1 = New clsCTConn.clsCT1(TrialMode)
-                        ctlocal.MES = dgCcts("MES", e.RowIndex).Value
+                        ctlocal.MES = dgCcts("mes", e.RowIndex).Value
                         ctlocal.InclinedFt = dgCcts("vertical", e.RowIndex).Value
                         ctlocal.DefCond = dgCcts("conductor", e.RowIndex).Value
 

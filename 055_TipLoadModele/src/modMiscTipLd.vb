@@ -99,14 +99,14 @@ Module modMiscTipLd
             'create styles to be used for formatting
             PnWCommon2.modMisc.DefineStyles(doc)
 
-            'set page setup
-            doc.DefaultPageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
-            doc.DefaultPageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2)
-            doc.DefaultPageSetup.RightMargin = "1cm"
-
             'create the page content
             section = doc.AddSection()
+            'set page setup
+            section.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
+            section.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2)
+            section.PageSetup.RightMargin = "1cm"
             AddContent(section)
+            PNWReports.Fonts.SetFontResolver()
             Dim renderer As New MigraDoc.Rendering.PdfDocumentRenderer(True)
             renderer.Document = doc
             renderer.RenderDocument()
@@ -170,7 +170,7 @@ Module modMiscTipLd
                 Proj = "Tipload"
                 .AddParagraph(Proj, "Title")
 
-                Dim vers As String = "v" & clsBririRex.Options("version").ToString
+                Dim vers As String = "v" & clsBririRex.CommonInfo("version").ToString
 
                 'add footer
                 para = New MigraDoc.DocumentObjectModel.Paragraph
@@ -198,7 +198,7 @@ Module modMiscTipLd
                 cell = row.Cells(0)
                 cell.Style = "norm-bold"
                 cell.AddParagraph("Project name: " & theForm.txtID.Text)
-                Dim d As New IniReader(Options("OptionsIniPath"))
+                Dim d As New PNWCommon.IniReader(CommonInfo("OptionsIniPath"))
                 Dim OptName As String = d.ReadString("misc", "currentoptionsfile")
 
                 cell.AddParagraph("Option set: " & OptName)

@@ -23,10 +23,52 @@ Public Class frmMain
     ''' One line per module window; each part adds its own here when it joins the build.
     ''' </summary>
     Private Sub AddModuleMenuItems()
+        Dim info = PnWModel.clspnwmodel.CommonInfo
+        Try
+            InitiateOptions()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "Options")
+        End Try
+        BririRex.clsBririRex.Metric = PnWModel.clspnwmodel.Metric
+        AddItem("Options", Sub() OptionsWPF.API.Display())
+        AddItem("Database", Sub() ShowWPF(New DatabaseUI_WPF.DBUI(Api)))
+        AddItem("Tip loads", Sub() Call New TipLoadModele.frmTipLoad().Show())
+        AddItem("Batch tip loads", Sub() Call New batchtipload.frmBatchTip(Api).Show())
+        AddItem("Sag and tension", Sub() Call New SagTensionModule.frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, Nothing, Nothing).Show())
+        AddItem("Stress-strain sag and tension", Sub() Call New clsCTConn.clsCT1(PnWModel.GlobalProperties.Trialmode, Api).ShowTheUI(False))
+        AddItem("Stringing tables", Sub()
+                                        Dim st As New clsStringTables.StringingTables(Api)
+                                    End Sub)
+        AddItem("Stored stringing tables", Sub() Call New clsstrtable3.frmMain().Show())
+        AddItem("Conductor spacing", Sub() ShowWPF(New ConductorSpacing.conductorSpacing(Api)))
+        AddItem("Pole strength", Sub() ShowWPF(New PoleStrength.PoleStrengthWPF(Api)))
+        AddItem("Pole foundations", Sub() ShowFoundations())
+        AddItem("Stays", Sub()
+                             cls2Stays.Settings.GetData("Stays;" & CStr(info("optionsinipath")) & ";;" & CStr(info("version")))
+                             Call New cls2Stays.frmStaysModule().Show()
+                         End Sub)
         AddItem("Topographic multipliers", Sub() ShowWPF(New TopoMult.topomult(Api)))
         AddItem("Profile circuit colours", Sub() StartProgram("setdefcolours.exe"))
         AddItem("Database password", Sub() StartProgram("DBPasswd.exe"))
         AddItem("Activation", Sub() modMain.ShowActivation())
+    End Sub
+
+    ''' <summary>
+    ''' The options dialog (WPF) reads its options.json once; the reports' options pages use it too.
+    ''' </summary>
+    Private Sub InitiateOptions()
+        OptionsWPF.API.Initiate(CStr(PnWModel.clspnwmodel.CommonInfo("optionsinipath")), CStr(PnWModel.clspnwmodel.CommonInfo("version")))
+    End Sub
+
+    ''' <summary>
+    ''' The foundation window takes its pole from the default pole length and the sinking rule of
+    ''' the options (depth = length × sinka + sinkb), and the soil types from the database.
+    ''' </summary>
+    Private Sub ShowFoundations()
+        PoleFoundations.modValues.Length = CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "defaultpolelen", "12.5"))
+        PoleFoundations.modValues.Sunk = CSng(Math.Round(PoleFoundations.modValues.Length * CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "sinka", ".1")) + CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "sinkb", ".6")), 2))
+        PoleFoundations.modValues.SoilsTable = Structures.modDBs.Soil_table
+        ShowWPF(New PoleFoundations.PoleFoundations())
     End Sub
 
     Private Sub AddItem(ByVal Title As String, ByVal Open As Action)

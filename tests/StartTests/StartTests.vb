@@ -87,4 +87,25 @@ Public Class StartTests
         Assert.False(LicenceTypes.modTypeChecks.CheckLicenceByType(""))
         Assert.Equal("", LicenceTypes.modTypeChecks.USBLicence())
     End Sub
+
+    ''' <summary>
+    ''' Behind the check: the main window's Modules menu opens the Forms module windows with the model.
+    ''' </summary>
+    <Fact>
+    Public Sub TheMainMenuOpensTheFormsModuleWindows()
+        Using closer As New ModalCloser, f As New PnwNet.frmMain(ModelSetup.Api())
+            f.Show()
+            Dim menu = CType(f.MainMenuStrip.Items(0), ToolStripMenuItem)
+            For Each item In {("Tip loads", "frmTipLoad"), ("Batch tip loads", "frmBatchTip"), ("Sag and tension", "frmSagTenAlone"),
+                              ("Stored stringing tables", "frmMain"), ("Stays", "frmStaysModule")}
+                menu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = item.Item1).PerformClick()
+                Application.DoEvents()
+                Dim opened = Application.OpenForms.Cast(Of Form).Where(Function(w) w IsNot f AndAlso w.GetType.Name = item.Item2).ToList
+                Assert.True(opened.Count = 1, item.Item1)
+                opened(0).Close()
+            Next
+            ' No window showed an error; the one message is the options dialog's, WPF, which Mono can't load.
+            Assert.Equal({"Options"}, closer.Titles)
+        End Using
+    End Sub
 End Class

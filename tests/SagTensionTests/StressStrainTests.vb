@@ -1,0 +1,47 @@
+Public Class StressStrainTests
+    Const Cond As String = "795 kcmil 26/7 ACSR"
+
+    ''' <summary>
+    ''' 053 on 001's controller, joined as frmSagTenUS joins it: the conductor table and the load case
+    ''' "heavy" loaded, the conductor chosen, then one run gives initial and final (after load and
+    ''' 10-year creep) sags and tensions over the load case's temperatures, in °F, ft and lb.
+    ''' </summary>
+    <Fact>
+    Public Sub InitialAndFinalSagTensionOverTemperatures()
+        SagTensionSetup.Api()
+        Dim calc As New StressStrain.clsLoadAndCalc
+        Using mc As New ModalCloser
+            calc.Setup()
+            StressStrain.modClsCT.initUTSetc(Cond)
+            StressStrain.modClsCT.SetUpDTs()
+            StressStrain.modMisc.GetaLoadCaseEX("heavy")
+            StressStrain.modMisc.ChooseCondEX(Cond, False)
+            calc.CreepIsTicked = True
+            calc.CreepTemperature = 59
+            calc.IceDens = 56.6563
+            calc.SpanFT = 600
+            calc.ConcantenatedConductorName = Cond
+            Assert.True(calc.LoadandCalcEX())
+            Assert.Empty(mc.Titles)
+        End Using
+
+        Dim rows = calc.TotalReport.Rows.Cast(Of DataRow).ToList
+        ' The heaviest initial line of the load case (-18 °C, 12.7 mm ice, 190 Pa wind, k 0.31)
+        ' comes first, its weight the resultant of iced weight and wind on the iced diameter, plus k.
+        Dim w = 1.094, d = 1.108, t = 0.5, p = 4.0
+        Dim wIce = w + 56.6563 * Math.PI * t * (d + t) / 144
+        Assert.Equal(Math.Sqrt(wIce ^ 2 + (p * (d + 2 * t) / 12) ^ 2) + 0.31, CDbl(rows(0)("effectiveWeight")), 2)
+        ' The bare rows, one per temperature of the load case, the final line's and the creep's.
+        Dim bare = rows.Where(Function(r) CDbl(r("Wind")) = 0 AndAlso CDbl(r("ice")) = 0).ToList
+        Assert.Equal({-4.0F, 32, 59, 60, 86, 122, 167}, bare.Select(Function(r) CSng(r("TC"))))
+        For i = 0 To bare.Count - 1
+            Dim r = bare(i)
+            ' Final (stretched) is slacker than initial; each sag matches its tension: w·S²/8H.
+            Assert.True(CDbl(r("sagft final")) > CDbl(r("SagFt")) And CDbl(r("H final")) < CDbl(r("H")))
+            Assert.InRange(CDbl(r("SagFt")) / (w * 600 ^ 2 / (8 * CDbl(r("H")))), 0.98, 1.02)
+            Assert.InRange(CDbl(r("sagft final")) / (w * 600 ^ 2 / (8 * CDbl(r("H final")))), 0.98, 1.02)
+            If i > 0 Then Assert.True(CDbl(r("SagFt")) > CDbl(bare(i - 1)("SagFt")) And CDbl(r("H")) < CDbl(bare(i - 1)("H")))
+        Next
+        Assert.Equal("Creep governs the final sag", calc.ReportingCase)
+    End Sub
+End Class
