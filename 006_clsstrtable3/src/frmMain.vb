@@ -28,11 +28,13 @@ Public Class frmMain
     End Try
   End Sub
   Private Sub OpenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
+    Using dlg As New OpenFileDialog With {.Filter = "Stored stringing tables (*.xml)|*.xml"}
+      If dlg.ShowDialog(Me) = DialogResult.OK Then OpenStoredTable(dlg.FileName)
+    End Using
+  End Sub
+  Friend Sub OpenStoredTable(ByVal FileName As String)
     Try
-      Using dlg As New OpenFileDialog With {.Filter = "Stored stringing tables (*.xml)|*.xml"}
-        If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-        mXMLf = dlg.FileName
-      End Using
+      mXMLf = FileName
       ' The load cases of the tables are kept beside them, in <name>.loads.xml.
       mLoadsxml = IO.Path.ChangeExtension(mXMLf, ".loads.xml")
       ds = New DataSet

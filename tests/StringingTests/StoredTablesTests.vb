@@ -15,37 +15,11 @@ Public Class StoredTablesTests
         Return IO.Path.Combine(dir, "006_clsstrtable3", "data", "strtable.xml")
     End Function
 
-    ''' <summary>Answers the next file dialog (Mono's own form) with the file given.</summary>
-    Private Shared Function AnswerFileDialog(file As String) As Timer
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "DialogForm")
-                               If dlg Is Nothing Then Return
-                               t.Stop()
-                               Dim all = AllControls(dlg)
-                               all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                               all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
-    Private Shared Function AllControls(c As Control) As List(Of Control)
-        Dim l As New List(Of Control)
-        For Each child As Control In c.Controls
-            l.Add(child)
-            l.AddRange(AllControls(child))
-        Next
-        Return l
-    End Function
-
     <Fact>
     Public Sub OpenPickAndInterpolateBetweenStoredRulingSpans()
         Using closer As New ModalCloser, f As New frmMain
             f.Show()
-            Using AnswerFileDialog(Sample)
-                f.OpenToolStripMenuItem.PerformClick()
-            End Using
+            f.OpenStoredTable(Sample)
             Assert.Equal({"AAAC7/4.50", "ACSR6/1/3.00"}, f.cmbConds.Items.Cast(Of Object).Select(Function(o) o.ToString))
             Assert.Equal({"Still air", "Wind 500 Pa"}, f.cmbLoads.Items.Cast(Of Object).Select(Function(o) o.ToString))
             f.cmbConds.Text = "AAAC7/4.50"
@@ -77,9 +51,7 @@ Public Class StoredTablesTests
     Public Sub LoadCaseTableShowsTheRowsOfTheLoadCase()
         Using closer As New ModalCloser, f As New frmMain
             f.Show()
-            Using AnswerFileDialog(Sample)
-                f.OpenToolStripMenuItem.PerformClick()
-            End Using
+            f.OpenStoredTable(Sample)
             f.cmbLoads.SelectedIndex = 1
             Dim usages As New List(Of String)
             Using t As New Timer With {.Interval = 200}
