@@ -4,7 +4,6 @@
 ''' </summary>
 Partial Class frmMain
   Private Sub PrintOut()
-    PNWReports.Fonts.SetFontResolver()
     Dim rep As New TableReport With {.Source = Me}
     rep.Printout("Stringing Tables")
   End Sub

@@ -448,7 +448,6 @@ Public Class frmBatchTip
     Private Sub FinishPrintout(ByVal aFile As String)
         Try
 
-            PNWReports.Fonts.SetFontResolver()
             Dim pdfrender As New MigraDoc.Rendering.PdfDocumentRenderer(True)
             pdfrender.Document = doc1
             pdfrender.RenderDocument()

@@ -102,7 +102,6 @@ Friend Class Calculate
             ' True makes the renderer use Unicode, so the ° in the test temperature is drawn.
             printer = New PdfDocumentRenderer(True)
             printer.Document = adoc
-            PNWReports.Fonts.SetFontResolver()
             printer.RenderDocument()
             printer.PdfDocument.Save(afile)
 

@@ -134,7 +134,6 @@ Public Class SagCalc
             AddContent(sec)
 
             'Create printer
-            PNWReports.Fonts.SetFontResolver()
             Dim Printer As New PdfDocumentRenderer(True)
 
             'add doc to printer

@@ -82,7 +82,6 @@ Public Class clsPDFReport
 
             AddContent()
 
-            PNWReports.Fonts.SetFontResolver()
             Dim PdfRendr = New MigraDoc.Rendering.PdfDocumentRenderer(True)
             PdfRendr.Document = myDoc
             PdfRendr.RenderDocument()

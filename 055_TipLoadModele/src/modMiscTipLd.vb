@@ -106,7 +106,6 @@ Module modMiscTipLd
             section.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2)
             section.PageSetup.RightMargin = "1cm"
             AddContent(section)
-            PNWReports.Fonts.SetFontResolver()
             Dim renderer As New MigraDoc.Rendering.PdfDocumentRenderer(True)
             renderer.Document = doc
             renderer.RenderDocument()
