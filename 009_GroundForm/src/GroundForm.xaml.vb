@@ -13,7 +13,7 @@ Partial Public Class GroundForm
             dvGridSource.Table = dt_ground
             ' Only chainage entry is sorted; the other types show table order, which insert
             ' before/after indexes into.
-            If ProfileCommon.gndType = 1 Then dvGridSource.Sort = "chainage"
+            If clsProfileCommon.ProfileCommon.gndType = 1 Then dvGridSource.Sort = "chainage"
             grdGnd.ItemsSource = dvGridSource
             SetupGridColumns()
             AddHandler dt_ground.RowChanged, AddressOf GndRowChanged
@@ -44,7 +44,7 @@ Partial Public Class GroundForm
             Dim hiddenColumns As String()
             ' Starts empty, so type 2 and any unknown type hide no columns.
             ReDim hiddenColumns(-1)
-            Select Case ProfileCommon.gndType
+            Select Case clsProfileCommon.ProfileCommon.gndType
                 Case 1
                     hiddenColumns = {"distance", "slope"}
                     Me.Title = "Groundline - Chainage/Level"

@@ -40,7 +40,7 @@ Module modGroundForm
             Dim cRow As DataRow = e.Row
             Dim myTable As DataTable = cRow.Table
             Dim myRowIndex As Short = CType(myTable.Rows.IndexOf(cRow), Short)
-            Select Case ProfileCommon.gndType
+            Select Case clsProfileCommon.ProfileCommon.gndType
                 Case 1
                     ' A null chainage makes this cast throw; the message box reports it and the
                     ' row is left without easting and northing.
@@ -61,7 +61,7 @@ Module modGroundForm
                     If IsDBNull(cRow("slope")) Then cRow("slope") = 0
             End Select
             For Each r As DataRow In dt_ground.Rows
-                Select Case ProfileCommon.gndType
+                Select Case clsProfileCommon.ProfileCommon.gndType
                     Case 1
                         If r("chainage").ToString.Length = 0 OrElse r("level").ToString.Length = 0 Then Exit Sub
                     Case 3, 4

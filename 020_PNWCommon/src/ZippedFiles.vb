@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.IO.Compression
-Imports wpfclipboard = System.Windows.Clipboard
+Imports wpfclipboard = System.Windows.Forms.Clipboard
 ''' <summary>
 ''' Gathers support files into a private temp folder and zips it; Unzip extracts into the same
 ''' folder.
@@ -54,8 +54,8 @@ Public Class ZippedFiles
             writer.WriteLine("OS version:" + System.Environment.OSVersion.ToString())
             writer.WriteLine("64 bit " + System.Environment.Is64BitOperatingSystem.ToString())
             writer.WriteLine("program directory:" + Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location))
-            writer.WriteLine("serial " & Util.LicenceFileValues("serial"))
-            If Util.LicenceFileValues.Contains("asdate") Then writer.WriteLine("AS expiry date " & Util.LicenceFileValues("asdate"))
+            writer.WriteLine("serial " & PnWModel.clsGlobalProperties.LicenceFileValues("serial"))
+            If PnWModel.clsGlobalProperties.LicenceFileValues.ContainsKey("asdate") Then writer.WriteLine("AS expiry date " & PnWModel.clsGlobalProperties.LicenceFileValues("asdate"))
             i += 1
             ' The writer must be closed before the copy, or buffered text may be missing from the
             ' copied file.

@@ -4,10 +4,18 @@
 Public Module modVarious
 
     ''' <summary>
-    ''' True when the program runs in trial mode (set by the activation window); modules then
-    ''' withhold saving, printing and exports.
+    ''' True when the program runs in trial mode (set by the start's licence check and by the
+    ''' activation window); modules then withhold saving, printing and exports. It is the model's
+    ''' flag under the name these modules read.
     ''' </summary>
-    Public TrialMode As Boolean
+    Public Property TrialMode As Boolean
+        Get
+            Return PnWModel.GlobalProperties.Trialmode
+        End Get
+        Set(value As Boolean)
+            PnWModel.GlobalProperties.Trialmode = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' The text of a saved XML file kept in a collection under its ID (a pole, circuit or segment),

@@ -371,7 +371,7 @@ Partial Public MustInherit Class DrawSegments
             Dim Upl_R As Boolean = False
             Dim CCT_prev As New CCTDetails
             ' In trial mode only spans whose right pole lies at or before TrialChainage are drawn.
-            If TrialMode = False Or (TrialMode = True And rPolech <= TrialChainage) Then
+            If GlobalProperties.Trialmode = False Or (GlobalProperties.Trialmode = True And rPolech <= TrialChainage) Then
                 For i As Short = 0 To tempcnt - CShort(1)
                     If CBool(drTemps(i).Item("include")) Then
                         acttemp = CSng(drTemps(i).Item("temp"))
@@ -476,6 +476,7 @@ Partial Public MustInherit Class DrawSegments
             RetVal.Ratt = CSng(rAtt)
             RetVal.Rch = rPolech
             RetVal.Usestress = False
+            RetVal.StdTens = stdten
             Return RetVal
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)

@@ -13,13 +13,13 @@ Public Class ImportExportPoles
     Public Sub ExportPoles()
         Try
             Dim fname As String
-            Dim sfd As New SaveFileDialog
+            Dim sfd As New System.Windows.Forms.SaveFileDialog
             With sfd
                 .Filter = "Excel file (*.xlsx)|*.xlsx"
                 .FileName = ""
             End With
 
-            If sfd.ShowDialog Then
+            If sfd.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 fname = sfd.FileName
             Else
                 Exit Sub
@@ -103,7 +103,7 @@ Public Class ImportExportPoles
         Try
             '//browse for file
             Dim fname As String
-            Dim ofd As New OpenFileDialog
+            Dim ofd As New System.Windows.Forms.OpenFileDialog
             With ofd
                 .Filter = "Excel file (*.xls,*.xlsx)|*.xls;*.xlsx"
                 .FileName = ""

@@ -168,7 +168,7 @@ Public Module modOpenandSave
         ' The path reaches the worker thread through this module field. An empty string makes the
         ' worker ask the user.
         FileNameToSaveTo = aFile
-        ' The save runs on its own STA thread, which the WPF save dialog needs. This call returns
+        ' The save runs on its own STA thread, which the save dialog needs. This call returns
         ' before the file is written, and FileHasBeenSaved marks the end of the save.
         Dim t1 As New Threading.Thread(AddressOf SaveFileEX)
         t1.SetApartmentState(Threading.ApartmentState.STA)
@@ -180,8 +180,8 @@ Public Module modOpenandSave
             Dim strFileToOpen As String
 
             If FileNameToSaveTo.Length = 0 Then
-                Dim mydialog As Microsoft.Win32.SaveFileDialog
-                mydialog = New Microsoft.Win32.SaveFileDialog
+                Dim mydialog As System.Windows.Forms.SaveFileDialog
+                mydialog = New System.Windows.Forms.SaveFileDialog
                 With mydialog
                     .Filter = "*.pnwx|*.pnwx"
 
@@ -191,7 +191,7 @@ Public Module modOpenandSave
                         .FileName = ""
                     End If
 
-                    Dim res As Boolean = .ShowDialog
+                    Dim res As Boolean = .ShowDialog = System.Windows.Forms.DialogResult.OK
                     ' Cancel returns without writing and without raising FileHasBeenSaved.
                     If Not res Then Exit Sub
                     strFileToOpen = .FileName
@@ -1606,7 +1606,8 @@ getout:
             ' The project file is named after ProjTitle inside the zip working folder.
             Dim aFile = ProjTitle & ".pnwx"
             aFile = zipp.DirectoryToUse & "\" & aFile
-            SaveFile(aFile)
+            ' Written here and now, as SaveFile writes on another thread, after the zip.
+            SaveProfileFileAsXMLDocument().Save(aFile)
             ' File.Delete does nothing when licence.dat is absent.
             IO.File.Delete(zipp.DirectoryToUse & "\licence.dat")
             zipp.CreateZipfile()
@@ -1623,7 +1624,7 @@ getout:
 
         Try
             Dim filepath As String
-            Dim myDialog = New Microsoft.Win32.OpenFileDialog()
+            Dim myDialog = New System.Windows.Forms.OpenFileDialog()
             With myDialog
                 .Filter = "*.zip|*.zip"
                 .CheckFileExists = True
@@ -1649,7 +1650,8 @@ getout:
 
     Private Sub OpenAsharedFile(directoryToUse As String)
         Try
-
+            ' The shared zip holds the project file that ShareProfile saved into it.
+            OpenXMLex(IO.Directory.GetFiles(directoryToUse, "*.pnwx")(0))
 
 
         Catch ex As Exception

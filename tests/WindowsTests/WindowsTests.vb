@@ -214,4 +214,29 @@ Public Class WindowsTests
         Assert.Equal("pnwdata.xml", ini("misc")("database"))
         Assert.Equal("-65536", ini("profilerccttemp")("colour1"))
     End Sub
+
+    <Fact>
+    Public Sub ManualGroundRowsTakeSlopeDistanceAndAreRecalculated()
+        ' The ground window on a slope/distance survey: its row handler on the profile's ground
+        ' table, its insert-after command, then the profile's redraw giving the ground line the table.
+        ProfileFunctions.modCreateDTs.CreateProfileDBTables(False)
+        Dim gnd = ProfileFunctions.modCommonStuff.dt_ground
+        clsProfileCommon.ProfileCommon.gndType = clsProfileCommon.module2.GroundType.SlopeDistanceAngle
+        Using closer As New ModalCloser
+            AddHandler gnd.RowChanged, AddressOf GroundForm.modGroundForm.GndRowChangedEX
+            Dim r = gnd.NewRow
+            r("distance") = 100 : r("slope") = 30
+            gnd.Rows.Add(r)
+            gnd.Rows.Add(gnd.NewRow)
+            GroundForm.modGroundForm.CopyAndInsertGndDataPoint(1, r)
+            RemoveHandler gnd.RowChanged, AddressOf GroundForm.modGroundForm.GndRowChangedEX
+            Assert.Empty(closer.Titles)
+        End Using
+        ' A blank row gets distance and slope 0; the inserted copy follows its row with 0 too.
+        Assert.Equal({100.0F, 0, 0}, gnd.Rows.Cast(Of DataRow).Select(Function(x) CSng(x("distance"))))
+        ProfileFunctions.modCommonStuff.GroundLine.GlTable = gnd
+        Dim ground = ProfileFunctions.modCommonStuff.GroundLine.GlTable
+        Assert.Equal(86.603F, CSng(ground.Rows(2)("chainage")), 3)
+        Assert.Equal(50.0F, CSng(ground.Rows(2)("level")), 3)
+    End Sub
 End Class
