@@ -1606,7 +1606,7 @@ getout:
             ' The project file is named after ProjTitle inside the zip working folder.
             Dim aFile = ProjTitle & ".pnwx"
             aFile = zipp.DirectoryToUse & "\" & aFile
-            ' Written here and now, as SaveFile writes on another thread, after the zip.
+            ' Written before the zip is made (SaveFile would write it later, on its own thread).
             SaveProfileFileAsXMLDocument().Save(aFile)
             ' File.Delete does nothing when licence.dat is absent.
             IO.File.Delete(zipp.DirectoryToUse & "\licence.dat")
