@@ -127,7 +127,7 @@ Partial Public Class TiploadMainWindow
             If clspnwmodel.Metric Then
                 aUnitsText =
                     "Distances: metres/mm" & vbCrLf _
-                    & "Pressures: " & WindUnits() & vbCrLf _
+                    & "Pressures: " & api.WindUnits() & vbCrLf _
                     & "Temperatures: °C" & vbCrLf _
                     & "Tensions: kN"
             Else
@@ -318,23 +318,23 @@ Partial Public Class TiploadMainWindow
 
         Try
             aPole = ClsModel.TiploadPoleObject
-            aPole.AveDiam = Convin2mm(txtAveDiam.ToSingle)
-            aPole.Face = Convin2mm(txtFace.ToSingle)
-            aPole.Flex = Convft2m(txtContraflex.ToSingle)
-            aPole.Height = Convft2m(txtHt.ToSingle)
+            aPole.AveDiam = api.Convin2mm(txtAveDiam.ToSingle)
+            aPole.Face = api.Convin2mm(txtFace.ToSingle)
+            aPole.Flex = api.Convft2m(txtContraflex.ToSingle)
+            aPole.Height = api.Convft2m(txtHt.ToSingle)
             aPole.ID = txtID.Text
-            aPole.Length = Convft2m(txtLen.ToSingle)
+            aPole.Length = api.Convft2m(txtLen.ToSingle)
             ' Orientation is an angle and is stored without a unit conversion.
             aPole.Orientation = txtOrientation.ToSingle
-            aPole.Side = Convin2mm(txtSide.ToSingle)
-            aPole.Sinking = Convft2m(txtSunk.ToSingle)
+            aPole.Side = api.Convin2mm(txtSide.ToSingle)
+            aPole.Sinking = api.Convft2m(txtSunk.ToSingle)
             aPole.Comment = txtComment.Text
             ' Roundness is read from the text boxes, not from the converted values above.
             aPole.Round = IsThePoleRound()
             aPole.PoleType = cmbPoleType.Text
             ' Ground diameter falls back to the average diameter when the ground field is zero or
             ' less, so a blank or 0 entry takes the average.
-            aPole.GndDiam = Convin2mm(CSng(IIf(txtPoleDiamGnd1.ToSingle > 0, txtPoleDiamGnd1.ToSingle(), aPole.AveDiam)))
+            aPole.GndDiam = api.Convin2mm(CSng(IIf(txtPoleDiamGnd1.ToSingle > 0, txtPoleDiamGnd1.ToSingle(), aPole.AveDiam)))
             aPole._Class = cmbPoleClass.Text
             aPole.File = txtFileName.Text
 
@@ -368,11 +368,11 @@ Partial Public Class TiploadMainWindow
         ' This method has no Try, so a failing entry propagates to SaveProjectFileIfNotTrialmode,
         ' whose handler shows the message and skips the write.
         aFoundation = ClsModel.Foundation
-        aFoundation.FootingDiameter = Convin2mm(txtFooting.ToSingle)
+        aFoundation.FootingDiameter = api.Convin2mm(txtFooting.ToSingle)
         ' Sinking and height come from the pole tab fields, the same ones PassPoleInfoToModel
         ' reads, so pole and foundation stay in step.
-        aFoundation.Sinking = Convft2m(txtSunk.ToSingle)
-        aFoundation.PoleHeight = Convft2m(txtHt.ToSingle)
+        aFoundation.Sinking = api.Convft2m(txtSunk.ToSingle)
+        aFoundation.PoleHeight = api.Convft2m(txtHt.ToSingle)
         aFoundation.FootingFactor = txtFootingFactor.ToSingle
         aFoundation.SoilType = cmbSoilTypes.Text
 
@@ -391,14 +391,14 @@ Partial Public Class TiploadMainWindow
             aStay.Code = ReturnValidStayCode(cmbStay1.Text)
             aStay.Direction = txtDirStay1.ToSingle
             aStay.AngletoGround = txtAngleStay1.ToSingle
-            aStay.AttachHt = Convft2m(txtAttHtStay1.ToSingle)
+            aStay.AttachHt = api.Convft2m(txtAttHtStay1.ToSingle)
 
             aStay = ClsModel.oStay2
             aStay.Include = chkStay2.IsChecked.Value
             aStay.Code = ReturnValidStayCode(cmbStay2.Text)
             aStay.Direction = txtDirStay2.ToSingle
             aStay.AngletoGround = txtAngleStay2.ToSingle
-            aStay.AttachHt = Convft2m(txtAttHtStay2.ToSingle)
+            aStay.AttachHt = api.Convft2m(txtAttHtStay2.ToSingle)
 
 
         Catch ex As Exception
@@ -436,16 +436,16 @@ Partial Public Class TiploadMainWindow
             FL1.Include = chkPlant1.IsChecked.Value
             FL1.Code = cmbPlant1.Text & ""
             FL1.Direction = txtDirPlant1.ToSingle
-            FL1.AttachHt = Convft2m(txtAttHtPlant1.ToSingle)
+            FL1.AttachHt = api.Convft2m(txtAttHtPlant1.ToSingle)
             ' Only the first plant slot carries a load; it goes through Convlbs2kN like the other
             ' entries go through their conversions.
-            FL1.Load = Convlbs2kN(txtFixedLoad.ToSingle)
+            FL1.Load = api.Convlbs2kN(txtFixedLoad.ToSingle)
 
             Dim P2 As PlantObject = ClsModel.oPlant2
             P2.Include = chkPlant2.IsChecked.Value
             P2.Code = cmbPlant2.Text & ""
             P2.Direction = txtDirPlant2.ToSingle
-            P2.AttachHt = Convft2m(txtAttHtPlant2.ToSingle)
+            P2.AttachHt = api.Convft2m(txtAttHtPlant2.ToSingle)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodInfo.GetCurrentMethod().Name)

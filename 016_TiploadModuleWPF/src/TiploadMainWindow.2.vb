@@ -21,48 +21,6 @@ Partial Public Class TiploadMainWindow
 
 #End Region
 
-    Friend WithEvents cmbPoleType As System.Windows.Controls.ComboBox
-
-    Friend WithEvents txtHt As WPFCustom.MyTextbox
-
-    Friend WithEvents txtLen As WPFCustom.MyTextbox
-
-    Friend WithEvents txtSunk As WPFCustom.MyTextbox
-
-    Friend WithEvents txtAveDiam As WPFCustom.MyTextbox
-
-    Friend WithEvents txtOrientation As WPFCustom.MyTextbox
-
-    Friend WithEvents txtFace As WPFCustom.MyTextbox
-
-    Friend WithEvents txtSide As WPFCustom.MyTextbox
-
-    Friend WithEvents chkStay1 As System.Windows.Controls.CheckBox
-
-    Friend WithEvents chkStay2 As System.Windows.Controls.CheckBox
-
-    Friend WithEvents txtDirStay1 As WPFCustom.MyTextbox
-
-    Friend WithEvents txtDirStay2 As WPFCustom.MyTextbox
-
-    Friend WithEvents txtPoleDiamGnd1 As WPFCustom.MyTextbox
-
-    Friend WithEvents txtFooting As WPFCustom.MyTextbox
-
-    Friend WithEvents lblFoundationStrength As System.Windows.Controls.Label
-
-    Friend WithEvents lblPTAllowance As System.Windows.Controls.Label
-
-    Friend WithEvents txtResults As System.Windows.Controls.TextBlock
-
-    Friend WithEvents PolarDiagram As System.Windows.Controls.Canvas
-
-    Friend WithEvents GridCCTs As System.Windows.Controls.DataGrid
-
-    Friend WithEvents code As System.Windows.Controls.DataGridComboBoxColumn
-
-    Friend WithEvents MES As System.Windows.Controls.DataGridTextColumn
-
     Private Sub OpenAFileIfNotTrialmode(ByVal aFile As String, Optional Merge As Boolean = False)
         Try
             If Not GlobalProperties.Trialmode Then
@@ -120,7 +78,7 @@ Partial Public Class TiploadMainWindow
 
             PolarDiag = New clsDrawing(PolarDiagram)
 
-            Dim oPolarDiagram As New clsTipPolarDiagram
+            Dim oPolarDiagram As New clsTipPolarDiagram(PolarDiagram)
 
             Dim MyPole As New PoleObject
 

@@ -230,7 +230,7 @@ Partial Public Class TiploadMainWindow
         End Set
     End Property
 
-    Private Sub Window_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
+    Private Sub Window_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         Try
             If Not OpenedFromProfilePoles Then
                 GetWindowReady()

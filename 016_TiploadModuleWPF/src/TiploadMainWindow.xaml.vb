@@ -27,12 +27,6 @@ Partial Public Class TiploadMainWindow
     Private SelectedRow As DataRow
     Private dvCCTsGrid As DataView
 
-    Friend WithEvents txtFileName As TextBox
-    Friend WithEvents imgFile As Image
-    Friend WithEvents Include As DataGridCheckBoxColumn
-    Friend WithEvents dir As DataGridTextColumn
-    Friend WithEvents tension As DataGridTextColumn
-
     Private Sub DoubleClickInMES()
         Try
             Dim f As New MEScalc.MEScalc
@@ -146,7 +140,7 @@ Partial Public Class TiploadMainWindow
         Me.Close()
     End Sub
 
-    Private Sub mnuSave2Profile_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub mnuSave2Profile_Click(sender As Object, e As RoutedEventArgs) Handles mnuSave2Profile.Click
         Try
             Dim mstream As New MemoryStream
             mstream = ClsModel.SavetoStream

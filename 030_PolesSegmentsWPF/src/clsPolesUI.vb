@@ -247,7 +247,7 @@ Public Class clsPolesUI
                 End If
                 ms = New MemoryStream(bytes)
             Else
-                LoadTipDataAndGetReport(dr_CurrentPole, False)
+                LoadTipDataAndGetReport1(dr_CurrentPole, False)
                 ms = CreateAtiploadStream(dr_CurrentPole)
             End If
 

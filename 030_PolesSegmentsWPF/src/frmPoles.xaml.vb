@@ -374,7 +374,7 @@ Public Class frmPoles
 
             '-----DRAW polar Diagram for the Details Tab
             Dim d As New clsDrawing(TipPic)
-            Dim cTip As New clsTipPolarDiagram
+            Dim cTip As New clsTipPolarDiagram(TipPic)
             Dim Pl As New PoleObject
             With Pl
                 ' A structure that is empty (including null, whose ToString is ""), "none" or

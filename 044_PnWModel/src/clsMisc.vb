@@ -6,6 +6,11 @@ Imports System.Text
 Public Class clsMisc
     Public collSECV As New Collection
 
+    ''' <summary>Licence types kept in the option misc/licencetype (6 is the SQL one).</summary>
+    Public Enum eLicencetype
+        ShowDiagram = 4
+    End Enum
+
     ''' <summary>
     ''' Styles must be added after their base style exists. An exception shows a message and leaves
     ''' every later style in this list undefined.

@@ -5,8 +5,8 @@ Imports System.Windows.Input
 Imports System.Windows.Interop
 Imports Microsoft.Win32
 Imports ProfileFunctions
-Imports ProfilerTables3
-Imports WPFProfileGUI
+Imports wTables = ProfilerTables3.wTables
+Imports GUI
 
 Partial Public Class Profiler
 
@@ -366,6 +366,11 @@ Partial Public Class Profiler
     End Sub
     Public Sub New()
         InitializeComponent()
+        ' Started on its own (StartupUri): the model is set up as the program's start does; without a valid licence it runs in trial mode.
+        Dim s As New clsStartup.Start_WPF
+        TrialMode = Not s.OnStart() OrElse PnWModel.GlobalProperties.Trialmode
+        apiModel = s.Api
+        SerialNo = PnWModel.clsGlobalProperties.LicenceFileValues("serial")
     End Sub
 
     ''' <summary>
@@ -380,7 +385,7 @@ Partial Public Class Profiler
             'However, the common data table has no columns in it. It is empty. We
             ' need to set it up.
             ProfilerClass = New clsProfileFunctions(apiModel, GUI)
-            Call ProfilerClass.CreateProfileDBTables()
+            Call modCreateDTs.CreateProfileDBTables()
 
             ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, ProfileFunctions.modCommonStuff.dt_ground, ProfileFunctions.modCommonStuff.dt_seg_attpt)
             ProfileFunctions.modCommonStuff.GroundLine = New modDrawThings.GroundObject

@@ -33,7 +33,7 @@ Module modDrawThings
 
                 DoWeDrawClearanceLines()
 
-                GUI.SetToLayer(WPFProfileGUI.GUIcommon.lgnd)
+                GUI.SetToLayer(GUIcommon.lgnd)
                 If GlTable.Rows.Count > 0 Then
 ' Jump target once flat placeholder ground rows have been added to an empty GlTable.
 DrawGround:

@@ -489,7 +489,7 @@ Public Class segmentsWPF
     Private Sub txtCode_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs)
 
         Try
-            txtConductor.Text = apiModel.SelCond
+            Dim f As New ModelForms.SelectConductor(apiModel) : f.ShowDialog() : txtConductor.Text = f.SelectedConductorCode
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information,

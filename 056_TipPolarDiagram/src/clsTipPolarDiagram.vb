@@ -83,9 +83,10 @@ Public Class clsTipPolarDiagram
 		End Try
 	End Sub
 
-	Public Sub New()
-		' mCanvas must already be assigned, or AddHandler throws. lstLines is shared by every
+	Public Sub New(_Canvas As Canvas)
+		' The diagram's canvas: DisplayTip follows the mouse over it. lstLines is shared by every
 		' instance, and each new instance replaces it.
+		mCanvas = _Canvas
 		AddHandler mCanvas.MouseMove, AddressOf DisplayTip
 		lstLines = New List(Of ALine)
 	End Sub

@@ -3,7 +3,7 @@ Imports System.Windows.Controls
 Module modPolar
 
 	''' <summary>
-	''' Must be set before any clsTipPolarDiagram is constructed.
+	''' The canvas of the diagram last constructed (set by its constructor).
 	''' </summary>
 	Friend mCanvas As Canvas
 	Friend lstLines As List(Of ALine)

@@ -48,6 +48,7 @@ Public Class frmMain
                              Call New cls2Stays.frmStaysModule().Show()
                          End Sub)
         AddItem("Topographic multipliers", Sub() ShowWPF(New TopoMult.topomult(Api)))
+        AddItem("Profile (WPF)", Sub() ShowWPF(New Profiler_WPF.Profiler(Api, CStr(PnWModel.clsGlobalProperties.LicenceFileValues("serial")), PnWModel.GlobalProperties.Trialmode)))
         AddItem("Profile circuit colours", Sub() StartProgram("setdefcolours.exe"))
         AddItem("Database password", Sub() StartProgram("DBPasswd.exe"))
         AddItem("Activation", Sub() modMain.ShowActivation())
