@@ -4,7 +4,7 @@ Imports PnWModel.clspnwmodel
 Public Module Util
 
     Public ProfOpen As Boolean
-    Public LicenceFileValues As New Collection
+    Public LicenceFileValues As Dictionary(Of String, String) = PnWModel.clsGlobalProperties.LicenceFileValues
     Private apiM As New PnWModel.clspnwmodel
 
     ''' <summary>

@@ -30,7 +30,6 @@ Partial Public Class frmProfile
     ''' This raster operation copies the source pixels straight to the destination.
     ''' </summary>
     Private Const SRCCOPY As Integer = &HCC0020
-    Private Declare Auto Function BitBlt Lib "gdi32.dll" (ByVal hdcDest As IntPtr, ByVal nXDest As Integer, ByVal nYDest As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hdcSrc As IntPtr, ByVal nXSrc As Integer, ByVal nYSrc As Integer, ByVal dwRop As Integer) As Boolean
 
 
 #Region "Context menus"

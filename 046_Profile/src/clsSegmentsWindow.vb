@@ -413,7 +413,7 @@ Gowhere:            Exit For
             Dim rws As DataRow()
             ' Both child tables are keyed by strsection, so both must be renamed for the section's
             ' points and temperatures to follow it.
-            For Each tab In New DataTable() {dt_seg_attpt, Dt_seg_temps}
+            For Each tab As DataTable In New DataTable() {dt_seg_attpt, Dt_seg_temps}
                 rws = tab.Select("strsection='" & CurrentSegID & "'")
                 For Each rw In rws
                     rw.BeginEdit()

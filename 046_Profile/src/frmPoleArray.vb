@@ -35,7 +35,7 @@ Public Class frmPoleArray
                     Dim aveDiam As Single
                     If radType.Checked Then
                         'type defined
-                        Dim atp = GetPoleStructure_(cmbType.Text, False).Value
+                        Dim atp = GetPoleStructure(cmbType.Text, False).Item1.Value
                         ht = atp.defHeight
                         len = atp.defLength
                         sunk = atp.defSunk1

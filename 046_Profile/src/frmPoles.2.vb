@@ -23,7 +23,7 @@ Partial Public Class frmPoles
                     If struType.Length > 0 And struType <> "User Defined" Then
                         'Put the struType into structure col
                         dgPoles.Item("structure", rw).Value = struType
-                        Pars = GetPoleStructure_(struType, True)
+                        Pars = GetPoleStructure(struType, True).Item1
                         'Set the default values for this structure
                         If IsDBNull(dgPoles.Item("heightag", rw).Value) = False Then
                             ' The height is recorded before the defaults below overwrite it.

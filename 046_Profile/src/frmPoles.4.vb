@@ -189,7 +189,7 @@ Partial Public Class frmPoles
                     saveElem(ele, "plant_checked", CStr(True))
                 End If
                 Dim dt_tip_cct_loads As New DataTable
-                dt_tip_cct_loads = PutCCTsinTipload()
+                dt_tip_cct_loads = modCommonStuff.PutCCTsinTipload()
                 ccts = doc.CreateElement("ccts")
                 ' This loop reuses dr, so dr no longer holds the pole row inside or after it. All
                 ' reads from the pole row must stay above this loop.

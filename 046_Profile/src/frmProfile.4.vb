@@ -273,11 +273,11 @@ Loop1:
 
 #End Region
 
-    Private Sub ExtentsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExtentsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExtentsToolStripMenuItem.Click
         Lcad.WndExeCommand(HLcWnd, 403, 0)
     End Sub
 
-    Private Sub SetVerticalScalingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SetVerticalScalingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetVerticalScalingToolStripMenuItem.Click
         Dim x As String
         x = InputBox("Enter relative vertical scaling", "Scaling", Vs)
         ' InputBox returns an empty string on Cancel, which leaves Vs unchanged. Any other text is
@@ -287,7 +287,7 @@ Loop1:
         End If
     End Sub
 
-    Private Sub WindowToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WindowToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WindowToolStripMenuItem.Click
         Lcad.WndExeCommand(HLcWnd, 421, 0)
     End Sub
 
@@ -380,7 +380,7 @@ Loop1:
 
                     ' Stores the drawing handle so EntMoved can find this row from the entity the
                     ' user drags.
-                    r("dwghdl") = p.Handle
+                    r("dwghdl") = p.Handle.ToInt32
 
                     PolesDet.Add(p, p.PoleID)
                 Next
@@ -409,7 +409,7 @@ Loop1:
     End Sub
 #End Region
 #Region "Saving"
-    Private Sub SaveAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SaveAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsToolStripMenuItem.Click
         If Not TrialMode Then
             SaveFile("")
             m_MruList.Add(SavedFileName)
@@ -423,7 +423,7 @@ Loop1:
 #End Region
 #Region "openprofile"
 
-    Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
 
         If Not TrialMode Then
 
@@ -526,7 +526,7 @@ Loop1:
     ''' <summary>
     ''' Goes through OpenFile, so the save prompt and clearing apply as for the Open menu.
     ''' </summary>
-    Private Sub m_MruList_OpenFile(ByVal file_name As String)
+    Private Sub m_MruList_OpenFile(ByVal file_name As String) Handles m_MruList.OpenFile
         'code in main form to open a file
         'when user selects it from the list
         OpenFile(file_name)
@@ -535,7 +535,7 @@ Loop1:
     End Sub
 #End Region
 #Region "Clear"
-    Private Sub ClearToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ClearToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearToolStripMenuItem.Click
         Clear()
 
         GroundLine.InitialiseGroundTable()
@@ -679,7 +679,7 @@ Loop1:
 
 #End Region
 #Region "Import"
-    Private Sub ImportExcelFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ImportExcelFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportGndDataMenuItem.Click
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -695,14 +695,14 @@ Loop1:
     End Sub
 #End Region
 #Region " DRAW CALLED FROM TIMER"
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Disabled first so each delay1 call gives a single redraw, about 50 ms later.
         Timer1.Enabled = False
         DrawPic(Nothing, "")
     End Sub
 #End Region
 #Region "Measure"
-    Private Sub MeasureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MeasureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MeasureToolStripMenuItem.Click
         lblInfo2.Text = Measure()
     End Sub
 #End Region

@@ -427,7 +427,7 @@ Partial Public Class frmProfile
             ' open one is reused so there is only one ground form.
             If IsNothing(GndFormWPF) OrElse GndFormWPF.HasBeenClosed Then
                 GndFormWPF = New GroundForm.GroundForm
-                AddHandler GndFormWPF.RedrawNow, AddressOf GndFormWinform_redrawnow
+                AddHandler CType(GndFormWPF, GroundForm.GroundForm).RedrawNow, AddressOf GndRowChanged
                 WPFWindow(GndFormWPF)
                 GndFormWPF.Show()
             Else
@@ -468,8 +468,8 @@ Partial Public Class frmProfile
         PolesWPF = New PolesSegmentsWPF.frmPoles(ApiModel)
 
         WPFWindow(PolesWPF)
-        AddHandler PolesWPF.RedrawNow, AddressOf Alines3
-        AddHandler PolesWPF.PolesFormClosed, AddressOf PolesClosed
+        AddHandler CType(PolesWPF, PolesSegmentsWPF.frmPoles).RedrawNow, AddressOf GndRowChanged
+        AddHandler CType(PolesWPF, PolesSegmentsWPF.frmPoles).PolesFormClosed, AddressOf PolesClosed
 
         Dim DefaultSegWorkingset As String = clspnwmodel.GetPnWOpt("misc", "defworkingset", "").ToString.Trim
         Dim SetCollection As New List(Of String)

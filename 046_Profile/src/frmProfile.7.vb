@@ -59,7 +59,7 @@ Partial Public Class frmProfile
                 frmAttHts.Show()
                 ' The handler is attached only when a window is created, so each window removes
                 ' itself from OpenForms once.
-                AddHandler frmAttHts.Closed, AddressOf frmAttHtsClosed
+                AddHandler CType(frmAttHts, AttHtsSummary.MainWindow).Closed, AddressOf frmAttHtsClosed
             End If
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & System.Reflection.MethodBase.GetCurrentMethod.Name)

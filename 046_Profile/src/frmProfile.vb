@@ -117,9 +117,9 @@ Partial Public Class frmProfile
     ''' property inside this class.
     ''' </summary>
     Private vTop As Single
-    Private GndFormWPF As GroundForm.GroundForm
-    Private PolesWPF As PolesSegmentsWPF.frmPoles
-    Private frmAttHts As AttHtsSummary.MainWindow
+    Private GndFormWPF As Object
+    Private PolesWPF As Object
+    Private frmAttHts As Object
     ''' <summary>
     ''' RaiseEvent runs the handlers synchronously on the raising thread, in subscription order. If
     ''' nothing is subscribed, it does nothing.

@@ -21,7 +21,7 @@ Public Class frmRetension
             If txtCh.ValidSingle Then
                 ' The profile is taken at the offset from aCCT.Lch: chainage 130 with Lch 100
                 ' gives 30.
-                Dim clearance As Single = ProfileCommon.ProfilePoint(aCCT.Lch, aCCT.LattAbs, aCCT.Rch, aCCT.RattAbs, txtCh.ToSingle - aCCT.Lch, aCCT.Sag) - GroundHeightAtChainage(txtCh.ToSingle)
+                Dim clearance As Single = ProfileCommon.ProfilePoint(aCCT.Lch, aCCT.LattAbs, aCCT.Rch, aCCT.RattAbs, txtCh.ToSingle - aCCT.Lch, aCCT.Sag) - GroundLine.GroundHeightAtChainage(txtCh.ToSingle)
                 lblCl.Text = Round(clearance, 2)
             End If
         Catch ex As Exception

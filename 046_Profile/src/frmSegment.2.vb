@@ -49,7 +49,6 @@ Partial Public Class frmSegment
         RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(name))
     End Sub
 
-    Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 
     Private Sub frmSegment_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Saves only when an edit was flagged. Changes made through binding alone do not set

@@ -24,7 +24,7 @@ Partial Public Class frmSegment
         End Try
     End Sub
 
-    Private Sub cmbTens_TextChanged(sender As Object, e As EventArgs)
+    Private Sub cmbTens_TextChanged(sender As Object, e As EventArgs) Handles cmbTens.TextChanged
         ' A percentage of span length applies per span, so individual mode is forced.
         If cmbTens.Text = "% span length" Then
             radInd.Checked = True

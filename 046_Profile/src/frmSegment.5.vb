@@ -31,7 +31,7 @@ Partial Public Class frmSegment
 
         Try
             Dim segID As String = "segment_" & txtStrSect.Text
-            Dim t As New clsCTConn.clsCT1(TrialMode, ApiModel)
+            Dim t As New clsCTConn.clsCT1(modVarious.TrialMode, ApiModel)
             t.MES = sMES
             t.InclinedFt = 0
             t.DefCond = txtCondCode.Text

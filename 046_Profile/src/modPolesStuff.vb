@@ -117,7 +117,7 @@ Module modPolesStuff
                     ' Codes already in dt_stru are skipped, so a code from the working set is not
                     ' added twice. With Option Compare Text, codes that differ only in case count
                     ' as equal.
-                    If dt_stru.Where(Function(x) x("code").ToString = po("code")).ToList.Count > 0 Then
+                    If dt_stru.AsEnumerable.Where(Function(x) x("code").ToString = po("code")).ToList.Count > 0 Then
                     Else
                         Dim sp_dr As DataRow = dt_stru.Rows.Add()
                         sp_dr("code") = po("code")
@@ -136,7 +136,7 @@ Module modPolesStuff
             For Each collDB In {Structures.modDBs.StructuresDB_orig, Structures.modDBs.StructuresDB_temp_orig}
                 For Each spsp As Structures.modStructures.StructParameters In collDB
                     If spsp.setName = wsf Then
-                        If dt_stru.Where(Function(x) x("code") = spsp.code).ToList.Count > 0 Then
+                        If dt_stru.AsEnumerable.Where(Function(x) x("code") = spsp.code).ToList.Count > 0 Then
                         Else
 
                             dr = dt_stru.Rows.Add()

@@ -405,7 +405,7 @@ Public Module modProfile
             PnWCommon2.modMisc.DefineStyles(doc)
             doc.DefaultPageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
             doc.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2)
-            doc.DefaultPageSetup.RightMargin = Unit.FromString("1cm")
+            doc.DefaultPageSetup.RightMargin = Unit.Parse("1cm")
 
             sec0 = doc.AddSection()
             AddContent(sec0)
@@ -759,8 +759,8 @@ Public Module modProfile
 
             x = {"Circuit ID", "L pole", "L att ht", "R pole", "R att ht", "Conductor", "Sag", "Span", "Temperature", "MES/RS", "Tension", "Tension Units", "Segment", "Actual no wind tens", "Min clearance @ Ch", "Blowout"}
             Dim ss0 As String
-            Dim sInserts() As String = {"Circuit ID", "Cond", "Sag", "Span", "Temp", "MES/RS", "Tension", "Act no wind tens"}
-            Dim sInserts1() As String = {"Circuit ID", "Cond", "Sag", "Span", "Temp", "MES/RS"}
+            Dim sInserts() As String = {"Circuit ID", "Conductor", "Sag", "Span", "Temperature", "MES/RS", "Tension", "Actual No Wind Tens"}
+            Dim sInserts1() As String = {"Circuit ID", "Conductor", "Sag", "Span", "Temperature", "MES/RS"}
             Dim sToRemove() As String
             If UsingStressStrainModule Then
                 ' Under the stress-strain module Tension is not in the removable list, so its
@@ -991,7 +991,7 @@ Public Module modProfile
                 End With
             Else : path = System.IO.Path.GetTempPath & System.Guid.NewGuid.ToString
             End If
-            IO.Directory.CreateDirectory(path)
+            System.IO.Directory.CreateDirectory(path)
 
             ' The columns (ID, then Detail1 to Detail50) are created on first use only. Later runs
             ' only clear the rows.
@@ -1108,7 +1108,7 @@ Public Module modProfile
         If UsingStressStrainModule Then
             ' Only under the stress-strain module is the tip table loaded for this pole before the
             ' stream is built.
-            LoadTipTable0(dr.Item("id"), -10000, True)
+            LoadTipTable(dr.Item("id"), -10000, True)
         End If
         Dim mstream = SaveAsTiploadProjectStream0(dr)
         Return mstream

@@ -204,7 +204,7 @@ Module modProfileCalcs
             ' Holding Ctrl lets the user type a chainage in place of the mouse position. This
             ' applies only to the circuit-to-circuit and ground-to-circuit cases. Input that is
             ' not numeric throws into the catch.
-            If Keyboard.IsKeyDown(Key.LeftCtrl) Or Keyboard.IsKeyDown(Key.RightCtrl) Then
+            If (Control.ModifierKeys And Keys.Control) = Keys.Control Then
                 Dim sCh0 As String = InputBox("Enter chainage to use", "Measure")
                 Ch0 = Convert.ToSingle(sCh0)
                 chok = True

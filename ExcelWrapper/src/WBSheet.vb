@@ -24,7 +24,7 @@ Public Class WBSheet
     ''' Puts values into row rowIndex from the first column on, replacing anything added to that
     ''' row before. Header cells are bold and take HeaderBackColour.
     ''' </summary>
-    Public Sub AddRow(ByVal rowIndex As Integer, ByVal values As Object(), ByVal isHeader As Boolean, ByVal alignment As ExcelCell.ExcelAlignment)
+    Public Sub AddRow(ByVal rowIndex As Integer, ByVal values As Object(), Optional ByVal isHeader As Boolean = False, Optional ByVal alignment As ExcelCell.ExcelAlignment = ExcelCell.ExcelAlignment.Left)
         mRows(rowIndex) = values.Select(Function(v) New ExcelCell(v, isHeader, alignment)).ToArray
     End Sub
 

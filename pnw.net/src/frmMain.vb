@@ -48,6 +48,7 @@ Public Class frmMain
                              Call New cls2Stays.frmStaysModule().Show()
                          End Sub)
         AddItem("Topographic multipliers", Sub() ShowWPF(New TopoMult.topomult(Api)))
+        AddItem("Profile", Sub() ShowProfile())
         AddItem("Profile (WPF)", Sub() ShowWPF(New Profiler_WPF.Profiler(Api, CStr(PnWModel.clsGlobalProperties.LicenceFileValues("serial")), PnWModel.GlobalProperties.Trialmode)))
         AddItem("Profile circuit colours", Sub() StartProgram("setdefcolours.exe"))
         AddItem("Database password", Sub() StartProgram("DBPasswd.exe"))
@@ -70,6 +71,21 @@ Public Class frmMain
         PoleFoundations.modValues.Sunk = CSng(Math.Round(PoleFoundations.modValues.Length * CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "sinka", ".1")) + CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "sinkb", ".6")), 2))
         PoleFoundations.modValues.SoilsTable = Structures.modDBs.Soil_table
         ShowWPF(New PoleFoundations.PoleFoundations())
+    End Sub
+
+    ''' <summary>
+    ''' One profile window at a time, as the profile parts share its tables: the menu brings an open one
+    ''' forward, and its closing lets the next one open.
+    ''' </summary>
+    Private ProfileWindow As Profile.frmProfile
+    Private Sub ShowProfile()
+        If ProfileWindow Is Nothing Then
+            ProfileWindow = New Profile.frmProfile(Api)
+            AddHandler ProfileWindow.ProfileIsClosed, Sub() ProfileWindow = Nothing
+            ProfileWindow.Show()
+        Else
+            ProfileWindow.Activate()
+        End If
     End Sub
 
     Private Sub AddItem(ByVal Title As String, ByVal Open As Action)

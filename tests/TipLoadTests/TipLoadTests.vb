@@ -10,9 +10,8 @@ Friend Module TipSetup
         BririRex.clsBririRex.Metric = clspnwmodel.Metric
         clspnwmodel.CommonInfo("version") = "7.2"
         clspnwmodel.CommonInfo("version_full") = "7.2.1"
-        ' The serial the licence check reads, which the reports print in their footers.
+        ' The serial the licence check reads, which the reports print in their footers (PNWCommon.Util's too).
         clsGlobalProperties.LicenceFileValues("serial") = "TEST-1"
-        If Not PNWCommon.Util.LicenceFileValues.Contains("serial") Then PNWCommon.Util.LicenceFileValues.Add("TEST-1", "serial")
         Dim f As New frmTipLoad
         f.Show()
         Return f
