@@ -84,7 +84,7 @@ Public Module ProfileObjects
         ''' Makes the ground table if there is none, and gives an empty one flat ground at level 0 from
         ''' chainage 0 to 200 (for the angle types, one level reading 200 long).
         ''' </summary>
-        Public Sub InitialiseGroundTable()
+        Public Overridable Sub InitialiseGroundTable()
             If glTableEX Is Nothing Then
                 glTableEX = New DataTable
                 For Each col In {"distance", "slope", "chainage", "level", "clearance1", "clearance2"}

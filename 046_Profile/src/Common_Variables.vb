@@ -11,7 +11,14 @@ Module Common_Variables
             ProfileFunctions.modCommonStuff.CCTsegs = value
         End Set
     End Property
-    Friend collCCTlabels As New Collection
+    Friend Property collCCTlabels As Collection
+        Get
+            Return ProfileFunctions.modCommonStuff.collCCTlabels
+        End Get
+        Set(value As Collection)
+            ProfileFunctions.modCommonStuff.collCCTlabels = value
+        End Set
+    End Property
     '
     Friend DropPole As Boolean
     '

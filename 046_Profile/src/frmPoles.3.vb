@@ -53,9 +53,9 @@ Partial Public Class frmPoles
                 .Columns("unique").Visible = False
                 .Columns("pole").Visible = False
                 .Columns("code").Visible = False
-                .Columns("attachht").Visible = False
-                .Columns("attachoutreach").Visible = False
-                .Columns("attachorder").Visible = False
+                .Columns("attachHt").Visible = False
+                .Columns("attachOutreach").Visible = False
+                .Columns("attachOrder").Visible = False
 
                 Dim sCol() As String = {"attht", "segment", "label", "voltage", "descr"}
                 Dim sHead() As String = {"Attach Ht", "Segment", "Label", "Voltage", "Description"}
@@ -159,7 +159,7 @@ Partial Public Class frmPoles
             ' BindS1 and the grid use separate views of dt_profpoles, each sorted by distance, so
             ' their orders match but moving in one does not move the other.
             BindS1.DataSource = dt_profpoles
-            BindS1.Sort = "distance"
+            BindS1.Sort = "Distance"
 
             Dim dvProfPoles As New DataView
             dvProfPoles.Table = dt_profpoles

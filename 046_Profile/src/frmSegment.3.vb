@@ -154,7 +154,7 @@ Partial Public Class frmSegment
 
     Private Sub BindS1_PositionChanged(sender As Object, e As System.EventArgs) Handles BindS1.PositionChanged
         Try
-            If Not IsNothing(BindS1.Current) Then
+            If BindS1.Position >= 0 Then
                 clsSeg.Binds1JustMoving = True
                 Dim drc As DataRow = BindS1.Current.row
                 ' An empty strainsect marks a row just added, which takes the pending new label
@@ -180,7 +180,7 @@ Partial Public Class frmSegment
                 clsSeg.Binds1JustMoving = False
             End If
             ' No segments left, so the editing controls are locked.
-            If BindS1.Count <= 0 Then LockEverything()
+            If BindS1.Count <= 0 AndAlso BindS1.DataSource IsNot Nothing Then LockEverything()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "Binds1 position")
         End Try

@@ -145,8 +145,10 @@ Partial Public Class frmSegment
                 For Each dRow In Dt_seg_temps_delcurr
                     Dt_seg_temps.Rows.Remove(dRow)
                 Next
-                ' RemoveCurrent moved the position, so the surviving segment is selected again.
+                ' RemoveCurrent moved the position, so the surviving segment is selected again. Mono
+                ' raises no PositionChanged when RemoveCurrent leaves the last row, hence the call.
                 BindS1.Position = BindS1.Find("strainsect", strSect)
+                BindS1_PositionChanged(Nothing, Nothing)
 
                 PopulateSegDropdown()
                 TheProfForm.DrawPic(Nothing, "")

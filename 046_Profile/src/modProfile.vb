@@ -113,12 +113,10 @@ Public Module modProfile
             ProfilerTables3.modProfilerTables3.dt_ground = value
         End Set
     End Property
-    Friend Line3rd As Single = 0.0
 
     Friend UsingStressStrainModule As Boolean = False
     Friend PDFreportFinished As Boolean
     Public FormActive As Boolean
-    Public ProjRemarks As String = "" 'Yes, I know it's a bit of a vague name, but at least it's consistent with what was sent back
     Friend ProfilerClass As ProfileFunctions.clsProfileFunctions
     Public Polea As Structures.PoleData
     Private ccts() As String

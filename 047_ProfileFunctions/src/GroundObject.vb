@@ -7,6 +7,37 @@ Public Class GroundObject
     Public bDrawClearance1, bDrawClearance2, bDrawClearance3 As Boolean
     Public hClear1, hClear2, hClear3 As IntPtr
 
+    ''' <summary>
+    ''' The ground and its two clearance lines at the profile's vertical scale, as the poles and circuits
+    ''' are, then the third clearance line Line3rd above the ground where it is set.
+    ''' </summary>
+    Public Overrides Sub Draw()
+        VerticalScale = Vs
+        MyBase.Draw()
+        DoWeDrawClearanceLines()
+        If Not bDrawClearance3 Then Exit Sub
+        Dim g As New GUI.clsGUI
+        g.SetToLayer(GUI.GUIcommon.lgnd)
+        hClear3 = g.PolylineAdd(0, False, False)
+        For Each r As DataRow In GlTable.Select(Nothing, "chainage")
+            g.PolylineVertex(hClear3, IntPtr.Zero, CDbl(r("chainage")), (CDbl(r("level")) + Line3rd) * VerticalScale)
+        Next
+        g.SetObjectColour(hClear3, "yellow")
+    End Sub
+
+    ''' <summary>
+    ''' A new profile's ground: the first rows go into the profile's ground table, from which each
+    ''' draw takes its copy.
+    ''' </summary>
+    Public Overrides Sub InitialiseGroundTable()
+        MyBase.InitialiseGroundTable()
+        If dt_ground.Rows.Count = 0 Then
+            For Each r As DataRow In GlTable.Rows
+                dt_ground.ImportRow(r)
+            Next
+        End If
+    End Sub
+
     ''' <summary>A clearance line is drawn where some clearance for it is above 0; the third where Line3rd is set.</summary>
     Public Sub DoWeDrawClearanceLines()
         Dim m = MaxClearances

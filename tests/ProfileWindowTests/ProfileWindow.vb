@@ -25,8 +25,12 @@ Public Class ProfileWindow
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Closes the window and any other the test left open.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Close()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
         Messages.Dispose()
     End Sub
 End Class
