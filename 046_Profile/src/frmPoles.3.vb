@@ -165,6 +165,8 @@ Partial Public Class frmPoles
             dvProfPoles.Table = dt_profpoles
             dvProfPoles.Sort = "distance"
             dgPoles.DataSource = dvProfPoles
+            ' The code names the grid's columns in lower case: .NET finds them whatever the case, Mono only as written.
+            For Each c As DataGridViewColumn In dgPoles.Columns : c.Name = c.Name.ToLower : Next
             dgPoles.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
 
 

@@ -40,7 +40,7 @@ Public Class ProfilePoleJobs
             w.Click("PoleSummaryToolStripMenuItem")
             Dim f = Application.OpenForms.OfType(Of Profile.frmPoles).Single
             Dim grid = Ctl(Of DataGridView)(f).Single(Function(g) g.Name = "dgPoles")
-            Assert.Equal({"P1", "P2", "P3"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("ID").Value)))
+            Assert.Equal({"P1", "P2", "P3"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("id").Value)))
             Assert.Equal("12.5/8", grid.Rows(1).Cells("pole type").Value)
             Dim summ = Ctl(Of DataGridView)(f).Single(Function(g) g.Name = "dgSummary")
             Dim rows = summ.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) r.Cells(1).Value)
@@ -48,6 +48,28 @@ Public Class ProfilePoleJobs
             Assert.Equal(10.65F, CSng(rows("Ht above ground")))
             f.Close()
             Assert.Empty(w.Messages.Titles)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PolesGridHeightEditKeepsTheLengthAndMovesTheSunk()
+        Using w As New ProfileWindow
+            w.Click("PoleSummaryToolStripMenuItem")
+            Dim f = Application.OpenForms.OfType(Of Profile.frmPoles).Single
+            Dim grid = Ctl(Of DataGridView)(f).Single(Function(g) g.Name = "dgPoles")
+            ' P2's height above ground typed as 10.25: its length stays, its sunk follows.
+            grid.CurrentCell = grid.Rows(1).Cells("heightag")
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "10.25"
+            grid.EndEdit()
+            ' Leaving the row commits it to the table; the attachment question is answered OK (not Yes).
+            grid.CurrentCell = grid.Rows(0).Cells("id")
+            Dim p2 = dt_profpoles.Select("id='P2'")(0)
+            Assert.Equal(10.25F, CSng(p2("heightag")))
+            Assert.Equal(2.25F, CSng(p2("sunk")), 2)
+            Assert.Equal(12.5F, CSng(p2("length")))
+            f.Close()
+            Assert.Equal({"Pole height"}, w.Messages.Titles)
         End Using
     End Sub
 
