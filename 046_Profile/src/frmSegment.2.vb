@@ -464,7 +464,8 @@ Partial Public Class frmSegment
         End Try
     End Sub
 
-    Private Sub cmbStartPole_TextChanged(sender As Object, e As EventArgs) Handles cmbStartPole.TextChanged
+    ' Mono raises no TextChanged when the selected pole changes, only SelectedIndexChanged.
+    Private Sub cmbStartPole_TextChanged(sender As Object, e As EventArgs) Handles cmbStartPole.TextChanged, cmbStartPole.SelectedIndexChanged
         Cmb1Clicked()
     End Sub
 

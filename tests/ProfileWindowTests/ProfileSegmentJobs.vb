@@ -36,6 +36,7 @@ Public Class ProfileSegmentJobs
         Using w As New ProfileWindow
             Dim f = OpenSegments(w)
             Assert.Equal("SS1", f.txtStrSect.Text)
+            Assert.Equal("P3  {200}", f.cmbFinishPole.Text)
             Assert.True(f.txtCondCode.Enabled)
             ' A code not in the database is refused on saving.
             f.txtCondCode.Text = "NOSUCH"
