@@ -22,9 +22,7 @@ Public Class Common
                      New DataColumn("Northing", GetType(Double)),
                      New DataColumn("Comment", GetType(String))}
             Dim dt_ground As New DataTable
-            For Each dcol As DataColumn In dtargs
-                dt_ground.Columns.Add(dcol)
-            Next
+            dt_ground.Columns.AddRange(dtargs)
             dtargs = {New DataColumn("ID", GetType(String)),
                      New DataColumn("Distance", GetType(Single)),
                      New DataColumn("HeightAG", GetType(Single)),
@@ -108,9 +106,7 @@ Public Class Common
                      New DataColumn("TensionUnits", GetType(String)),
                      New DataColumn("MEStype", GetType(Short))}
             Dim dt_segs As New DataTable
-            For Each dcol As DataColumn In dtargs
-                dt_segs.Columns.Add(dcol)
-            Next
+            dt_segs.Columns.AddRange(dtargs)
             dt_segs.Columns("strainsect").Unique = True
             dtargs = {New DataColumn("strsection", GetType(String)),
                      New DataColumn("include", GetType(Boolean)),
@@ -120,18 +116,14 @@ Public Class Common
                      New DataColumn("constr", GetType(String)),
                      New DataColumn("useconstr", GetType(Boolean))}
             Dim dt_seg_attpt As New DataTable
-            For Each dcol As DataColumn In dtargs
-                dt_seg_attpt.Columns.Add(dcol)
-            Next
+            dt_seg_attpt.Columns.AddRange(dtargs)
             dtargs = {New DataColumn("strsection", GetType(String)),
                      New DataColumn("include", GetType(Boolean)),
                      New DataColumn("label", GetType(String)),
                      New DataColumn("temp", GetType(Single)),
                      New DataColumn("colour", GetType(Int32))}
             Dim dt_seg_temps As New DataTable
-            For Each dcol As DataColumn In dtargs
-                dt_seg_temps.Columns.Add(dcol)
-            Next
+            dt_seg_temps.Columns.AddRange(dtargs)
             dtargs = {New DataColumn("unique", GetType(Short)),
                      New DataColumn("code", GetType(String)),
                      New DataColumn("attht", GetType(Single)),
@@ -143,9 +135,7 @@ Public Class Common
                      New DataColumn("attachHt", GetType(String)),
                      New DataColumn("attachOutreach", GetType(String))}
             Dim dt_constr As New DataTable
-            For Each dcol As DataColumn In dtargs
-                dt_constr.Columns.Add(dcol)
-            Next
+            dt_constr.Columns.AddRange(dtargs)
             ' Filled as soon as a row is created, so a new row's "unique" can be read before it is
             ' added.
             dt_constr.Columns("unique").AutoIncrement = True
