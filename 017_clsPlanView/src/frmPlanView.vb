@@ -266,10 +266,10 @@ Public Class frmPlanView
         Try
             If dt_ground.Rows.Count > 0 Then
                 Dim drs() As DataRow = dt_ground.Select(Nothing, "chainage")
-                ' The first and last rows are always written with codes 1 and 3 to open and close
-                ' the polyline. Only the rows between are skipped when chainage is empty. With two
-                ' rows or fewer the middle loop does nothing.
-                DXFout.DXFPoly(1, drs(0)("easting").ToString, drs(0)("northing").ToString, "0", -1, "GROUND")
+                ' The first and last rows are always written: code 1 opens the polyline (its point
+                ' is no vertex, so the first row follows as one) and code 3 closes it. Only the rows
+                ' between are skipped when chainage is empty.
+                DXFout.DXFPoly(1, drs(0)("easting").ToString, drs(0)("northing").ToString, "0", -1, "GROUND") : DXFout.DXFPoly(2, drs(0)("easting").ToString, drs(0)("northing").ToString, "0", -1, "GROUND")
                 For i As Short = 1 To drs.Count - 2
                     If drs(i)("chainage").ToString.Length Then
                         DXFout.DXFPoly(2, drs(i)("easting"), drs(i)("northing"), "0", -1, "GROUND")
@@ -440,9 +440,9 @@ Public Class frmPlanView
                     L2 = Math.Sqrt(x1 ^ 2 + height ^ 2)
                     AngB = Math.Atan(-height / x1)
                     L2brg = PoleAng - AngB * d
-                    ' The start vertex was already written with code 1 before the loop. Skipping
-                    ' x1 = 1 keeps the DXF vertices in step with PlineAddVer.
-                    If DXFout.DoDXF AndAlso x1 > 1 Then
+                    ' Code 1 before the loop writes no vertex, so the start vertex is written here
+                    ' at x1 = 1, in step with PlineAddVer.
+                    If DXFout.DoDXF Then
                         DXFout.DXFPoly(2, newE2.ToString, newN2.ToString, "0", -1, "CCTS", -1)
                     End If
                     PlineAddVer(pline, 0, newE2, newN2)
@@ -612,6 +612,7 @@ Public Class frmPlanView
                     If DXFout.Create(DXFFilename) = False Then
                         MsgBox("Error creating DXF file", MsgBoxStyle.Information, "DXF export")
                     Else
+                        DXFout.InsertHeaders() : DXFout.CreateLayersforEachSegment()
                         DrawPic()
                     End If
                     ' Reset after DrawPic so later redraws go only to the screen. DrawPic has

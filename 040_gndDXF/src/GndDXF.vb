@@ -600,8 +600,8 @@ Public Class GroundImport
 
             ' A label is found only if its TEXT entity came before this line in the file, since
             ' Poles is filled during this same pass. The match needs exact Single equality between
-            ' the text insertion x and the line x after the offset.
-            For Each p In Poles
+            ' the text insertion x and the line x after the offset. Labels start at Poles(1).
+            For Each p In Poles.Skip(1)
                 If p.X = x1 Then
                     newID = p.ID
                     Exit For

@@ -40,7 +40,7 @@ Public Class GroundImport
 
     Dim ProfPoles As New List(Of String)
 
-    Public Function GndImp() As Collection
+    Public Function GndImp() As Collection Implements PnWModel.Interfaces.GroundImport.GndImp
         Dim sFile As String
         Dim iRow As Integer
 

@@ -401,14 +401,16 @@ Public Module modProfile
             docinfo.Author = "SylaVia"
             docinfo.Title = "Profile Report"
             PnWCommon2.modMisc.DefineStyles(doc)
-            doc.DefaultPageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
-            doc.DefaultPageSetup.LeftMargin = Unit.FromCentimeter(2)
-            doc.DefaultPageSetup.RightMargin = Unit.Parse("1cm")
-
             sec0 = doc.AddSection()
+            sec0.PageSetup = doc.DefaultPageSetup.Clone()
+            sec0.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4
+            sec0.PageSetup.LeftMargin = Unit.FromCentimeter(2)
+            sec0.PageSetup.RightMargin = Unit.Parse("1cm")
+
             AddContent(sec0)
             sec1 = doc.AddSection()
             With sec1
+                .PageSetup = sec0.PageSetup.Clone()
                 ' Landscape because each circuit column is 1.6 cm. All 16 columns take 25.6 cm,
                 ' within 29.7 − 2 − 1 = 26.7 cm.
                 .PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Landscape

@@ -187,7 +187,7 @@ Public Class ProfileMeasureJobs
                                            If TypeOf f Is Profile.frmGndList Then
                                                Dim l = CType(f, Profile.frmGndList).ListBox1
                                                listed.AddRange(l.Items.Cast(Of String))
-                                               l.SelectedIndex = 0
+                                               l.SelectedItem = "Import Easting/Northing/Elevation, Poles with Constructions"
                                                GetType(Profile.frmGndList).GetMethod("ListBox1_DoubleClick", Inst).Invoke(f, {Nothing, Nothing})
                                            ElseIf f.Modal AndAlso f.GetType.Name <> "MessageBoxForm" Then
                                                ' The plug-in's own workbook dialog: cancelled.
@@ -198,7 +198,8 @@ Public Class ProfileMeasureJobs
                 t.Start()
                 w.Click("ImportGndDataMenuItem")
             End Using
-            Assert.Equal({"Import Easting/Northing/Elevation, Poles with Constructions"}, listed)
+            ' The plug-ins beside the program, sorted.
+            Assert.Equal({"Import chainage/level from DXF file", "Import Easting/Northing/Elevation, Poles with Constructions", "Import Easting/Northing/Elevation/Pole/Segments data"}, listed)
             ' The clear question (answered OK, not Yes: the profile stays), then the plug-in's "not a valid import file".
             Assert.Equal({"Profile", "Import"}, w.Messages.Titles)
             Assert.Equal(3, dt_profpoles.Rows.Count)
