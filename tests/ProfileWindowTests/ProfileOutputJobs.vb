@@ -58,12 +58,22 @@ Public Class ProfileOutputJobs
     End Sub
 
     <Fact>
-    Public Sub PdfReportIsWrittenAndRenders()
-        Using w As New ProfileWindow, d As New OnForms(AddressOf Details)
+    Public Sub PdfReportWithATiploadReportIsWrittenAndRenders()
+        ' Every detail, the full tipload report of P2 alone.
+        Using w As New ProfileWindow, d As New OnForms(Sub(f)
+                                                           If TypeOf f Is Profile.frmSpanDetails AndAlso f.Visible Then
+                                                               f.Controls.OfType(Of Button).First(Function(b) b.Text = "Continue").PerformClick()
+                                                           ElseIf TypeOf f Is Profile.frmPolesSelect AndAlso f.Visible Then
+                                                               Dim l = CType(f, Profile.frmPolesSelect).CheckedListBox1
+                                                               l.SetItemChecked(0, False)
+                                                               l.SetItemChecked(2, False)
+                                                               CType(f, Profile.frmPolesSelect).Button1.PerformClick()
+                                                           End If
+                                                       End Sub)
             Dim before = Now
             w.Click("PDFReportToolStripMenuItem")
             WaitFor(Function() Profile.modProfile.PDFreportFinished)
-            Dim pdf = New IO.DirectoryInfo(IO.Path.GetTempPath).GetFiles("*.pdf").Single(Function(x) x.LastWriteTime >= before).FullName
+            Dim pdf = New IO.DirectoryInfo(IO.Path.GetTempPath).GetFiles("*.plus.pdf").Single(Function(x) x.LastWriteTime >= before).FullName
             Dim png = Temp("report")
             For Each f In IO.Directory.GetFiles(IO.Path.GetTempPath, "report-*.png")
                 IO.File.Delete(f)
@@ -71,8 +81,8 @@ Public Class ProfileOutputJobs
             Dim p = Process.Start(New ProcessStartInfo("pdftoppm", $"-png -r 30 ""{pdf}"" ""{png}""") With {.UseShellExecute = False})
             p.WaitForExit()
             Assert.Equal(0, p.ExitCode)
-            ' The image page, a page a pole's tip loads, the segments and the circuits.
-            Assert.Equal(6, IO.Directory.GetFiles(IO.Path.GetTempPath, "report-*.png").Length)
+            ' The image page, a page a pole's tip loads, the segments and the circuits; then P2's three-page tipload report.
+            Assert.Equal(9, IO.Directory.GetFiles(IO.Path.GetTempPath, "report-*.png").Length)
             ' Only the opening of the finished file fails here, as no PDF viewer is installed.
             Assert.Equal({"Print report"}, w.Messages.Titles)
         End Using
