@@ -45,20 +45,13 @@ Public Class ProfileFileJobs
         Return dt_profpoles.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("id"))).ToArray
     End Function
 
-    Private Shared Sub WaitFor(done As Func(Of Boolean))
-        Dim t = Now
-        While Not done() AndAlso (Now - t).TotalSeconds < 20
-            Application.DoEvents()
-        End While
-    End Sub
-
     ''' <summary>Runs what starts a save (written on its own thread) and waits until it is written.</summary>
     Private Shared Sub Saves(start As Action)
         Dim saved As Boolean
         Dim h As modOpenandSave.FileHasBeenSavedEventHandler = Sub() saved = True
         AddHandler modOpenandSave.FileHasBeenSaved, h
         start()
-        WaitFor(Function() saved)
+        ProfileWindow.WaitFor(Function() saved)
         RemoveHandler modOpenandSave.FileHasBeenSaved, h
         Assert.True(saved)
     End Sub

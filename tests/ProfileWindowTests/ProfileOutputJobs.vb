@@ -35,13 +35,6 @@ Public Class ProfileOutputJobs
         End Sub
     End Class
 
-    Private Shared Sub WaitFor(done As Func(Of Boolean))
-        Dim t = Now
-        While Not done() AndAlso (Now - t).TotalSeconds < 60
-            Application.DoEvents()
-        End While
-    End Sub
-
     Private Shared Function Temp(name As String) As String
         Dim f = IO.Path.Combine(IO.Path.GetTempPath, name)
         IO.File.Delete(f)
@@ -72,7 +65,7 @@ Public Class ProfileOutputJobs
                                                        End Sub)
             Dim before = Now
             w.Click("PDFReportToolStripMenuItem")
-            WaitFor(Function() Profile.modProfile.PDFreportFinished)
+            ProfileWindow.WaitFor(Function() Profile.modProfile.PDFreportFinished)
             Dim pdf = New IO.DirectoryInfo(IO.Path.GetTempPath).GetFiles("*.plus.pdf").Single(Function(x) x.LastWriteTime >= before).FullName
             Dim png = Temp("report")
             For Each f In IO.Directory.GetFiles(IO.Path.GetTempPath, "report-*.png")

@@ -25,6 +25,14 @@ Public Class ProfileWindow
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Runs the window's messages until done, at most a minute.</summary>
+    Public Shared Sub WaitFor(done As Func(Of Boolean))
+        Dim t = Now
+        While Not done() AndAlso (Now - t).TotalSeconds < 60
+            Application.DoEvents()
+        End While
+    End Sub
+
     ''' <summary>Closes the window and any other the test left open.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Close()
