@@ -12,24 +12,19 @@ Friend Class clsProcessDXF
     Friend PolesLayer As String
 
     Friend Sub DoProcessing()
-        Dim pairs As New List(Of (Code As Integer, Value As String))
         Dim lines() As String = IO.File.ReadAllLines(FileToProcess)
         Dim i As Integer = Array.FindIndex(lines, Function(s) s.Trim = "ENTITIES")
         If i < 0 Then
             MsgBox("Not a valid DXF file", MsgBoxStyle.Exclamation, "Import DXF")
             Exit Sub
         End If
-        i += 1
-        Do While i + 1 < lines.Length AndAlso lines(i + 1).Trim <> "ENDSEC"
-            pairs.Add((CInt(lines(i).Trim), lines(i + 1).Trim))
-            i += 2
-        Loop
-
         ' Each entity is its 0 pair and the pairs up to the next one.
         Dim ents As New List(Of List(Of (Code As Integer, Value As String)))
-        For Each p In pairs
-            If p.Code = 0 Then ents.Add(New List(Of (Code As Integer, Value As String)))
-            If ents.Count > 0 Then ents.Last.Add(p)
+        For j As Integer = i + 1 To lines.Length - 2 Step 2
+            If lines(j + 1).Trim = "ENDSEC" Then Exit For
+            Dim code As Integer = CInt(lines(j).Trim)
+            If code = 0 Then ents.Add(New List(Of (Code As Integer, Value As String)))
+            If ents.Count > 0 Then ents.Last.Add((code, lines(j + 1).Trim))
         Next
 
         Dim dist As Double, lastE, lastN As Double, first As Boolean = True
