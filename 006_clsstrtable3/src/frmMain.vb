@@ -167,13 +167,13 @@ Public Class frmMain
                   row(4) = t_rs(pnt * num_data + 4)
 
                   ' Tension is blended and rounded to whole units, so 2000 and 2200 at 0.5 give
-                  ' 2100. The sag is then recomputed from that tension.
+                  ' 2100. The sag is then recomputed from that tension and the row's weight.
                   spans = Math.Round(CDbl(t_rs(pnt * num_data + 6)) * (1 - frac) + frac * CDbl(t_rs2(pnt * num_data + 6)), 0)
                   row(6) = spans
-                  row(5) = SagCalc0(CSng(wt), txtRS.ToSingle, spans)
+                  row(5) = SagCalc0(CSng(row(4)), txtRS.ToSingle, spans)
                   spans = Math.Round(CDbl(t_rs(pnt * num_data + 8)) * (1 - frac) + frac * CDbl(t_rs2(pnt * num_data + 8)), 0)
                   row(8) = spans
-                  row(7) = SagCalc0(CSng(wt), txtRS.ToSingle, spans)
+                  row(7) = SagCalc0(CSng(row(4)), txtRS.ToSingle, spans)
                   ' With epp 15, the marker lands on point 1, column 6.
                   If pnt = Int(epp / num_data) Then
                     row(epp - pnt * num_data) &= "*"
@@ -194,7 +194,7 @@ Public Class frmMain
             For Each row0 In rows
               Dim t_rs() As String = row0("results").ToString.Split(";")
               For e = 0 To (t_rs.Length / num_data) - 1
-                row(0) = Format(t_rs(e * num_data), "0")
+                row(0) = Format(CSng(t_rs(e * num_data)), "0")
                 row(1) = t_rs(e * num_data + 1)
                 row(2) = t_rs(e * num_data + 2)
                 row(3) = t_rs(e * num_data + 3)

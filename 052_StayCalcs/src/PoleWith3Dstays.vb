@@ -136,8 +136,8 @@ Public Class PoleWith3Dstays
             ' check is needed.
             Dim TensionM = load * Me.height * Math.Cos(stay_n.Alpha) * Math.Sin(stay_n.Beta) / (stay_m.height * (Math.Cos(stay_m.Alpha) * Math.Sin(stay_n.Alpha) * Math.Sin(stay_m.Beta) + Math.Cos(stay_n.Alpha) * Math.Sin(stay_m.Alpha) * Math.Sin(stay_n.Beta)))
             Dim TensionN = load * Me.height * Math.Cos(stay_m.Alpha) / Math.Sin(stay_n.Alpha) * Math.Sin(stay_m.Beta) / (stay_n.height * (Math.Cos(stay_m.Alpha) * Math.Sin(stay_m.Beta) + Math.Sin(stay_m.Alpha) / Math.Tan(stay_n.Alpha) * Math.Sin(stay_n.Beta)))
-            ' Sind treats angle_a as degrees, while the tensions above use Alpha in radians.
-            Dim vertLoad As Single = TensionM * Sind(stay_m.angle_a) + TensionN * Sind(stay_n.angle_a)
+            ' Each stay's vertical share: Alpha is its angle from the vertical, in radians.
+            Dim vertLoad As Single = TensionM * Math.Cos(stay_m.Alpha) + TensionN * Math.Cos(stay_n.Alpha)
 
             stay_m.tension = TensionM
             stay_n.tension = TensionN

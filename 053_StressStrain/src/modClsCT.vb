@@ -674,8 +674,9 @@ Module modClsCT
         item.Item("TC") = modConvert.Conv_F2C(item.Item("TC"))
         item.Item("wind") = modConvert.Conv_lbsft22pa(item.Item("wind"))
         item.Item("ice") = modConvert.Conv_in2mm(item.Item("ice"))
-        item.Item("k") = modConvert.Conv_lbsft22pa(item.Item("k"))
-        item.Item("effectiveweight") = modConvert.Conv_lb2kg(item.Item("effectiveweight"))
+        ' k and the effective weight are per length (lb/ft): k in N/m, the weight in kg/m.
+        item.Item("k") = modConvert.Conv_lbsp10002kgpm(item.Item("k") * 1000 * 9.80665)
+        item.Item("effectiveweight") = modConvert.Conv_lbsp10002kgpm(item.Item("effectiveweight") * 1000)
         item.Item("sagft final") = modConvert.Conv_ft2m(item.Item("sagft final"))
         item.Item("H final") = modConvert.Conv_lbs2kN(item.Item("H final"))
         item.Item("sagft") = modConvert.Conv_ft2m(item.Item("sagft"))

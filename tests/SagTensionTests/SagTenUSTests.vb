@@ -73,4 +73,34 @@ Public Class SagTenUSTests
         tt.Stop()
         Assert.Null(ct.Temp_Tens)
     End Sub
+
+    ''' <summary>
+    ''' The window as the host opens it, in metric display: k and the effective weight are weights per
+    ''' length, so lb/ft shows as N/m and kg/m.
+    ''' </summary>
+    <Fact>
+    Public Sub MetricDisplayConvertsTheWeightsPerLength()
+        Dim api = SagTensionSetup.Api()
+        Using closer As New ModalCloser
+            Call New clsCTConn.clsCT1(False, api).ShowTheUI(False)
+            Dim frm = Application.OpenForms.OfType(Of clsCTConn.frmSagTenUS).Single
+            frm.SPanFtTxtBox.Text = "300"
+            Try
+                Dim shown = Function(inMetric As Boolean)
+                                frm.chkIsMetric.Checked = inMetric
+                                frm.btnCalc.PerformClick()
+                                Return frm.dgvResults.Rows.Cast(Of DataGridViewRow).Select(Function(r) (CSng(r.Cells("k").Value), CSng(r.Cells("effectiveweight").Value))).ToList
+                            End Function
+                Dim lbft = shown(False)
+                Dim metric = shown(True)
+                ' k (the load case's constant) and the bare weight (the least, with no wind or ice)
+                ' are the same in both displays.
+                Assert.Equal(lbft.Max(Function(r) r.Item1) * 14.5939, metric.Max(Function(r) r.Item1), 1)
+                Assert.Equal(lbft.Min(Function(r) r.Item2) * 1.48816, metric.Min(Function(r) r.Item2), 1)
+            Finally
+                frm.Close()
+            End Try
+            Assert.Empty(closer.Titles)
+        End Using
+    End Sub
 End Class

@@ -31,6 +31,7 @@ Public Class StoredTablesTests
             Dim grid = CType(f.dgv1.DataSource, DataTable)
             Assert.Equal(3, grid.Rows.Count)
             Assert.Equal({"1.52", "2440", "1.30", "2858*"}, {grid.Rows(0)(5), grid.Rows(0)(6), grid.Rows(0)(7), grid.Rows(0)(8)})
+            Assert.Equal({"5", "15", "50"}, grid.Rows.Cast(Of DataRow).Select(Function(r) r(0)))
 
             ' 80 m lies halfway between 60 and 100: the tensions are blended (3295 and 2858 give
             ' 3076.5, rounded to even 3076) and the sags worked from them, 2.962·80²/(8·3076).
@@ -41,6 +42,13 @@ Public Class StoredTablesTests
             Assert.Equal({"2440", "0.97", "3076*", "0.77"}, {grid.Rows(0)(6), grid.Rows(0)(5), grid.Rows(0)(8), grid.Rows(0)(7)})
             Assert.Equal({"50", "1336"}, {grid.Rows(2)(0), grid.Rows(2)(6)})
             Assert.StartsWith("Limit: initial tension 3295", f.lblLimit.Text)
+
+            ' Under wind the sags take the row's loaded weight: 4.802·80²/(8·2914), not the bare 1.677.
+            f.cmbConds.Text = "ACSR6/1/3.00"
+            f.cmbLoads.SelectedIndex = 1
+            f.Button1.PerformClick()
+            grid = CType(f.dgv1.DataSource, DataTable)
+            Assert.Equal({"4.802", "2914", "1.32"}, {grid.Rows(0)(4), grid.Rows(0)(6), grid.Rows(0)(5)})
             Assert.Empty(closer.Titles)
         End Using
     End Sub
