@@ -586,13 +586,12 @@ Public Class frmSagTenAlone
     Private Sub btnSagField_Click(sender As Object, e As EventArgs) Handles btnSagField.Click
         Try
             ' The form is called late-bound through Object, and only a positive Res replaces the
-            ' sag.
+            ' sag. It is handed in once and shown on every click, so it is not disposed here.
             With CObj(_SagCalcForm)
                 .ShowDialog()
                 If .Res > 0 Then
                     txtSag.Text = .Res.ToString
                 End If
-                .Dispose()
             End With
 
         Catch ex As Exception

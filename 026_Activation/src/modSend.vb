@@ -83,4 +83,25 @@ Private Sub ManualInfo(st2 As String, ex As Exception)
         .ShowDialog()
     End With
 End Sub
+
+''' <summary>
+''' The activation window, modal, for a program whose licence check refused: its request names the
+''' program's version v. True when its Trial mode button closed it, so the program runs in trial mode.
+''' Where the window can't open (no WPF), its message, and False.
+''' </summary>
+Public Function ShowActivation(v As Version) As Boolean
+    Try
+        Versioning = (CShort(v.Major), CShort(v.Minor), CShort(v.Revision))
+        Return ShowWindow()
+    Catch ex As Exception
+        MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly().GetName().Name & ":" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
+        Return False
+    End Try
+End Function
+
+Private Function ShowWindow() As Boolean
+    Dim frm As New Activation
+    frm.ShowDialog()
+    Return frm.RunInTrial
+End Function
 End Module

@@ -45,6 +45,13 @@ Public Class SagFromField
         End Try
     End Sub
 
+    ''' <summary>The sag worked out, under the name the sag-tension window (011) reads.</summary>
+    Public ReadOnly Property Res As Single
+        Get
+            Return MidSpanSag
+        End Get
+    End Property
+
     ''' <summary>Text of the temperature label; Nothing keeps the default.</summary>
     Public WriteOnly Property labelTemp As String
         Set(value As String)

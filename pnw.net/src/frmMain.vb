@@ -34,7 +34,7 @@ Public Class frmMain
         AddItem("Database", Sub() ShowWPF(New DatabaseUI_WPF.DBUI(Api)))
         AddItem("Tip loads", Sub() Call New TipLoadModele.frmTipLoad().Show())
         AddItem("Batch tip loads", Sub() Call New batchtipload.frmBatchTip(Api).Show())
-        AddItem("Sag and tension", Sub() Call New SagTensionModule.frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, Nothing, Nothing).Show())
+        AddItem("Sag and tension", Sub() Call New SagTensionModule.frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, New SagFromField.SagFromField("SagTen"), Nothing).Show())
         AddItem("Stress-strain sag and tension", Sub() Call New clsCTConn.clsCT1(PnWModel.GlobalProperties.Trialmode, Api).ShowTheUI(False))
         AddItem("Stringing tables", Sub()
                                         Dim st As New clsStringTables.StringingTables(Api)
@@ -63,13 +63,23 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The foundation window takes its pole from the default pole length and the sinking rule of
-    ''' the options (depth = length × sinka + sinkb), and the soil types from the database.
+    ''' The foundation window takes its pole from the default pole length, diameter (a percentage of
+    ''' the length) and the sinking rule of the options (depth = length × sinka + sinkb), and the soil
+    ''' types from the database.
     ''' </summary>
     Private Sub ShowFoundations()
         PoleFoundations.modValues.Length = CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "defaultpolelen", "12.5"))
+        PoleFoundations.modValues.DefPoleDiam = CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "defpolediam", "2.5"))
         PoleFoundations.modValues.Sunk = CSng(Math.Round(PoleFoundations.modValues.Length * CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "sinka", ".1")) + CSng(PnWModel.clspnwmodel.GetPnWOpt("poles", "sinkb", ".6")), 2))
         PoleFoundations.modValues.SoilsTable = Structures.modDBs.Soil_table
+        ShowFoundationsWindow()
+    End Sub
+
+    ''' <summary>
+    ''' Apart from the inputs, so that they are set where the window can't load (Mono fails a method
+    ''' that names a WPF window when it compiles it).
+    ''' </summary>
+    Private Sub ShowFoundationsWindow()
         ShowWPF(New PoleFoundations.PoleFoundations())
     End Sub
 

@@ -89,7 +89,8 @@ Public Class StartTests
     End Sub
 
     ''' <summary>
-    ''' Behind the check: the main window's Modules menu opens the Forms module windows with the model.
+    ''' Behind the check: the main window's Modules menu opens the Forms module windows with the model
+    ''' and the dialogs they call, and sets the inputs of a WPF one.
     ''' </summary>
     <Fact>
     Public Sub TheMainMenuOpensTheFormsModuleWindows()
@@ -104,8 +105,38 @@ Public Class StartTests
                 Assert.True(opened.Count = 1, item.Item1)
                 opened(0).Close()
             Next
+            ' Sag and tension's Sag from Field, twice: the sag worked out in its dialog lands in the sag
+            ' box (poles 10 m, span 100 m, measured at mid span 8 m, then 7.5 m).
+            Dim inSpan = "8"
+            Using t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       Dim d = Application.OpenForms.OfType(Of SagFromField.SagFromField).FirstOrDefault
+                                       If d Is Nothing OrElse Not d.Visible Then Return
+                                       For Each b In {("txtLAttHt", "10"), ("txtRAttHt", "10"), ("txtSpan", "100"), ("txtDistFromLeft", "50"), ("txtMidClearance", inSpan)}
+                                           d.Controls.Find(b.Item1, False)(0).Text = b.Item2
+                                       Next
+                                       d.AcceptButton.PerformClick()
+                                   End Sub
+                t.Start()
+                menu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Sag and tension").PerformClick()
+                Dim sagTen = Application.OpenForms.OfType(Of SagTensionModule.frmSagTenAlone).Single
+                sagTen.btnSagField.PerformClick()
+                Assert.Equal("2", sagTen.txtSag.Text)
+                inSpan = "7.5"
+                sagTen.btnSagField.PerformClick()
+                Assert.Equal("2.5", sagTen.txtSag.Text)
+                sagTen.Close()
+            End Using
             ' No window showed an error; the one message is the options dialog's, WPF, which Mono can't load.
             Assert.Equal({"Options"}, closer.Titles)
+
+            ' The foundation window (WPF) starts from the pole the options give: 12.5 m, sunk 12.5 × 0.1 + 0.6,
+            ' its footing 2.5 % of its length. Mono can't load the window: the click ends in its exception,
+            ' after the host has set the window's inputs.
+            Assert.ThrowsAny(Of Exception)(Sub() menu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Pole foundations").PerformClick())
+            Assert.Equal({12.5F, 1.85F}, {PoleFoundations.modValues.Length, PoleFoundations.modValues.Sunk})
+            Assert.Equal(312, Math.Round(PoleFoundations.modValues.Length * PoleFoundations.modValues.DefPoleDiam / 100 * 1000, 0))
         End Using
     End Sub
+
 End Class

@@ -43,8 +43,12 @@ Public Class WindowsTests
                 Assert.True(DataTablesFunctions.NeedToGetPassword())
                 IO.File.WriteAllText(IO.Path.Combine(ModelSetup.DataDir, "dbpassword.res"), DBPasswd.modEncry.Encrypt("password=secret" & vbCrLf))
                 Try
-                    Assert.True(Answering("secret", AddressOf DataTablesFunctions.DBpasswordIsOK))
-                    Assert.False(Answering("wrong", AddressOf DataTablesFunctions.DBpasswordIsOK))
+                    ' The password window reads the licence type from pnw.ini in the program's data folder.
+                    WithDataFolderIni(IO.File.ReadAllText(CStr(clspnwmodel.CommonInfo("polesnwiresinipath"))),
+                        Sub()
+                            Assert.True(Answering("secret", AddressOf DataTablesFunctions.DBpasswordIsOK))
+                            Assert.False(Answering("wrong", AddressOf DataTablesFunctions.DBpasswordIsOK))
+                        End Sub)
                 Finally
                     IO.File.Delete(IO.Path.Combine(ModelSetup.DataDir, "dbpassword.res"))
                 End Try
