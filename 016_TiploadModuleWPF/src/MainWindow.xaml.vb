@@ -659,7 +659,7 @@ Partial Public Class TiploadMainWindow
     End Sub
 
     ''' <summary>Open an existing job </summary>
-    Private Sub OpenMenuItem_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub OpenMenuItem_Click(sender As Object, e As RoutedEventArgs) Handles OpenMenuItem.Click
         ' An empty name makes the open path show the file dialog, and False means a full open
         ' rather than a merge.
         OpenAFileIfNotTrialmode("", False)

@@ -124,7 +124,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub mnuCalc_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub mnuCalc_Click(sender As Object, e As RoutedEventArgs) Handles mnuCalc.Click
         Try
             ' Commits all pending row changes in dt_Tip before the calculation reads it.
             ClsModel.dt_Tip.AcceptChanges()
@@ -256,7 +256,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub PrintMenuItem_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub PrintMenuItem_Click(sender As Object, e As RoutedEventArgs) Handles PrintMenuItem.Click
 
         If Not GlobalProperties.Trialmode Then
             ' The PDF name comes from the last project file name. The PDF opens only when
@@ -423,7 +423,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub SaveMenuItem_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub SaveMenuItem_Click(sender As Object, e As RoutedEventArgs) Handles SaveMenuItem.Click
         Try
             SaveProjectFileIfNotTrialmode()
         Catch ex As Exception

@@ -13,7 +13,7 @@ Partial Public Class TiploadMainWindow
     ''' This fills attachment height and direction for plant 1 from the plant database entry chosen
     ''' in the drop-down.
     ''' </summary>
-    Private Sub CmbPlant1_DropDownClosed(sender As Object, e As EventArgs)
+    Private Sub CmbPlant1_DropDownClosed(sender As Object, e As EventArgs) Handles cmbPlant1.DropDownClosed
         Try
             ' Names typed into the combo that are not in the plant database leave the height and
             ' direction boxes unchanged, and no lookup is made for them.
@@ -31,7 +31,7 @@ Partial Public Class TiploadMainWindow
     ''' <summary>
     ''' This is the same lookup for plant 2, writing to its own height and direction boxes.
     ''' </summary>
-    Private Sub CmbPlant2_DropDownClosed(sender As Object, e As EventArgs)
+    Private Sub CmbPlant2_DropDownClosed(sender As Object, e As EventArgs) Handles cmbPlant2.DropDownClosed
         Try
             If api.PlantDB.Contains(cmbPlant2.Text) Then
                 Dim q = DirectCast(api.PlantDB.Item(cmbPlant2.Text), aPlant)
@@ -46,7 +46,7 @@ Partial Public Class TiploadMainWindow
     ''' <summary>
     ''' This opens the chart report for the load cases ticked in the load grid.
     ''' </summary>
-    Private Sub MnuCharts_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub MnuCharts_Click(sender As Object, e As RoutedEventArgs) Handles mnuCharts.Click
         Try
             Dim report As New ChartReports(api)
             Dim cases As New List(Of String)
@@ -65,7 +65,7 @@ Partial Public Class TiploadMainWindow
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name + ":" + System.Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
     End Sub
-    Private Sub GridCCTs_CellEditEnding(sender As Object, e As DataGridCellEditEndingEventArgs)
+    Private Sub GridCCTs_CellEditEnding(sender As Object, e As DataGridCellEditEndingEventArgs) Handles GridCCTs.CellEditEnding
         Debug.Print("GridCCTs_CellEditEnding")
         ' CommitEdit raises CellEditEnding again, so the handler is detached first to stop it from
         ' calling itself. It is attached again afterwards so the next edit is still caught.
@@ -95,7 +95,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub SetMult_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub SetMult_Click(sender As Object, e As RoutedEventArgs) Handles SetMult.Click
         Try
             Dim f As New TopoMult.topomult(api)
             f.ShowDialog()
@@ -115,13 +115,13 @@ Partial Public Class TiploadMainWindow
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name + ":" + System.Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
     End Sub
-    Private Sub btnChangeFilter_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub btnChangeFilter_Click(sender As Object, e As RoutedEventArgs) Handles btnChangeFilter.Click
         ChangePoleTypeFilter()
     End Sub
-    Private Sub btnChangeFilter_MouseDoubleClick(sender As Object, e As Input.MouseButtonEventArgs)
+    Private Sub btnChangeFilter_MouseDoubleClick(sender As Object, e As Input.MouseButtonEventArgs) Handles btnChangeFilter.MouseDoubleClick
         ChangePoleTypeFilter()
     End Sub
-    Private Sub txtID_LostFocus(sender As Object, e As RoutedEventArgs)
+    Private Sub txtID_LostFocus(sender As Object, e As RoutedEventArgs) Handles txtID.LostFocus
         Try
             ' Any difference from the cleaned text means the ID holds invalid characters. The user
             ' is only warned, and the text box keeps its original value.

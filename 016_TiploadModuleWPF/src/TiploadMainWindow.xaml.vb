@@ -21,11 +21,11 @@ Imports PnWModel.clspnwmodel
 Partial Public Class TiploadMainWindow
     Inherits Window
 
-    Private dt_LoadGrid As DataTable
+    Private dt_LoadGrid As New DataTable
     Private mSavedStream As MemoryStream
     Private mUserCLickedSaveDatatoProfiler As Boolean
     Private SelectedRow As DataRow
-    Private dvCCTsGrid As DataView
+    Private dvCCTsGrid As New DataView
 
     Private Sub DoubleClickInMES()
         Try
@@ -220,7 +220,7 @@ Partial Public Class TiploadMainWindow
     End Sub
 
 
-    Private Sub GridCCTs_RowEditEnding(sender As Object, e As DataGridRowEditEndingEventArgs)
+    Private Sub GridCCTs_RowEditEnding(sender As Object, e As DataGridRowEditEndingEventArgs) Handles GridCCTs.RowEditEnding
         Try
             Debug.Print("GridCCTs_RowEditEnding")
             If Not CondIsValid(e.Row) Then
@@ -307,7 +307,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub TiploadMain_Closed(sender As Object, e As EventArgs)
+    Private Sub TiploadMain_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         OpenForms.Remove(Me)
         SaveSelectedLoads()
     End Sub
@@ -366,7 +366,7 @@ Partial Public Class TiploadMainWindow
     End Sub
 
 
-    Private Sub mnuClear_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub mnuClear_Click(sender As Object, e As RoutedEventArgs) Handles mnuClear.Click
         Clear()
     End Sub
 
@@ -394,7 +394,7 @@ Partial Public Class TiploadMainWindow
     End Sub
 
 
-    Private Sub MnuFullReport_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub MnuFullReport_Click(sender As Object, e As RoutedEventArgs) Handles mnuFullReport.Click
 
         Try
             Dim aFullReport As FullReport = New FullReport(ClsModel.FullReport)
@@ -426,7 +426,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub BtnSelectFile_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub BtnSelectFile_Click(sender As Object, e As RoutedEventArgs) Handles btnSelectFile.Click
 
         Try
             Dim dlg = New Microsoft.Win32.OpenFileDialog
@@ -449,11 +449,11 @@ Partial Public Class TiploadMainWindow
     End Sub
 
 
-    Private Sub BtnClearFile_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub BtnClearFile_Click(sender As Object, e As RoutedEventArgs) Handles btnClearFile.Click
         txtFileName.Text = ""
     End Sub
 
-    Private Sub TxtFileName_TextChanged(sender As Object, e As TextChangedEventArgs)
+    Private Sub TxtFileName_TextChanged(sender As Object, e As TextChangedEventArgs) Handles txtFileName.TextChanged
         Try
             ' The old preview is cleared first, so a missing file or a non-picture file leaves the
             ' image empty instead of showing the previous one.
@@ -491,7 +491,7 @@ Partial Public Class TiploadMainWindow
 
     End Sub
 
-    Private Sub ImgFile_MouseUp(sender As Object, e As MouseButtonEventArgs)
+    Private Sub ImgFile_MouseUp(sender As Object, e As MouseButtonEventArgs) Handles imgFile.MouseUp
 
         Try
             If File.Exists(txtFileName.Text) Then
@@ -503,7 +503,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
 
-    Private Sub MergeMenuItem_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub MergeMenuItem_Click(sender As Object, e As RoutedEventArgs) Handles MergeMenuItem.Click
 
         Try
             OpenAFileIfNotTrialmode("", True)

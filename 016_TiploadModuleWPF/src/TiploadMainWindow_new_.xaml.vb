@@ -15,7 +15,7 @@ Partial Public Class TiploadMainWindow
     Public ValuesSaved As Boolean
     Private WindOnly As Boolean
     Private _api As PnWModel.clspnwmodel
-    Private CondSource As List(Of String)
+    Private CondSource As New List(Of String)
     Private dt_type As DataTable
     Private bJustClearing As Boolean
     Private Const TrialNum As Int16 = 2

@@ -24,6 +24,8 @@ Public Class WpfModulesTests
             ' The window's calculation, and the directions the polar diagram draws.
             Dim res = m.CalcTiploadForAllCases()
             Assert.NotEmpty(res.Item2)
+            ' Its text is what mnuCalc_Click hands back to the caller as TipResult.
+            Assert.Contains(" Load: ", res.Item1)
             For Each c As Dictionary(Of String, Object) In m.ResultsAll.Values
                 Assert.InRange(CSng(c("direction")), 0.0F, 360.0F)
             Next
