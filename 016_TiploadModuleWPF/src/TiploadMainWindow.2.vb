@@ -16,7 +16,7 @@ Partial Public Class TiploadMainWindow
     Inherits System.Windows.Window
 
 #Region "Properties"
-    Private MyBuild As String
+    Private MyBuild As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString
     Private LoadingIntoForm As Boolean
 
 #End Region

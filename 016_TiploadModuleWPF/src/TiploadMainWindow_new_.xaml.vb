@@ -11,7 +11,7 @@ Partial Public Class TiploadMainWindow
     Inherits Window
 
     Private canvasHt As Int16, canvasW As Int16
-    Private theTextBoxes() As Object
+    Private theTextBoxes(8) As Object
     Public ValuesSaved As Boolean
     Private WindOnly As Boolean
     Private _api As PnWModel.clspnwmodel
@@ -24,7 +24,7 @@ Partial Public Class TiploadMainWindow
     Private mTipResult As String
     Private MRUlist As MRU_WPF.MRU_WPF
     Private MRUfile As String
-    Private iniOptions As iniReader.Inireader
+    Private iniOptions As New iniReader.Inireader(CStr(PnWModel.clspnwmodel.CommonInfo("optionsinipath")))
     Private _RunSilent As Boolean
     Private WorkingSetFilter As String
     Private _PolarDiag As TipPolarDiagram.clsDrawing
