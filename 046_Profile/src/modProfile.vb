@@ -35,6 +35,7 @@ Public Module modProfile
         End Get
         Set(ByVal value As DataTable)
             ProfilerTables3.modProfilerTables3.dt_profpoles = value
+            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         End Set
     End Property
     Public Property dt_segments As DataTable
@@ -103,6 +104,7 @@ Public Module modProfile
         End Get
         Set(ByVal value As DataTable)
             ProfilerTables3.modProfilerTables3.dt_seg_attpt = value
+            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         End Set
     End Property
     Public Property dt_ground As DataTable
@@ -111,6 +113,7 @@ Public Module modProfile
         End Get
         Set(ByVal value As DataTable)
             ProfilerTables3.modProfilerTables3.dt_ground = value
+            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         End Set
     End Property
 
@@ -138,9 +141,8 @@ Public Module modProfile
     Friend SegXML As New Collection
     Friend DwgObj As clsDrawingObject
     ''' <summary>
-    ''' The constructor runs once, when the module is first used, and gets the table objects current
-    ''' at that moment. Replacing a table later through the properties above does not hand the new
-    ''' one to this instance.
+    ''' Made again on the current tables each time one of the three is replaced through the
+    ''' properties above (new, open, clear, import, undo).
     ''' </summary>
     Friend ProfileCommon As New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
     Friend Property tTipTable As DataTable

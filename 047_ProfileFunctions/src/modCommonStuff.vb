@@ -67,6 +67,7 @@ Public Module modCommonStuff
         End Get
         Set(value As DataTable)
             modProfilerTables3.dt_seg_attpt = value
+            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         End Set
     End Property
     Public Property ds_Prof As DataSet
@@ -83,6 +84,7 @@ Public Module modCommonStuff
         End Get
         Set(value As DataTable)
             modProfilerTables3.dt_ground = value
+            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         End Set
     End Property
     Public Property CondsDB As Collection
@@ -107,6 +109,7 @@ Public Module modCommonStuff
         End Get
         Set(value As DataTable)
             modProfilerTables3.dt_profpoles = value
+            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         End Set
     End Property
     Public Property Dt_conds As DataTable

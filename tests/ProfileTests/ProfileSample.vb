@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Test helper: a profile made as the profile windows make one (the model and drawing handed to
-''' clsProfileFunctions, the tables created, the geometry and ground line given the tables): three
+''' clsProfileFunctions, the tables created, the ground line given its table): three
 ''' poles on level ground with one strain section of AAAC at two temperatures.
 ''' </summary>
 Public Module ProfileSample
@@ -16,7 +16,6 @@ Public Module ProfileSample
         Dim pf As New clsProfileFunctions(ModelSetup.Api(), Gui)
         pf.ClearTheLotEX()
         modCreateDTs.CreateProfileDBTables(False)
-        modCommonStuff.ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
         For Each g In {(0, 100.0), (100, 102.0), (200, 98.0)}
             Dim r = dt_ground.NewRow
             r("chainage") = g.Item1 : r("level") = g.Item2 : r("easting") = 1000 + g.Item1 : r("northing") = 5000

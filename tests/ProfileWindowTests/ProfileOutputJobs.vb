@@ -76,6 +76,11 @@ Public Class ProfileOutputJobs
             Assert.Equal(0, p.ExitCode)
             ' The image page, a page a pole's tip loads, the segments and the circuits; then P2's three-page tipload report.
             Assert.Equal(9, IO.Directory.GetFiles(IO.Path.GetTempPath, "report-*.png").Length)
+            ' The poles table lists the poles with their tip loads; the segments section lists its poles.
+            Dim txt = Process.Start(New ProcessStartInfo("pdftotext", $"""{pdf}"" -") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd
+            Assert.Contains("ID: P3", txt)
+            Assert.Contains("Sustained load Load:", txt)
+            Assert.Contains("P1, P2, P3", txt)
             ' Only the opening of the finished file fails here, as no PDF viewer is installed.
             Assert.Equal({"Print report"}, w.Messages.Titles)
         End Using
