@@ -129,6 +129,8 @@ Partial Public Class frmProfile
     Private Sub ImportToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ImportToolStripMenuItem.Click
         Try
             ImportAsharedProfile()
+            SetProjectTitle("", ProjTitle)
+            DrawPic(Nothing, "")
         Catch ex As Exception
         End Try
     End Sub

@@ -1650,8 +1650,11 @@ getout:
 
     Private Sub OpenAsharedFile(directoryToUse As String)
         Try
-            ' The shared zip holds the project file that ShareProfile saved into it.
-            OpenXMLex(IO.Directory.GetFiles(directoryToUse, "*.pnwx")(0))
+            ' The shared zip holds the project file that ShareProfile saved into it, named after
+            ' its title.
+            Dim aFile As String = IO.Directory.GetFiles(directoryToUse, "*.pnwx")(0)
+            OpenXMLex(aFile)
+            ProjTitle = IO.Path.GetFileNameWithoutExtension(aFile)
 
 
         Catch ex As Exception

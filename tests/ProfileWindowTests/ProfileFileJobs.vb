@@ -1,4 +1,4 @@
-''' <summary>frmProfile's file jobs: new, open (dialog, recent files, drop, v6), save, autosave, remarks, information.</summary>
+''' <summary>frmProfile's file jobs: new, open (dialog, recent files, drop, v6), import of a shared profile, save, autosave, remarks, information.</summary>
 Public Class ProfileFileJobs
 
     ''' <summary>Answers the dialogs that open while it lives: message boxes with the button named, other forms by the action given.</summary>
@@ -107,6 +107,26 @@ Public Class ProfileFileJobs
             Assert.Equal({"P1", "P2", "P3"}, Ids)
             Assert.Equal(6, Profile.Common_Variables.CCTSegs.Count)
             Assert.Equal("Profile module :: profilewindow", w.Form.Text)
+            Assert.Empty(w.Messages.Titles)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SharedProfileImportedIsDrawnAndTitled()
+        Using w As New ProfileWindow
+            ' A shared zip holds the profile named after its title, as Share writes it.
+            Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "profilefilejobs-share")
+            IO.Directory.CreateDirectory(dir)
+            IO.File.Copy(w.File, IO.Path.Combine(dir, "Line B.pnwx"), True)
+            IO.File.Delete(dir & ".zip")
+            IO.Compression.ZipFile.CreateFromDirectory(dir, dir & ".zip")
+            ' Imported into the window emptied as File > New leaves it.
+            w.Form.ClearTheLot()
+            Using New FileDialogAnswer(dir & ".zip")
+                w.Click("ImportToolStripMenuItem")
+            End Using
+            Assert.Equal("Profile module :: Line B", w.Form.Text)
+            Assert.Equal(6, Profile.Common_Variables.CCTSegs.Count)
             Assert.Empty(w.Messages.Titles)
         End Using
     End Sub
