@@ -23,11 +23,12 @@ Public Module modDBs
     ''' <summary>
     ''' Finds a pole type in StructuresDB, then in the custom types of StructuresDB_temp. With Copy a
     ''' custom type is added to StructuresDB, flagged AddedFromTemp, and the flag in the result says
-    ''' so. Empty or "user defined" gives (Nothing, False) without a message.
+    ''' so. Empty or "user defined" gives, without a message, a type with no limits that is round,
+    ''' as IsPoleRound counts a pole without a structure.
     ''' </summary>
     Public Function GetPoleStructure(sPoleType As String, Optional Copy As Boolean = False) As (StructParameters?, Boolean)
         Try
-            If sPoleType.Trim.Length <= 0 OrElse sPoleType.ToLower = "user defined" Then Return Nothing
+            If sPoleType.Trim.Length <= 0 OrElse sPoleType.ToLower = "user defined" Then Return (New StructParameters With {.geometry = True}, False)
             Dim aColl As Collection
             Dim newType As Boolean = False
             If StructuresDB.Contains(sPoleType) Then

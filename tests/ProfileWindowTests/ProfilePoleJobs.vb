@@ -118,6 +118,15 @@ Public Class ProfilePoleJobs
             Assert.Equal(150.0F, CSng(Pole("A8")("distance")))
             Assert.Equal(11.0F, CSng(Pole("A7")("heightag")))
             Assert.Equal(1050.0, CDbl(Pole("A7")("easting")), 2)
+            ' The poles window gone to A7, a "User Defined" pole, shows its summary and tip loads without a message.
+            w.Click("PoleSummaryToolStripMenuItem")
+            Dim poles = Application.OpenForms.OfType(Of Profile.frmPoles).Single
+            Dim tabs = Ctl(Of TabControl)(poles).Single(Function(t) t.Name = "TabControl1")
+            Ctl(Of ToolStrip)(poles).SelectMany(Function(s) s.Items.OfType(Of ToolStripComboBox)).Single(Function(c) c.Name = "cmbGotoPole").Text = "A7"
+            tabs.SelectedIndex = 1
+            Assert.Contains("A7", Ctl(Of DataGridView)(poles).Single(Function(g) g.Name = "dgSummary").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value?.ToString))
+            ' Back to the grid: under Mono a later change of the poles table, with the summary tab shown, reloads it without end.
+            tabs.SelectedIndex = 0
             Assert.Equal({"Insert pole array"}, w.Messages.Titles)
         End Using
     End Sub

@@ -49,7 +49,7 @@ Public Class ModelDatabaseTests
             Dim second = modDBs.GetPoleStructure("9.5/4", True)
             Assert.False(second.Item2)
             Assert.Equal(first.Item1.Value.diamButtLong, second.Item1.Value.diamButtLong)
-            Assert.False(modDBs.GetPoleStructure("user defined").Item1.HasValue)
+            Assert.True(modDBs.GetPoleStructure("user defined").Item1.Value.geometry)
         Finally
             If modDBs.StructuresDB.Contains("9.5/4") Then modDBs.StructuresDB.Remove("9.5/4")
         End Try
