@@ -301,10 +301,10 @@ Partial Public Class frmPoles
         Try
             ' The summary is reloaded on navigation only while the summary tab (index 1) is shown,
             ' or when bForced is set.
-            If bForced Or TabControl1.SelectedIndex = 1 Then
-                ' Bound controls raise their change events during ResetBindings. The flag stops
-                ' those handlers from reloading the summary and clearing the results while the
-                ' whole pole is reloaded.
+            If Not bJustloading AndAlso (bForced Or TabControl1.SelectedIndex = 1) Then
+                ' Bound controls raise their change events during ResetBindings (under Mono so does
+                ' the binding source's PositionChanged). The flag stops those handlers from
+                ' reloading the summary and clearing the results while the whole pole is reloaded.
                 bJustloading = True
                 BindS1.ResetBindings(False)
                 LoadSummaryofThisPole()

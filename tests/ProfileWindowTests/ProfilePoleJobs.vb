@@ -122,11 +122,9 @@ Public Class ProfilePoleJobs
             w.Click("PoleSummaryToolStripMenuItem")
             Dim poles = Application.OpenForms.OfType(Of Profile.frmPoles).Single
             Dim tabs = Ctl(Of TabControl)(poles).Single(Function(t) t.Name = "TabControl1")
-            Ctl(Of ToolStrip)(poles).SelectMany(Function(s) s.Items.OfType(Of ToolStripComboBox)).Single(Function(c) c.Name = "cmbGotoPole").Text = "A7"
             tabs.SelectedIndex = 1
+            Ctl(Of ToolStrip)(poles).SelectMany(Function(s) s.Items.OfType(Of ToolStripComboBox)).Single(Function(c) c.Name = "cmbGotoPole").Text = "A7"
             Assert.Contains("A7", Ctl(Of DataGridView)(poles).Single(Function(g) g.Name = "dgSummary").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value?.ToString))
-            ' Back to the grid: under Mono a later change of the poles table, with the summary tab shown, reloads it without end.
-            tabs.SelectedIndex = 0
             Assert.Equal({"Insert pole array"}, w.Messages.Titles)
         End Using
     End Sub
