@@ -34,8 +34,7 @@ Public Module modProfile
             Return ProfilerTables3.modProfilerTables3.dt_profpoles
         End Get
         Set(ByVal value As DataTable)
-            ProfilerTables3.modProfilerTables3.dt_profpoles = value
-            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
+            ProfileFunctions.modCommonStuff.dt_profpoles = value
         End Set
     End Property
     Public Property dt_segments As DataTable
@@ -103,8 +102,7 @@ Public Module modProfile
             Return ProfilerTables3.modProfilerTables3.dt_seg_attpt
         End Get
         Set(ByVal value As DataTable)
-            ProfilerTables3.modProfilerTables3.dt_seg_attpt = value
-            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
+            ProfileFunctions.modCommonStuff.dt_seg_attpt = value
         End Set
     End Property
     Public Property dt_ground As DataTable
@@ -112,8 +110,7 @@ Public Module modProfile
             Return ProfilerTables3.modProfilerTables3.dt_ground
         End Get
         Set(ByVal value As DataTable)
-            ProfilerTables3.modProfilerTables3.dt_ground = value
-            ProfileCommon = New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
+            ProfileFunctions.modCommonStuff.dt_ground = value
         End Set
     End Property
 
@@ -141,10 +138,14 @@ Public Module modProfile
     Friend SegXML As New Collection
     Friend DwgObj As clsDrawingObject
     ''' <summary>
-    ''' Made again on the current tables each time one of the three is replaced through the
-    ''' properties above (new, open, clear, import, undo).
+    ''' 047's, which its table properties (set by those above too) make again on the current tables
+    ''' each time one of the three is replaced (new, open, clear, import, undo).
     ''' </summary>
-    Friend ProfileCommon As New clsProfileCommon.ProfileCommon(dt_profpoles, dt_ground, dt_seg_attpt)
+    Friend ReadOnly Property ProfileCommon As clsProfileCommon.ProfileCommon
+        Get
+            Return ProfileFunctions.modCommonStuff.ProfileCommon
+        End Get
+    End Property
     Friend Property tTipTable As DataTable
         Get
             Return ProfileFunctions.modCommonStuff.tTipTable
