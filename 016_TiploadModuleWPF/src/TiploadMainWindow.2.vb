@@ -436,19 +436,19 @@ Partial Public Class TiploadMainWindow
                 Dim sGridColumn As String = GridCCTs.CurrentColumn.Header
                 ' Under Option Compare Text, the header match in Select Case ignores case.
                 Select Case sGridColumn
-                    Case "conductor code"
+                    Case "Code"
                         ' This is a late-bound call on e.Source and fails at run time if the
                         ' source has no such member.
                         e.Source.currentitem.endedit
                         DoubleClickInConductorCode()
-                    Case "Attachment Height"
+                    Case "Attach Ht (ft)"
                         e.Source.currentitem.endedit
                         DoubleClickInAttachHt()
-                    Case "MES"
+                    Case "Max Load (lb)"
                         e.Source.currentitem.endedit
                         DoubleClickInMES()
                     ' Tension opens its editor without first ending the row edit.
-                    Case "Tension"
+                    Case "%NESC Tens."
                         DoubleClickInTensvalue()
                     Case Else
                 End Select

@@ -34,7 +34,7 @@ Public Class frmMain
         AddItem("Database", Sub() ShowWPF(New DatabaseUI_WPF.DBUI(Api)))
         AddItem("Tip loads", Sub() Call New TipLoadModele.frmTipLoad().Show())
         AddItem("Batch tip loads", Sub() Call New batchtipload.frmBatchTip(Api).Show())
-        AddItem("Sag and tension", Sub() Call New SagTensionModule.frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, New SagFromField.SagFromField("SagTen"), Nothing).Show())
+        AddItem("Sag and tension", Sub() Call New SagTensionModule.frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, New SagFromField.SagFromField("SagTen"), New With {.clspnwmodel = Api}).Show())
         AddItem("Stress-strain sag and tension", Sub() Call New clsCTConn.clsCT1(PnWModel.GlobalProperties.Trialmode, Api).ShowTheUI(False))
         AddItem("Stringing tables", Sub()
                                         Dim st As New clsStringTables.StringingTables(Api)

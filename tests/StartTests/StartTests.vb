@@ -125,6 +125,11 @@ Public Class StartTests
                 inSpan = "7.5"
                 sagTen.btnSagField.PerformClick()
                 Assert.Equal("2.5", sagTen.txtSag.Text)
+                ' The MES box's double-click adds 019's window to the model's open windows through what the
+                ' host handed in, as its line is written (the window itself is WPF, which Mono can't load).
+                Dim handed As Object = GetType(SagTensionModule.frmSagTenAlone).GetField("_PnwModel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(sagTen)
+                handed.clspnwmodel.OpenForms.Add(sagTen)
+                Assert.True(PnWModel.clspnwmodel.OpenForms.Remove(sagTen))
                 sagTen.Close()
             End Using
             ' No window showed an error; the one message is the options dialog's, WPF, which Mono can't load.

@@ -14,7 +14,7 @@ Namespace My
             If s.OnStart() OrElse Activation.modSend.ShowActivation(v) Then
                 BririRex.clsBririRex.Metric = PnWModel.clspnwmodel.Metric
                 ' 603 is the window's designed height.
-                MainForm = New frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, New SagFromField.SagFromField("SagTen"), Nothing)
+                MainForm = New frmSagTenAlone(New BririRex.clsBririRex, BririRex.clsBririRex.CondDB, 603, PnWModel.GlobalProperties.Trialmode, 0, New SagFromField.SagFromField("SagTen"), New With {.clspnwmodel = s.Api})
             Else
                 e.Cancel = True
             End If
