@@ -467,9 +467,7 @@ Partial Public Class TiploadMainWindow
             ' An empty code leaves the cell unchanged.
             If ConductorCode.Length > 0 Then
                 GridCCTs.CurrentItem.item("conductor") = ConductorCode.ToUpper
-                ' Column index 3 is fixed. Reordering the grid columns moves the focus to a
-                ' different column.
-                GridCCTs.CurrentColumn = GridCCTs.Columns.Item(3) 'set position to Attach Ht column (App specific)
+                GridCCTs.CurrentColumn = attht 'set position to Attach Ht column
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
