@@ -99,6 +99,8 @@ Public Class ProfileMeasureJobs
     <Fact>
     Public Sub ClearanceChecksListSpansAndCircuitsBelowTheMinimum()
         Using w As New ProfileWindow
+            ' The opening draw's clearance thread ends first, so the refresh's runs alone (one run lost a span).
+            WaitClearances()
             ' A second strain section 2 m lower on P1-P2.
             Dim s = dt_segments.NewRow
             s("strainsect") = "SS2" : s("conductor") = ProfileSample.Aaac : s("numconds") = 3 : s("tension") = 20 : s("tensionunits") = "%CBL" : s("mestype") = -2 : s("mes") = 100
