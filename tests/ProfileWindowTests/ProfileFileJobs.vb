@@ -4,30 +4,27 @@ Public Class ProfileFileJobs
     ''' <summary>Answers the dialogs that open while it lives: message boxes with the button named, other forms by the action given.</summary>
     Private Class Answer
         Implements IDisposable
-        Private ReadOnly t As New Timer With {.Interval = 20}
+        Private ReadOnly d As OnForms
         Private ReadOnly closer As Timer
         Public ReadOnly Texts As New List(Of String)
         ''' <summary>The window's own closer, which answers OK, is paused meanwhile.</summary>
         Public Sub New(w As ProfileWindow, button As String, Optional act As Action(Of Form) = Nothing)
-            closer = CType(GetType(ModalCloser).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w.Messages), Timer)
+            closer = w.MessagesTimer
             closer.Stop()
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.GetType().Name = "MessageBoxForm" Then
-                                           Dim txt = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
-                                           Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
-                                           If b Is Nothing Then Continue For
-                                           Texts.Add(txt)
-                                           b.PerformClick()
-                                       ElseIf act IsNot Nothing AndAlso Not TypeOf f Is Profile.frmProfile Then
-                                           act(f)
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
+            d = New OnForms(Sub(f)
+                                If f.GetType().Name = "MessageBoxForm" Then
+                                    Dim txt = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                                    Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
+                                    If b Is Nothing Then Return
+                                    Texts.Add(txt)
+                                    b.PerformClick()
+                                ElseIf act IsNot Nothing Then
+                                    act(f)
+                                End If
+                            End Sub)
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
-            t.Dispose()
+            d.Dispose()
             closer.Start()
         End Sub
     End Class

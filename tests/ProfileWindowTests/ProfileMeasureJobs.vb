@@ -37,26 +37,16 @@ Public Class ProfileMeasureJobs
     End Sub
 
     ''' <summary>Answers each modal dialog other than a message box: the named (or first) text box gets the text, then OK.</summary>
-    Private Class Answer
-        Implements IDisposable
-        Private ReadOnly t As New Timer With {.Interval = 100}
-        Public Sub New(text As String, Optional box As String = Nothing)
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.Modal AndAlso f.GetType.Name <> "MessageBoxForm" Then
-                                           Dim cs = f.Controls.Cast(Of Control)
-                                           Dim tb = cs.OfType(Of TextBox).FirstOrDefault(Function(c) box Is Nothing OrElse c.Name = box)
-                                           If tb IsNot Nothing Then tb.Text = text
-                                           cs.OfType(Of Button).First(Function(b) {"OK", "Proceed"}.Contains(b.Text)).PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            t.Dispose()
-        End Sub
-    End Class
+    Private Shared Function Answer(text As String, Optional box As String = Nothing) As OnForms
+        Return New OnForms(Sub(f)
+                               If f.Modal AndAlso f.GetType.Name <> "MessageBoxForm" Then
+                                   Dim cs = f.Controls.Cast(Of Control)
+                                   Dim tb = cs.OfType(Of TextBox).FirstOrDefault(Function(c) box Is Nothing OrElse c.Name = box)
+                                   If tb IsNot Nothing Then tb.Text = text
+                                   cs.OfType(Of Button).First(Function(b) {"OK", "Proceed"}.Contains(b.Text)).PerformClick()
+                               End If
+                           End Sub)
+    End Function
 
     Private Shared Function Grid() As DataGridView
         Return Application.OpenForms.OfType(Of Profile.frmGrid0).Last.DataGridView1
@@ -117,12 +107,12 @@ Public Class ProfileMeasureJobs
             Next
             w.Form.RefreshProfile("")
             WaitClearances()
-            Using New Answer("9")
+            Using Answer("9")
                 w.Click("CheckAllClearancesToolStripMenuItem")
             End Using
             ' Only the hot circuits (8.51 m, SS2's 6.51 m) are under 9 m.
             Assert.Equal({"P1;P2;SS1;50;8.51", "P2;P3;SS1;50;8.51", "P1;P2;SS2;50;6.51"}, Rows(Grid))
-            Using New Answer("3")
+            Using Answer("3")
                 w.Click("CheckIntercircuitClearancesToolStripMenuItem")
             End Using
             ' SS1 hot over SS2 cold: 2 m at the poles less the sag difference at mid-span.
@@ -135,7 +125,7 @@ Public Class ProfileMeasureJobs
     Public Sub ThirdAndOffsetClearanceLinesAreDrawn()
         Using w As New ProfileWindow
             Assert.Equal(0, LayerAt(50, 105))
-            Using New Answer("4")
+            Using Answer("4")
                 w.Click("SetThirdClearanceLineToolStripMenuItem")
             End Using
             ' 4 m over the ground (101 at chainage 50).
@@ -146,7 +136,7 @@ Public Class ProfileMeasureJobs
             Dim below = Lev(Cct(1, 50), 30) - 1
             Assert.Equal(0, LayerAt(30, below))
             Pick(w, 30, Lev(Cct(1, 50), 30), 2)
-            Using New Answer("1")
+            Using Answer("1")
                 w.Click("OffsetCurveToolStripMenuItem")
             End Using
             Assert.Equal(1.0F, CSng(dt_segments.Rows(0)("offsetdistance")))
@@ -162,7 +152,7 @@ Public Class ProfileMeasureJobs
         Using w As New ProfileWindow
             ' The hot circuit of P1-P2 is 9.25 m over the ground at chainage 30; wanted 8.
             Pick(w, 30, Lev(Cct(1, 50), 30))
-            Using New Answer("8", "txtNew")
+            Using Answer("8", "txtNew")
                 w.Click("RetensionSpanToolStripMenuItem")
             End Using
             Assert.Equal({"Retension"}, w.Messages.Titles)

@@ -18,23 +18,6 @@ Public Class ProfileOutputJobs
         If options Is Nothing Then IO.File.Delete(optionsIni) Else IO.File.WriteAllText(optionsIni, options)
     End Sub
 
-    ''' <summary>Runs an action on each window other than the profile (message boxes too) while it lives.</summary>
-    Private Class OnForms
-        Implements IDisposable
-        Private ReadOnly t As New Timer With {.Interval = 50}
-        Public Sub New(act As Action(Of Form))
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If Not TypeOf f Is Profile.frmProfile Then act(f)
-                                   Next
-                               End Sub
-            t.Start()
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            t.Dispose()
-        End Sub
-    End Class
-
     Private Shared Function Temp(name As String) As String
         Dim f = IO.Path.Combine(IO.Path.GetTempPath, name)
         IO.File.Delete(f)
@@ -151,7 +134,7 @@ Public Class ProfileOutputJobs
     ''' </summary>
     Private Shared Function Import(w As ProfileWindow, desc As String, file As String, Optional act As Action(Of Form) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
-        Dim closer = CType(GetType(ModalCloser).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w.Messages), Timer)
+        Dim closer = w.MessagesTimer
         closer.Stop()
         Using a As New FileDialogAnswer(file), d As New OnForms(Sub(f)
                                                                     If f.GetType().Name = "MessageBoxForm" Then

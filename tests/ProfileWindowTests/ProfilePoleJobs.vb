@@ -15,20 +15,13 @@ Public Class ProfilePoleJobs
     ''' Runs an action once, when a form of that type is open (a modal dialog of a click). Each
     ''' has its own timer: Mono does not tick a timer again while its tick is running.
     ''' </summary>
-    Private Class Driver
-        Implements IDisposable
-        Private ReadOnly t As New Timer With {.Interval = 50}
-        Public Sub New(name As String, act As Action(Of Form))
-            AddHandler t.Tick, Sub()
-                                   Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = name AndAlso x.Visible)
-                                   If f IsNot Nothing Then t.Stop() : act(f)
-                               End Sub
-            t.Start()
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            t.Dispose()
-        End Sub
-    End Class
+    Private Shared Function Driver(name As String, act As Action(Of Form)) As OnForms
+        Dim done = False
+        Return New OnForms(Sub(f)
+                               If done OrElse f.GetType.Name <> name OrElse Not f.Visible Then Return
+                               done = True : act(f)
+                           End Sub)
+    End Function
 
     Private Shared Function Call_(w As ProfileWindow, name As String, ParamArray args As Object()) As Object
         Return GetType(Profile.frmProfile).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.Form, args)
@@ -78,14 +71,14 @@ Public Class ProfilePoleJobs
         Using w As New ProfileWindow
             w.Click("InsertPoleToolStripMenuItem")
             Dim clicked As String = ""
-            Using d1 As New Driver("frmDropPole", Sub(f)
+            Using d1 = Driver("frmDropPole", Sub(f)
                                                 Dim chain = Ctl(Of TextBox)(f).Single(Function(t) t.Name = "txtChain")
                                                 clicked = chain.Text
                                                 ' Double-click on the chainage: the pole list, second pole plus 15.
                                                 GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(chain, {EventArgs.Empty})
                                                 Ctl(Of Button)(f).Single(Function(b) b.Name = "Button1").PerformClick()
                                             End Sub),
-                  d2 As New Driver("frmRelativeDistance", Sub(f)
+                  d2 = Driver("frmRelativeDistance", Sub(f)
                                                         Ctl(Of ListBox)(f).Single.SelectedIndex = 1
                                                         Ctl(Of CustomControls.clsxTextBox)(f).Single.Text = "15"
                                                         f.Close()
@@ -105,7 +98,7 @@ Public Class ProfilePoleJobs
     <Fact>
     Public Sub PoleArrayInserted()
         Using w As New ProfileWindow
-            Using d As New Driver("frmPoleArray", Sub(f)
+            Using d = Driver("frmPoleArray", Sub(f)
                                                       Dim box = Ctl(Of TextBox)(f).ToDictionary(Function(b) b.Name)
                                                       Ctl(Of RadioButton)(f).Single(Function(r) r.Name = "radDet").Checked = True
                                                       box("txtCh").Text = "50" : box("txtSpac").Text = "100" : box("txtNum").Text = "2" : box("txtHt").Text = "11"
@@ -133,9 +126,9 @@ Public Class ProfilePoleJobs
     Public Sub DeletePoleAnsweredYes()
         Using w As New ProfileWindow
             GetType(Profile.frmProfile).GetField("ChosenPole", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(w.Form, "P2")
-            Dim closer = CType(GetType(ModalCloser).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w.Messages), Timer)
+            Dim closer = w.MessagesTimer
             closer.Stop()
-            Using d As New Driver("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes)
+            Using d = Driver("MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes)
                 w.Click("DeletePoleToolStripMenuItem")
             End Using
             closer.Start()
@@ -191,7 +184,7 @@ Public Class ProfilePoleJobs
     Public Sub LoadCaseTicksWritten()
         Using w As New ProfileWindow
             Dim shown As New List(Of String)
-            Using d As New Driver("frmTipLoadCases", Sub(f)
+            Using d = Driver("frmTipLoadCases", Sub(f)
                                                          Dim l = Ctl(Of CheckedListBox)(f).Single
                                                          shown.AddRange(l.Items.Cast(Of Object).Select(Function(x) x.ToString & "=" & l.GetItemChecked(l.Items.IndexOf(x))))
                                                          l.SetItemChecked(0, False)

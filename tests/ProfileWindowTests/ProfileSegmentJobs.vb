@@ -1,20 +1,13 @@
 ''' <summary>The segments window (frmSegment) and what frmProfile's Conductors menu does with segments.</summary>
 Public Class ProfileSegmentJobs
     ''' <summary>Runs act on the first shown form of type T (a modal dialog the window opens), from a Forms timer.</summary>
-    Private Class OnModal(Of T As Form)
-        Implements IDisposable
-        Private ReadOnly tm As New Timer With {.Interval = 100}
-        Public Sub New(act As Action(Of T))
-            AddHandler tm.Tick, Sub()
-                                    Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault
-                                    If f IsNot Nothing AndAlso f.Visible Then tm.Stop() : act(f)
-                                End Sub
-            tm.Start()
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            tm.Dispose()
-        End Sub
-    End Class
+    Private Shared Function OnModal(Of T As Form)(act As Action(Of T)) As OnForms
+        Dim done = False
+        Return New OnForms(Sub(f)
+                               If done OrElse Not TypeOf f Is T OrElse Not f.Visible Then Return
+                               done = True : act(CType(f, T))
+                           End Sub)
+    End Function
 
     Private Shared Function OpenSegments(w As ProfileWindow) As Profile.frmSegment
         w.Click("DetailsToolStripMenuItem")
@@ -24,7 +17,7 @@ Public Class ProfileSegmentJobs
 
     ''' <summary>Picks row of frmGrid0's list as a double-click on it does.</summary>
     Private Shared Function PickRow(row As Integer) As IDisposable
-        Return New OnModal(Of Profile.frmGrid0)(Sub(m) GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m.DataGridView1, {New DataGridViewCellEventArgs(0, row)}))
+        Return OnModal(Of Profile.frmGrid0)(Sub(m) GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m.DataGridView1, {New DataGridViewCellEventArgs(0, row)}))
     End Function
 
     Private Shared Function Ids(seg As String) As String
@@ -90,7 +83,7 @@ Public Class ProfileSegmentJobs
             ' Span lengths: the MES of the section's spans.
             Assert.Equal("Span lengths (100)", f.radMES.Text)
             f.radSpec.PerformClick()
-            Using New OnModal(Of LoadMESform.frmMESfromSag)(Sub(m)
+            Using OnModal(Of LoadMESform.frmMESfromSag)(Sub(m)
                                                                 Dim g = CType(m.Controls.Find("dgvSpans", True)(0), DataGridView)
                                                                 g.Rows.Add() : g.Rows.Add()
                                                                 g.Rows(0).Cells(0).Value = "100" : g.Rows(1).Cells(0).Value = "50"
@@ -151,7 +144,7 @@ Public Class ProfileSegmentJobs
             Dim f = OpenSegments(w)
             Assert.True(f.btnConstr.Enabled)
             Dim shown As New List(Of String)
-            Using New OnModal(Of Profile.frmConAtt)(Sub(m)
+            Using OnModal(Of Profile.frmConAtt)(Sub(m)
                                                         Dim g = m.DataGridView1
                                                         shown.AddRange(g.Columns.Cast(Of DataGridViewColumn).Select(Function(col) col.HeaderText))
                                                         ' Drag the first point of P1 onto its second.

@@ -8,6 +8,13 @@ Public Class ProfileWindow
     Public ReadOnly File As String = IO.Path.Combine(IO.Path.GetTempPath, "profilewindow.pnwx")
     Public ReadOnly Messages As New ModalCloser
 
+    ''' <summary>The timer by which Messages answers message boxes OK: a test that answers them itself stops it meanwhile.</summary>
+    Public ReadOnly Property MessagesTimer As Timer
+        Get
+            Return CType(GetType(ModalCloser).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Messages), Timer)
+        End Get
+    End Property
+
     Public Sub New()
         ProfileSample.Make()
         ProfileSample.Save(File)
@@ -40,5 +47,22 @@ Public Class ProfileWindow
             f.Close()
         Next
         Messages.Dispose()
+    End Sub
+End Class
+
+''' <summary>Test helper: runs an action, from a Forms timer, on each window other than the profile (message boxes too) while it lives.</summary>
+Friend Class OnForms
+    Implements IDisposable
+    Private ReadOnly t As New Timer With {.Interval = 50}
+    Public Sub New(act As Action(Of Form))
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If Not TypeOf f Is Profile.frmProfile Then act(f)
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        t.Dispose()
     End Sub
 End Class
