@@ -1719,6 +1719,8 @@ namespace JalriMex
                         Htemp = this.HaPlusHbMinusH();
                         if (Math.Abs(Htemp) <= CalcHaHbH.Convergence)
                         {
+                            this.LoadAfterValueAfterScuccessCalc();
+                            this.TargetConvergence = Math.Abs(Htemp);
                             found = true;
                             break;
                         }
@@ -1727,9 +1729,9 @@ namespace JalriMex
                         {
                             break;
                         }
-                        // Here the bracket narrows through updateMark, which only accepts points
-                        // closer to zero than the current marks.
-                        this.bisectPairs.updateMark(this.TC, Htemp);
+                        // Here the bracket narrows through shrinkAndUpdateBisectMark, which replaces
+                        // the mark on the side given by the residual's sign.
+                        this.bisectPairs.shrinkAndUpdateBisectMark(this.TC, Htemp);
                     }
                     return found;
                 }
