@@ -742,10 +742,21 @@ namespace JalriMex
                 myModel.Conductor.OneCaseOfInstallation.YearCreepCalc.AfterTenYearCreep.ebp = mySagCalculation.theYearCreepCalc.valAft10yrCreepLoading.ebp;
 
                 CalcHaHbH.StrainLoadingValue wdicevalueAftLoad = new CalcHaHbH.StrainLoadingValue();
-                wdicevalueAftLoad.eam = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.eam;
-                wdicevalueAftLoad.eap = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.eap;
-                wdicevalueAftLoad.ebm = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.ebm;
-                wdicevalueAftLoad.ebp = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.ebp;
+                if (myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag != null && myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading != null)
+                {
+                    wdicevalueAftLoad.eam = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.eam;
+                    wdicevalueAftLoad.eap = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.eap;
+                    wdicevalueAftLoad.ebm = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.ebm;
+                    wdicevalueAftLoad.ebp = myModel.Conductor.OneCaseOfInstallation.WindIceAndColdTSag.ValueAfterLoading.ebp;
+                }
+                else
+                {
+                    // no wind-ice after-load state available - use the installed post-load strain
+                    wdicevalueAftLoad.eam = mySagCalculation.theInitialInstallCalc.valAftLoading.eam;
+                    wdicevalueAftLoad.eap = mySagCalculation.theInitialInstallCalc.valAftLoading.eap;
+                    wdicevalueAftLoad.ebm = mySagCalculation.theInitialInstallCalc.valAftLoading.ebm;
+                    wdicevalueAftLoad.ebp = mySagCalculation.theInitialInstallCalc.valAftLoading.ebp;
+                }
 
                 decimal temprature1 = myModel.Conductor.OneCaseOfInstallation.YearCreepCalc.ThirtyYrCreep.CreepYearCalcInput.StartTemperature;
                 decimal temprature2 = myModel.Conductor.OneCaseOfInstallation.YearCreepCalc.ThirtyYrCreep.CreepYearCalcInput.EndTemperature;
@@ -1595,7 +1606,8 @@ namespace JalriMex
                 }
 
                 // Creep runs last, because it reads WindIceAndColdTSag.ValueAfterLoading, which
-                // performWindIceCalc fills. If that value is null, performCreep throws.
+                // performWindIceCalc fills. If that value is null, performCreep uses the installed
+                // post-load strain instead.
                 this.performCreep();
 
                 // The log is closed only on a normal return. An exception anywhere above leaves

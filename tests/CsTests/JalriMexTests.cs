@@ -35,12 +35,9 @@ public class JalriMexTests
         new SingleAutoSaggingCriteriaType { PcntRTS = rts, theWeatherCase = new SingleWeatherCaseType {
             Description = name, WireTempT = tC, WindVelocity = windMph, WireIceThickness = iceIn, WireIceDensity = 57, NescConstant = k } };
 
-    [Fact]
-    public void PerformCalcGivesSagTensionForDrakeOn600ftSpan()
-    {
-        string outDir = Path.Combine(Path.GetTempPath(), "jalrimex-" + Guid.NewGuid());
-        // Built as 053's SetupHelperVariables does, without auto-sagging and the after-load/creep tables.
-        var model = new ACCCSagCalc {
+    // Built as 053's SetupHelperVariables does, without auto-sagging and the after-load/creep tables.
+    static ACCCSagCalc DrakeModel(string outDir) =>
+        new ACCCSagCalc {
             OutputDirectory = outDir,
             InstallCondition = new ACCCSagCalcInstallCondition { Sspan = Span, Sincline = 0 },
             Conductor = new ACCCSagCalcConductor { Name = Drake, OneCaseOfInstallation = new ACCCSagCalcConductorOneCaseOfInstallation {
@@ -55,6 +52,12 @@ public class JalriMexTests
                 StringingChartCalc = new ACCCSagCalcConductorOneCaseOfInstallationStringingChartCalc {
                     StringingChartInput = new ACCCSagCalcConductorOneCaseOfInstallationStringingChartCalcStringingChartInput {
                         StartTemperature = -10, EndTemperature = 50, TemperatuteStep = 10, Iteration = 20 } } } } };
+
+    [Fact]
+    public void PerformCalcGivesSagTensionForDrakeOn600ftSpan()
+    {
+        string outDir = Path.Combine(Path.GetTempPath(), "jalrimex-" + Guid.NewGuid());
+        var model = DrakeModel(outDir);
         var controller = new ACCCSagCalcController { ConductorTable = DrakeTable() };
         try
         {
@@ -96,6 +99,31 @@ public class JalriMexTests
             Assert.True(ice.SagFt.Value > chart[temps.Length + 2].SagFt.Value && ice.H.Value > chart[temps.Length + 2].H.Value);
 
             Assert.Single(Directory.GetFiles(outDir, "*.log"));
+        }
+        finally
+        {
+            if (Directory.Exists(outDir)) Directory.Delete(outDir, true);
+        }
+    }
+
+    // Creep with no wind-and-ice case: no extreme load is on record, so the ten-year table after
+    // the extreme load starts from the installed history, the same as the plain one.
+    [Fact]
+    public void CreepRunsWithoutTheWindIceCase()
+    {
+        string outDir = Path.Combine(Path.GetTempPath(), "jalrimex-" + Guid.NewGuid());
+        var model = DrakeModel(outDir);
+        model.Conductor.OneCaseOfInstallation.YearCreepCalc = new ACCCSagCalcConductorOneCaseOfInstallationYearCreepCalc {
+            Iteration = 20, CreepA = 0.1, Creepb = 0.2, TenYrCreep = new CreepYearType(),
+            ThirtyYrCreep = new CreepYearType { CreepYearCalcInput = new CreepYearTypeCreepYearCalcInput {
+                StartTemperature = -10, EndTemperature = 50, TemperatuteStep = 10 } } };
+        try
+        {
+            var ten = new ACCCSagCalcController { ConductorTable = DrakeTable() }.performCalc(model)
+                .Conductor.OneCaseOfInstallation.YearCreepCalc.TenYrCreep;
+            Assert.Equal(5, ten.CreepYearCalcOutput.Length);
+            Assert.All(ten.CreepYearCalcOutput, r => Assert.True(r.H.Value > 0, "a creep case did not converge"));
+            Assert.Equal(ten.CreepYearCalcOutput.Select(r => r.H.Value), ten.CreepYearCalcOutputAfterExtrmLoad.Select(r => r.H.Value));
         }
         finally
         {
