@@ -201,11 +201,10 @@ namespace SagCalcOneInstalation
                 // Open document 
                 try
                 {
-                    // projectFileInfo is replaced before the read succeeds. If deserialization
-                    // throws, the catch below reports it, but the page now points at the chosen
-                    // file while the previous CalcParamsOrig may still be loaded.
-                    projectFileInfo = new System.IO.FileInfo(dlg.FileName);
-                    System.IO.StreamReader file = new System.IO.StreamReader(projectFileInfo.FullName);
+                    // projectFileInfo is replaced only after the read succeeds. If deserialization
+                    // throws, the catch below reports it and the page still points at the previous
+                    // file.
+                    System.IO.StreamReader file = new System.IO.StreamReader(dlg.FileName);
                     XmlSerializer deserializer = new XmlSerializer(typeof(DORVINEXSagCalc));
                     // The whole saved tree replaces CalcParamsOrig. Each value below is then
                     // copied into calcParams because the text boxes bind to calcParams, not to the
@@ -213,6 +212,7 @@ namespace SagCalcOneInstalation
                     // AutoSaggingCriteria) throws a NullReferenceException and lands in the catch.
                     helper.CalcParamsOrig = (DORVINEXSagCalc)deserializer.Deserialize(file);
                     file.Close();
+                    projectFileInfo = new System.IO.FileInfo(dlg.FileName);
                     // Output paths follow the file's real location rather than what was stored in
                     // it, so a moved project still saves next to itself.
                     helper.CalcParamsOrig.OutputDirectory = projectFileInfo.DirectoryName;
@@ -331,7 +331,7 @@ namespace SagCalcOneInstalation
             helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria = new DORVINEXSagCalcConductorOneCaseOfInstallationAutoSaggingCriteria();
             //installation
             helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.Installation = new SingleAutoSaggingCriteriaType();
-            helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.Installation.PcntRTS = Convert.ToDouble(InstallRTS.Text);
+            helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.Installation.PcntRTS = calcParams.InstallRTS;
             helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.Installation.theWeatherCase = new SingleWeatherCaseType();
             helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.Installation.theWeatherCase.WireTempT = calcParams.InstallT;
             // The installation case always has no ice, whatever the form shows.
