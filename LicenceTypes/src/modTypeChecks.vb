@@ -1,6 +1,6 @@
 ''' <summary>
-''' The licence-type checks under the names the start-up (010) and the activation window (026)
-''' call. The machine binding itself is 039's (licencing.clsLicence and its serial readers).
+''' The licence-type checks under the names the start-up (clsStartup) and the activation window (Activation)
+''' call. The machine binding itself is licencing's (licencing.clsLicence and its serial readers).
 ''' </summary>
 Public Module modTypeChecks
     ''' <summary>

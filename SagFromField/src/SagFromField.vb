@@ -45,7 +45,7 @@ Public Class SagFromField
         End Try
     End Sub
 
-    ''' <summary>The sag worked out, under the name the sag-tension window (011) reads.</summary>
+    ''' <summary>The sag worked out, under the name the sag-tension window (SagTensionModule) reads.</summary>
     Public ReadOnly Property Res As Single
         Get
             Return MidSpanSag

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The tipload of one pole as the Forms tipload window (055) sets it up on the BririRex api.
+''' The tipload of one pole as the Forms tipload window (TipLoadModele) sets it up on the BririRex api.
 ''' IntermediateSuspension tells whether the pole is an intermediate suspension pole; the window
 ''' clears it before each calculation.
 ''' </summary>

@@ -35,7 +35,7 @@ public class JalriMexTests
         new SingleAutoSaggingCriteriaType { PcntRTS = rts, theWeatherCase = new SingleWeatherCaseType {
             Description = name, WireTempT = tC, WindVelocity = windMph, WireIceThickness = iceIn, WireIceDensity = 57, NescConstant = k } };
 
-    // Built as 053's SetupHelperVariables does, without auto-sagging and the after-load/creep tables.
+    // Built as StressStrain's SetupHelperVariables does, without auto-sagging and the after-load/creep tables.
     static ACCCSagCalc DrakeModel(string outDir) =>
         new ACCCSagCalc {
             OutputDirectory = outDir,

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The profile's geometry (005), its ground line and the drawing facade (025) over the LiteCAD
+''' The profile's geometry (clsProfileCommon), its ground line and the drawing facade (GUI) over the LiteCAD
 ''' stand-in, used as the profile windows use them.
 ''' </summary>
 Public Class DrawingTests

@@ -1,4 +1,4 @@
-''' <summary>The profile's data and files (047, 049, the DXF writer), as the profile windows use them.</summary>
+''' <summary>The profile's data and files (ProfileFunctions, ProfileReporting, the DXF writer), as the profile windows use them.</summary>
 Public Class ProfileDataTests
 
     Private Shared Function Ids(dt As DataTable) As String()

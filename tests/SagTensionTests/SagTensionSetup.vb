@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Test helper: the model set up as the program does (ModelSetup), with the stress-strain load
-''' cases (the data folder's loadings/) copied beside it and 053 pointed at that folder.
+''' cases (the data folder's loadings/) copied beside it and StressStrain pointed at that folder.
 ''' </summary>
 Public Module SagTensionSetup
     Public Function Api() As PnWModel.clspnwmodel

@@ -1,6 +1,6 @@
 Public Class SagTensionTemperatureTests
     ''' <summary>
-    ''' 051's calculation, filled as the window's SendDataToClass fills it: sags from a stringing
+    ''' SagTensionTemperature's calculation, filled as the window's SendDataToClass fills it: sags from a stringing
     ''' tension, then the tension back from the no-wind sag and the span that sag allows.
     ''' </summary>
     <Fact>

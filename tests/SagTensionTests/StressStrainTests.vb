@@ -2,7 +2,7 @@ Public Class StressStrainTests
     Const Cond As String = "795 kcmil 26/7 ACSR"
 
     ''' <summary>
-    ''' 053 on 001's controller, joined as frmSagTenUS joins it: the conductor table and the load case
+    ''' StressStrain on JalriMex's controller, joined as frmSagTenUS joins it: the conductor table and the load case
     ''' "heavy" loaded, the conductor chosen, then one run gives initial and final (after load and
     ''' 10-year creep) sags and tensions over the load case's temperatures, in °F, ft and lb.
     ''' </summary>

@@ -125,7 +125,7 @@ Public Class StartTests
                 inSpan = "7.5"
                 sagTen.btnSagField.PerformClick()
                 Assert.Equal("2.5", sagTen.txtSag.Text)
-                ' The MES box's double-click adds 019's window to the model's open windows through what the
+                ' The MES box's double-click adds MEScalc's window to the model's open windows through what the
                 ' host handed in, as its line is written (the window itself is WPF, which Mono can't load).
                 Dim handed As Object = GetType(SagTensionModule.frmSagTenAlone).GetField("_PnwModel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(sagTen)
                 handed.clspnwmodel.OpenForms.Add(sagTen)

@@ -1,7 +1,7 @@
 Imports ConductorSpacing
 
 ''' <summary>
-''' The phase-spacing check of 028 as its window runs it: the separations at the two poles are
+''' The phase-spacing check of ConductorSpacing as its window runs it: the separations at the two poles are
 ''' averaged into X and Y, and the allowable mid-span sag is worked out for the standard in use.
 ''' The window itself is WPF, which Mono does not run.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports clsstrtable3
 
 ''' <summary>
-''' The stored-table viewer (006) with the sample tables shipped in 006_clsstrtable3/data: two
+''' The stored-table viewer (clsstrtable3) with the sample tables shipped in clsstrtable3/data: two
 ''' conductors, ruling spans 60 and 100 m, load cases "Still air" and "Wind 500 Pa".
 ''' </summary>
 Public Class StoredTablesTests
@@ -9,10 +9,10 @@ Public Class StoredTablesTests
 
     Private Shared Function SampleFile() As String
         Dim dir = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(dir, "006_clsstrtable3", "data", "strtable.xml"))
+        Do Until IO.File.Exists(IO.Path.Combine(dir, "clsstrtable3", "data", "strtable.xml"))
             dir = IO.Path.GetDirectoryName(dir.TrimEnd(IO.Path.DirectorySeparatorChar))
         Loop
-        Return IO.Path.Combine(dir, "006_clsstrtable3", "data", "strtable.xml")
+        Return IO.Path.Combine(dir, "clsstrtable3", "data", "strtable.xml")
     End Function
 
     <Fact>

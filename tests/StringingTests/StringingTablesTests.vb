@@ -1,7 +1,7 @@
 Imports clsStringTables
 
 ''' <summary>
-''' The stringing tables window (012) as the host opens it: StringingTables shows frmStrTables
+''' The stringing tables window (clsStringTables) as the host opens it: StringingTables shows frmStrTables
 ''' modally, and the test fills and clicks it from a timer once it is up.
 ''' </summary>
 Public Class StringingTablesTests

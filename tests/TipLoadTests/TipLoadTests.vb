@@ -2,7 +2,7 @@ Imports PnWModel
 Imports TipLoadModele
 
 ''' <summary>
-''' The model set up as the program's start leaves it, and the tipload window (055) on it.
+''' The model set up as the program's start leaves it, and the tipload window (TipLoadModele) on it.
 ''' </summary>
 Friend Module TipSetup
     Public Function Window() As frmTipLoad

@@ -98,7 +98,7 @@ Public Class WindowsTests
             json = Text.Encoding.UTF8.GetString(data, 4, data.Length - 4)
         End Using
         Dim sections As Object() = New JavaScriptSerializer().DeserializeObject(json)("sections")
-        ' The report callers (004, 045, 046, 054, 055) pick sections by title.
+        ' The report callers (clsPoleStrength, PoleStrength, Profile, TiploadModel, TipLoadModele) pick sections by title.
         For Each title In {"General", "Sag Tension", "Tiploads", "Conductor Windage", "poles", "Span reduction Factor", "Load Combinations", "Pole Strength", "Profiler"}
             Assert.True(sections.Any(Function(s) String.Equals(s("title"), title, StringComparison.OrdinalIgnoreCase)), title)
         Next
