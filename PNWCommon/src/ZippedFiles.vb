@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.IO.Compression
-Imports wpfclipboard = System.Windows.Forms.Clipboard
+Imports FormsClipboard = System.Windows.Forms.Clipboard
 ''' <summary>
 ''' Gathers support files into a private temp folder and zips it; Unzip extracts into the same
 ''' folder.
@@ -110,9 +110,9 @@ Public Class ZippedFiles
             ' A FileDrop holding one path lets the zip be pasted as a file.
             data.SetData(DataFormats.FileDrop, True, strary)
 
-            wpfclipboard.Clear()
+            FormsClipboard.Clear()
             ' True keeps the data on the clipboard after the application exits.
-            wpfclipboard.SetDataObject(data, True)
+            FormsClipboard.SetDataObject(data, True)
 
             MsgBox("Zip file copied to Clipboard", MsgBoxStyle.Information, "Share Profile")
 

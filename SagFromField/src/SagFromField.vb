@@ -70,44 +70,44 @@ Public Class SagFromField
         boxes("Temp").Text = fld.Temp
     End Sub
 
-    Private Function Val1(ByVal k As String) As Single
+    Private Function BoxValue(ByVal k As String) As Single
         Dim v As Single
         Single.TryParse(boxes(k).Text, v)
         Return v
     End Function
     Public ReadOnly Property LAttHt As Single
         Get
-            Return Val1("LAttHt")
+            Return BoxValue("LAttHt")
         End Get
     End Property
     Public ReadOnly Property RAttHt As Single
         Get
-            Return Val1("RAttHt")
+            Return BoxValue("RAttHt")
         End Get
     End Property
     Public ReadOnly Property Span As Single
         Get
-            Return Val1("Span")
+            Return BoxValue("Span")
         End Get
     End Property
     Public ReadOnly Property DistFromLeft As Single
         Get
-            Return Val1("DistFromLeft")
+            Return BoxValue("DistFromLeft")
         End Get
     End Property
     Public ReadOnly Property MidClearance As Single
         Get
-            Return Val1("MidClearance")
+            Return BoxValue("MidClearance")
         End Get
     End Property
     Public ReadOnly Property Offset As Single
         Get
-            Return Val1("Offset")
+            Return BoxValue("Offset")
         End Get
     End Property
     Public ReadOnly Property Temp As Single
         Get
-            Return Val1("Temp")
+            Return BoxValue("Temp")
         End Get
     End Property
 End Class
