@@ -18,7 +18,7 @@ Public Class ProfileDrawJobs
     ''' <summary>Left, bottom, right and top of the active view.</summary>
     Private Shared Function View() As Double()
         Dim v = Lcad.PropGetHandle(Global.GUI.GUIcommon.hLcDrw, Lcad.acProp.LC_DRW_PROP_HND_ACTIVEVIEW)
-        Return {Lcad.PropGetFloat(v, 1369), Lcad.PropGetFloat(v, 1370), Lcad.PropGetFloat(v, 1371), Lcad.PropGetFloat(v, 1372)}
+        Return {Lcad.PropGetFloat(v, Lcad.acProp.LC_VIEW_PROP_DOUBLE_LEFT), Lcad.PropGetFloat(v, Lcad.acProp.LC_VIEW_PROP_DOUBLE_BOTTOM), Lcad.PropGetFloat(v, Lcad.acProp.LC_VIEW_PROP_DOUBLE_RIGHT), Lcad.PropGetFloat(v, Lcad.acProp.LC_VIEW_PROP_DOUBLE_TOP)}
     End Function
 
     ''' <summary>Answers the first shown window of type T (a dialog the click waits on) from a timer.</summary>

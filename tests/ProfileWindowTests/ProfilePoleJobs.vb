@@ -164,7 +164,7 @@ Public Class ProfilePoleJobs
     Public Sub DragPoleMovesAndRedraws()
         Using w As New ProfileWindow
             Dim hEnt = CInt(Pole("P2")("dwghdl"))
-            Assert.Equal(Profile.modLCADdwgvariables.Lpole, Lcad.PropGetHandle(hEnt, 3013))
+            Assert.Equal(Profile.modLCADdwgvariables.Lpole, Lcad.PropGetHandle(hEnt, Lcad.acProp.LC_ENT_PROP_HND_LAYER))
             ' The end of a drag of the pole's centre grip to chainage 130.
             Call_(w, "EntMoved", hEnt, 2, 130.0, 105.0, 0.0, 0)
             Assert.Equal(130.0F, CSng(Pole("P2")("distance")))

@@ -12,7 +12,7 @@ Public Class ConductorSpacingTests
     Public Sub AllowableSagPassesWideSpacingAndFailsNarrow()
         Dim held = clspnwmodel.StandardToUse
         Try
-            clspnwmodel.StandardToUse = 1
+            clspnwmodel.StandardToUse = clspnwmodel.Standards.PNW
             ' 1.2 m and 0.8 m apart at the poles (1.0 m on average), 33 kV, k 0.4, 0.5 m insulators:
             ' ((1.0 − 33/150)/0.4)² − 0.5 = 3.30 m.
             Dim c As New Calculate With {.X = (1.2F + 0.8F) / 2, .Y = 0, .U = 33, .k = 0.4F, .LengthInsulator = 0.5F}
