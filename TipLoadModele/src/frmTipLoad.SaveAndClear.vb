@@ -413,7 +413,7 @@ Partial Public Class frmTipLoad
 
             ' "version_full" must be present in Options. Otherwise the lookup throws and the whole
             ' save returns Nothing.
-            SaveElem(mainNode, "version", CStr(CType(clsBririRex.CommonInfo, Dictionary(Of String, Object))("version_full")))
+            SaveElem(mainNode, "version", CStr(clsBririRex.CommonInfo("version_full")))
 
             SaveElem(mainNode, "soiltype", cmbSoil.Text)
             SaveElem(mainNode, "footdiam", txtFooting.Text)
