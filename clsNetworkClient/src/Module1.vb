@@ -169,8 +169,7 @@ Public Module Module1
             Dim Path As String
             Path = System.IO.Path.GetTempPath
             Dim sw As New IO.StreamWriter(Path & "netlog.txt", True)
-            sw.WriteLine(_msgText.Text)
-            _msgText.Clear()
+            sw.WriteLine(_msgText.TakeText())
             sw.Close()
         End If
     End Sub
