@@ -67,7 +67,8 @@ Partial Public Class TipPDFReport
 
             ' GetTempFileName creates an empty .tmp file and returns its path. The report is
             ' rendered to the same path with a .pdf extension instead.
-            Dim Filename = System.IO.Path.GetTempFileName.Replace(".tmp", ".pdf")
+            Dim tmpFilename As String = System.IO.Path.GetTempFileName
+            Dim Filename = tmpFilename.Replace(".tmp", ".pdf")
 
             Dim sanity As String
             Dim di As DocumentInfo = doc.Info
@@ -104,7 +105,8 @@ Partial Public Class TipPDFReport
             If TipModel.TipReportsFromProfile = False AndAlso clspnwmodel.GetPnWOpt("misc", "printoptions") Then
 
                 Dim options As PNWDocument = New PNWDocument("")
-                Dim tempoptionsPDFfile As String = Path.GetTempFileName & ".pdf"
+                Dim tempoptionsTmp As String = Path.GetTempFileName
+                Dim tempoptionsPDFfile As String = tempoptionsTmp & ".pdf"
                 options.Render(tempoptionsPDFfile)
 
                 ' Both files are opened in Import mode because PDFsharp only lets pages be added
@@ -126,6 +128,8 @@ Partial Public Class TipPDFReport
                 ' or the plain report otherwise.
                 sanity = Filename + ".options.pdf"
                 newdoc.Save(sanity)
+                File.Delete(tempoptionsPDFfile)
+                File.Delete(tempoptionsTmp)
             Else
                 sanity = Filename
             End If
@@ -133,6 +137,9 @@ Partial Public Class TipPDFReport
 
             ' The overwrite flag replaces any existing file at PDFFilename.
             System.IO.File.Copy(sanity, PDFFilename, True)
+            File.Delete(sanity)
+            File.Delete(Filename)
+            File.Delete(tmpFilename)
 
             Return True
 
@@ -281,10 +288,10 @@ Partial Public Class TipPDFReport
                                 keepitup = True
                                 ctr += 1
                             Else
-                                keepitup = False
+                                joint(ic + 1) = ""
 
 
-                                Exit For
+                                Continue For
                             End If
                         Catch ex As Exception
 
@@ -310,6 +317,9 @@ Partial Public Class TipPDFReport
                     For i = 0 To keys1.Count - 1
                         Dim keepitup As Boolean = False
                         joint(0) = legaend1(i)
+                        For j = 1 To jj
+                            joint(j) = ""
+                        Next
                         For ic = 0 To TipModel.ResultsAll.Count - 1
                             Try
                                 nowind1 = TipModel.ResultsAll(TipModel.ResultsAll.Keys(ic))
