@@ -81,7 +81,7 @@ Partial Public Class MainWPF
                 row = New RowDefinition
                 LSgrid.RowDefinitions.Add(row)
                 For c As Int16 = 0 To 1
-                    If r + c < dict.Count - 1 Then
+                    If r + c < dict.Count Then
                         lbl = New Label
                         lbl.Content = dict.Keys(r + c)
                         txt = New TextBox
@@ -152,6 +152,11 @@ Partial Public Class MainWPF
     End Sub
     Private Sub tmr_tick()
         If Globals.PoleStrengthClose Then Close()
+    End Sub
+
+    Private Sub MainWPF_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+        tmr.Stop()
+        RemoveHandler tmr.Tick, AddressOf tmr_tick
     End Sub
 
     ''' <summary>
