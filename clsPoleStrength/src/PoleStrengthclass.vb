@@ -901,6 +901,7 @@ Public Class PoleStrengthclass
                 bm = New System.Drawing.Bitmap(My.Resources.logo30mm600dpi)
                 Dim sfname As String = System.IO.Path.GetTempFileName & ".png"
                 bm.Save(sfname, System.Drawing.Imaging.ImageFormat.Png)
+                bm.Dispose()
                 Dim pic As MigraDoc.DocumentObjectModel.Shapes.Image = par.AddImage(sfname)
                 pic.LockAspectRatio = True
                 pic.Height = "15mm"
@@ -1013,6 +1014,7 @@ Public Class PoleStrengthclass
                     sd2(2) = "Side"
                 End If
                 bm.Save(s, System.Drawing.Imaging.ImageFormat.Png)
+                bm.Dispose()
 
                 tbl = .AddTable
                 tbl.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(2)
