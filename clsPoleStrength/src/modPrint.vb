@@ -17,6 +17,7 @@ Module PoleReport
     Private isLS As Boolean
     Private aForm As frmMain
     Private sVers As String
+    Private tmpFiles As New System.Collections.Generic.List(Of String)
 
     ''' <summary>
     ''' When Filenm is empty, the PDF goes to a temporary path and opens in the default viewer.
@@ -34,7 +35,9 @@ Module PoleReport
             Else
                 ' GetTempFileName creates an empty file. Appending ".pdf" gives a second path with
                 ' an extension the shell can open.
-                FileName = Path.GetTempFileName & ".pdf"
+                Dim sTmp As String = Path.GetTempFileName
+                tmpFiles.Add(sTmp)
+                FileName = sTmp & ".pdf"
             End If
 
             ' AddContent reads these fields, so they must be set before it is called.
@@ -65,6 +68,14 @@ Module PoleReport
             If Filenm = "" Then Process.Start(FileName)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "Print report")
+        Finally
+            For Each f As String In tmpFiles
+                Try
+                    File.Delete(f)
+                Catch
+                End Try
+            Next
+            tmpFiles.Clear()
         End Try
     End Sub
 
@@ -98,8 +109,12 @@ Module PoleReport
                 Dim bmp As New Bitmap(My.Resources.logo30mm600dpi)
                 ' AddImage takes a file path, so the resource bitmap is written to a temporary PNG
                 ' first.
-                Dim Filnm As String = Path.GetTempFileName & ".png"
+                Dim Filnm As String = Path.GetTempFileName
+                tmpFiles.Add(Filnm)
+                Filnm &= ".png"
+                tmpFiles.Add(Filnm)
                 bmp.Save(Filnm, System.Drawing.Imaging.ImageFormat.Png)
+                bmp.Dispose()
                 Dim img As Shapes.Image = paraHead.AddImage(Filnm)
                 img.LockAspectRatio = True
                 img.Height = "15mm"
@@ -185,7 +200,10 @@ Module PoleReport
                 .AddParagraph("", "Title")
                 ' The section picture needs a new path. The footer image refers to the logo file
                 ' by path, and that file is read when the document is rendered.
-                Filnm = Path.GetTempFileName & ".png"
+                Filnm = Path.GetTempFileName
+                tmpFiles.Add(Filnm)
+                Filnm &= ".png"
+                tmpFiles.Add(Filnm)
 
                 ' Indexes 1 to 5 feed rows 1 to 5 of the results table. Index 0 is unused. Entries
                 ' left empty produce blank rows.
@@ -243,6 +261,7 @@ Module PoleReport
 
 
                 bmp.Save(Filnm, System.Drawing.Imaging.ImageFormat.Png)
+                bmp.Dispose()
 
                 ' Column widths add up to 18cm, which exactly fills A4 (21cm) less the 2cm and 1cm
                 ' margins. Column 3 is a spacer between the load results and the section details.
