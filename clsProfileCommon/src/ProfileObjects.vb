@@ -221,6 +221,7 @@ Public Module ProfileObjects
                 Next
                 Return 0
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
                 Return 0
             End Try
         End Function
