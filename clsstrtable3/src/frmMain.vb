@@ -145,6 +145,7 @@ Public Class frmMain
                   If t_rs(point2).Contains("*") Then
                     epp = point2
                     t_rs(point2) = t_rs(point2).Replace("*", "")
+                    t_rs(point2) = t_rs(point2).Replace("!", "")
                     Exit For
                   End If
                 Next
