@@ -15,7 +15,8 @@ Partial Public Class DBUI
     Dim dsTables As New DataSet
 
     ''' <summary>
-    ''' Set by unlocking or by writing back attachment points and cleared on every table change.
+    ''' Set by unlocking or by writing back attachment points and cleared on a table change when
+    ''' no changes are pending.
     ''' Window_Closing offers a save only when this is set.
     ''' </summary>
     Dim HasBeenUnlocked As Boolean
@@ -120,10 +121,9 @@ Partial Public Class DBUI
             pfolder = pfolder & "\pnwdata-custom-poles.xml"
             If File.Exists(pfolder) Then
                 Dim ds As New DataSet
-                Dim xmlFile As XmlReader
-                xmlFile = XmlReader.Create(pfolder, New XmlReaderSettings())
-                ds.ReadXml(xmlFile)
-                xmlFile.Close()
+                Using xmlFile As XmlReader = XmlReader.Create(pfolder, New XmlReaderSettings())
+                    ds.ReadXml(xmlFile)
+                End Using
 
                 ' Only a poles-temp table that has rows is offered. A file without a poles-temp
                 ' table makes this lookup Nothing and ends in the catch.
@@ -199,6 +199,7 @@ Partial Public Class DBUI
                 ' previous table would shift that match.
                 grdTables.Columns.Clear()
 
+                dsTables.Tables.Item(Tbls2(TableDisplaying)).DefaultView.RowFilter = ""
                 grdTables.DataContext = dsTables.Tables.Item(Tbls2(TableDisplaying))
 
                 grdTables.AutoGenerateColumns = True
@@ -206,9 +207,9 @@ Partial Public Class DBUI
                 grdTables.IsReadOnly = True
                 grdTables.CanUserDeleteRows = False
                 grdTables.CanUserAddRows = False
-                ' Every table change relocks the grid and clears HasBeenUnlocked, which
-                ' Window_Closing checks before offering a save.
-                HasBeenUnlocked = False
+                ' Every table change relocks the grid and, unless changes are pending, clears
+                ' HasBeenUnlocked, which Window_Closing checks before offering a save.
+                If Not dsTables.HasChanges Then HasBeenUnlocked = False
 
                 SetColumnHeadersEtc(TableDisplaying)
 
@@ -738,7 +739,7 @@ Partial Public Class DBUI
                         ' obtain details of the current construction
 
                         Dim frm As New BririRex.frmConstructions
-                        frm.IsUnlocked = HasBeenUnlocked
+                        frm.IsUnlocked = Not grdTables.IsReadOnly
 
                         ' check it isn't a blank row
                         If Not IsDBNull(objButton("code")) AndAlso objButton("code").ToString.Length > 0 Then
@@ -767,8 +768,7 @@ Partial Public Class DBUI
                             ' transfer back to row
                             objButton("attachHt") = parts(1)
                             objButton("attachOutreach") = parts(0)
-                            ' Setting the flag makes Window_Closing offer a save even if the grid
-                            ' itself was never unlocked.
+                            ' Setting the flag makes Window_Closing offer a save for this change.
                             HasBeenUnlocked = True
 
                         End If
@@ -809,8 +809,8 @@ Partial Public Class DBUI
     End Sub
     Private Function GetGridDV() As DataView
         Dim dv As New DataView
-        ' An unfiltered grid holds a DataTable, and ApplyFilter also stores a DataTable. A second
-        ' search therefore filters rows that are already filtered.
+        ' The grid holds a DataTable whether filtered or not. ApplyFilter combines a second
+        ' search with the filter already applied, so it filters rows that are already filtered.
         If TypeOf grdTables.DataContext Is DataTable Then
             dv.Table = grdTables.DataContext
         Else
@@ -822,16 +822,23 @@ Partial Public Class DBUI
         Try
             ' A Nothing filter leaves the grid as it is.
             If Not IsNothing(FilterString) Then
-                ' "clear" is the value btnClearFilter_Click sends, and it restores the table from
-                ' dsTables. A filter string reading "clear" in any case is treated the same way.
+                ' "clear" is the value btnClearFilter_Click sends, and it removes the filter from
+                ' the table in dsTables. A filter string reading "clear" in any case is treated the
+                ' same way.
+                Dim dt As DataTable = dsTables.Tables.Item(Tbls2(TableDisplaying))
                 If FilterString = "clear" Then
-                    grdTables.DataContext = dsTables.Tables.Item(Tbls2(TableDisplaying))
+                    dt.DefaultView.RowFilter = ""
                 Else
-                    dv.RowFilter = FilterString
-                    ' ToTable copies the matching rows into a new table that is not part of
-                    ' dsTables.
-                    grdTables.DataContext = dv.ToTable
+                    ' The default view of the table in dsTables is filtered, so edits in the grid
+                    ' stay in dsTables.
+                    If dt.DefaultView.RowFilter <> "" Then FilterString = "(" & dt.DefaultView.RowFilter & ") AND (" & FilterString & ")"
+                    dt.DefaultView.RowFilter = FilterString
                 End If
+                ' Clear also removes the Attachments column, and resetting the source makes the
+                ' grid regenerate its columns.
+                grdTables.Columns.Clear()
+                grdTables.DataContext = Nothing
+                grdTables.DataContext = dt
                 ' The new source regenerates columns with raw names, so headers and hidden columns
                 ' must be applied again.
                 SetColumnHeadersEtc(TableDisplaying)
