@@ -71,7 +71,7 @@ Partial Public Class GroundForm
                     Case "easting", "northing"
                         ' In type 1 easting and northing are derived from chainage on every row
                         ' change.
-                        col.IsReadOnly = True
+                        col.IsReadOnly = clsProfileCommon.ProfileCommon.gndType <> 2
                     Case Else
 
                 End Select
@@ -128,5 +128,7 @@ Partial Public Class GroundForm
     ''' </summary>
     Private Sub GroundForm_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         HasBeenClosed = True
+        RemoveHandler dt_ground.RowChanged, AddressOf GndRowChanged
+        RemoveHandler dt_ground.RowDeleted, AddressOf DeletedRow
     End Sub
 End Class
