@@ -116,9 +116,12 @@ Public Class Start_WPF
     Private Sub DataDirectoryLocation()
         Try
             Dim apPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\SylaVia\polesnwires"
-            Dim tr As New IO.StreamReader(apPath & "\" & "pnw.ini")
-            Dim s As String = tr.ReadToEnd
-            tr.Close()
+            Dim s As String = ""
+            If IO.File.Exists(apPath & "\" & "pnw.ini") Then
+                Dim tr As New IO.StreamReader(apPath & "\" & "pnw.ini")
+                s = tr.ReadToEnd
+                tr.Close()
+            End If
             If s.Contains("datadirectory") Then
                 Dim ss As String = s.Substring(s.IndexOf("datadirectory"))
                 ' Takes the text between the second and third double quote after "datadirectory",
