@@ -23,7 +23,7 @@ Public Class StringingTables
     End Sub
     Private Sub ShowWindow()
         Try
-            Dim StrungTables As New frmStrTables
+            Using StrungTables As New frmStrTables
             StrungTables.InitialFileName = DefFile
             ' Cleared before each dialog so a value left by an earlier session does not carry into
             ' this one.
@@ -31,6 +31,7 @@ Public Class StringingTables
             ' ShowDialog is modal, so neither constructor returns until the user closes the
             ' stringing tables form.
             StrungTables.ShowDialog()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly().GetName().Name & ":" & Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
