@@ -312,14 +312,20 @@ Public Class frmStrTables
                 sPrnt = sPrnt & vbCrLf & vbCrLf & lblUnits2.Text
                 ' The table is first written as CSV text, then converted to the spreadsheet path
                 ' entered in txtSave2.
-                Dim sf As String = System.IO.Path.GetTempFileName & ".csv"
-                Dim sw As New System.IO.StreamWriter(sf)
-                sw.WriteLine(sPrnt)
-                sw.Close()
+                Dim sTmp As String = System.IO.Path.GetTempFileName
+                Dim sf As String = sTmp & ".csv"
+                Try
+                    Using sw As New System.IO.StreamWriter(sf)
+                        sw.WriteLine(sPrnt)
+                    End Using
 
-                Dim oC2X As New clsCSV2XLS(False, False)
-                oC2X.Convert(sf, txtSave2.Text)
-                MsgBox("File saved", MsgBoxStyle.Information, "Stringing tables")
+                    Dim oC2X As New clsCSV2XLS(False, False)
+                    oC2X.Convert(sf, txtSave2.Text)
+                    MsgBox("File saved", MsgBoxStyle.Information, "Stringing tables")
+                Finally
+                    System.IO.File.Delete(sf)
+                    System.IO.File.Delete(sTmp)
+                End Try
             Else
                 MsgBox("Error in entries. Correct and try again.", MsgBoxStyle.Information, "Stringing tables")
             End If
@@ -351,14 +357,15 @@ Public Class frmStrTables
     End Function
     Private Function Validat() As Boolean
         Try
-            ' These boxes must parse as Single. The code, tension and save-path boxes only need to
-            ' be non-empty.
+            ' These boxes must parse as Single. The code, tension and save-path boxes must be
+            ' non-empty, and the tension must also be numeric.
             For Each t As clsxTextBox In {txtMin, txtMax, txtLenInc, txtminTemp, txtMAxTemp, txtIncTemp, txtStdTemp}
                 If t.ValidSingle = False Then Return False
             Next
             For Each t As TextBox In {txtCode, txtTens, txtSave}
                 If t.Text.Length = 0 Then Return False
             Next
+            If Not IsNumeric(txtTens.Text) Then Return False
             Return True
         Catch ex As Exception
             Return True
