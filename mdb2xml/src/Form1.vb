@@ -65,7 +65,7 @@ Public Class Form1
                                     col2.Unique = True
                                     col2.AllowDBNull = False
                                 Case Else
-                                    If Single.TryParse(ds1.Tables(0).Rows(1)(col2.ColumnName).ToString, good) Then
+                                    If ds1.Tables(0).Rows.Count > 1 AndAlso Single.TryParse(ds1.Tables(0).Rows(1)(col2.ColumnName).ToString, good) Then
                                     End If
                             End Select
                             t1.Columns.Add(col2)
@@ -231,6 +231,7 @@ Public Class Form1
             dataSet.WriteXml(TextBox3.Text, XmlWriteMode.WriteSchema)
             MsgBox("Process has finished", MsgBoxStyle.Information, "Migrate")
         Catch ex As Exception
+            If cn IsNot Nothing Then cn.Close()
             MsgBox("An error has occurred" & vbCrLf & "table: " & tableName & ", field: " & If(col Is Nothing, "", col.ColumnName) & ", " & If(dr1 Is Nothing, "", dr1("code")) & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Migrate")
         End Try
 
