@@ -361,13 +361,13 @@ Public Class ChartReports
         Dim tmpImagePath As String
 
         Try
-            Dim LImage As System.Drawing.Bitmap
-            LImage = clsScreenUtilities.ControlToImage(Mychart, 200, 200)
+            Using LImage As System.Drawing.Bitmap = clsScreenUtilities.ControlToImage(Mychart, 200, 200)
 
-            tmpImagePath = System.IO.Path.GetTempFileName() + ".png"
+            tmpImagePath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName() + ".png")
             LImage.Save(tmpImagePath, System.Drawing.Imaging.ImageFormat.Png)
             ' The .png extension lets the shell open the image in the default viewer.
             System.Diagnostics.Process.Start(tmpImagePath)
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Assembly.GetCallingAssembly.GetName.Name & ":" & System.Reflection.MethodBase.GetCurrentMethod.Name)
