@@ -64,7 +64,7 @@ Public Class DistBelowTip
     End Sub
     Private Sub Grd1_CellEditEnding(sender As Object, e As DataGridCellEditEndingEventArgs)
         Try
-            If IsNothing(e) = False Then
+            If IsNothing(e) = False AndAlso e.EditAction = DataGridEditAction.Commit Then
                 Dim r As DataRow = e.Row.Item.row
                 Dim NewValue As Single = Convert.ToSingle(CType(e.EditingElement, TextBox).Text)
                 ' SortMemberPath matches the column name, so each edit recalculates the other
