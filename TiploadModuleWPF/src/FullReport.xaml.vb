@@ -99,7 +99,7 @@ Public Class FullReport
 				' Option Compare Text makes this name match ignore case.
 				If sLoadName = cmbLoads.Text Then
 					sg1 = clsPnWModel.GetPnWOpt("loading" & i.ToString, "windcond")
-					Call SetupGridAll(sg1)
+					Call SetupGridAll(Math.Sign(sg1))
 					Call SetupGridCCTs(sLoadName)
 					Exit For
 				End If
