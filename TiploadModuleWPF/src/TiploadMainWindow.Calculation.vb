@@ -62,6 +62,7 @@ Partial Public Class TiploadMainWindow
             End If
             Return CalcResults
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
             Return Nothing
         End Try
     End Function
@@ -307,7 +308,7 @@ Partial Public Class TiploadMainWindow
     Private Sub cmbPoleType_MouseEnter(sender As Object, e As MouseEventArgs)
         ' Records the height before the pole type changes, so the difference can be applied once
         ' the new type is chosen.
-        If txtHt.Text <> "" Then ClsModel.OldHt = txtHt.Text
+        If txtHt.Text <> "" Then ClsModel.OldHt = api.Convft2m(txtHt.ToSingle)
     End Sub
     Private Sub cmbPoleType_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         Try
