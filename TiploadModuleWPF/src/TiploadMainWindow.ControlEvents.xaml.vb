@@ -78,9 +78,8 @@ Partial Public Class TiploadMainWindow
         Try
             Dim args As IList = e.AddedItems
             ' Option Compare Text makes this match case-insensitive. If the selection is cleared,
-            ' AddedItems is empty, and the exception from args(0) is caught and shown in the
-            ' message box.
-            If args(0) = "Field Data" Then 'set the value to the value obtained from the field data 
+            ' AddedItems is empty and nothing is done.
+            If args.Count > 0 AndAlso args(0) = "Field Data" Then 'set the value to the value obtained from the field data 
                 ' This is late bound under Option Strict Off. The sender's DataContext must expose
                 ' a Row, so the combo has to sit in a grid bound to DataRow views.
                 Dim row As DataRow = sender.datacontext.row
