@@ -43,13 +43,14 @@ Partial Public Class TiploadMainWindow
     Private Sub DoubleClickInTensvalue()
         Try
             If UsingStressStrainModule Then
-                Dim aDataRow As DataRow = Me.GridCCTs.CurrentItem
+                Dim aDataRow As DataRow = CType(Me.GridCCTs.CurrentItem, DataRowView).Row
                 Dim ID As String
 
                 ' Option Compare Text makes string comparisons in this file case-insensitive. This
                 ' also applies to the file extension cases in TxtFileName_TextChanged.
                 If IsDBNull(aDataRow.Item("circuit id")) OrElse aDataRow.Item("circuit id") = "" Then
                     ID = InputBox("Enter a unique ID for this circuit", "ID", "")
+                    If ID <> "" Then aDataRow.Item("circuit id") = ID
                 Else
                     ID = aDataRow.Item("circuit id")
                 End If
@@ -477,9 +478,17 @@ Partial Public Class TiploadMainWindow
                         Dim clspdfThumbNail As New PDFthumbnail.PDFthumbnail
                         ' GetTempFileName creates an empty temp file. The thumbnail is written to
                         ' that name with ".jpg" appended, which is a separate file.
-                        Dim outfilename As String = Path.GetTempFileName & ".jpg"
+                        Dim tempName As String = Path.GetTempFileName
+                        Dim outfilename As String = tempName & ".jpg"
+                        File.Delete(tempName)
                         clspdfThumbNail.PDFThumbnail(s, outfilename)
-                        imgFile.Source = New System.Windows.Media.Imaging.BitmapImage(New Uri(outfilename, System.UriKind.Absolute))
+                        Dim bmp As New System.Windows.Media.Imaging.BitmapImage
+                        bmp.BeginInit()
+                        bmp.CacheOption = System.Windows.Media.Imaging.BitmapCacheOption.OnLoad
+                        bmp.UriSource = New Uri(outfilename, System.UriKind.Absolute)
+                        bmp.EndInit()
+                        imgFile.Source = bmp
+                        File.Delete(outfilename)
 
                     Case Else   'None of the above: a non-picture file
                 End Select
@@ -494,9 +503,11 @@ Partial Public Class TiploadMainWindow
     Private Sub ImgFile_MouseUp(sender As Object, e As MouseButtonEventArgs) Handles imgFile.MouseUp
 
         Try
-            If File.Exists(txtFileName.Text) Then
+            Dim s As String = txtFileName.Text
+            If ClsModel.collImages.Contains(s) Then s = ClsModel.collImages(s)
+            If File.Exists(s) Then
                 ' The file opens in whatever program the shell associates with it.
-                System.Diagnostics.Process.Start(txtFileName.Text)
+                System.Diagnostics.Process.Start(s)
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Assembly.GetCallingAssembly.GetName.Name & ":" & System.Reflection.MethodBase.GetCurrentMethod.Name)
