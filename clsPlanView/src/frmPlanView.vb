@@ -87,8 +87,8 @@ Public Class frmPlanView
 
     End Sub
 
-    Private Sub frmplanview_Leave(sender As Object, e As EventArgs) Handles Me.Leave
-        ' The drawing and window are recreated by the next Load.
+    Private Sub frmplanview_Leave(sender As Object, e As EventArgs) Handles Me.FormClosed
+        ' The drawing and window are released when the form closes.
         DeleteDrawing(hLcDrw2)
         DeleteWindow(hLcWnd2)
     End Sub
@@ -615,10 +615,10 @@ Public Class frmPlanView
                         DXFout.InsertHeaders() : DXFout.CreateLayersforEachSegment()
                         DrawPic()
                     End If
-                    ' Reset after DrawPic so later redraws go only to the screen. DrawPic has
-                    ' already closed the file.
-                    DXFout.DoDXF = False
                 End If
+                ' Reset after DrawPic so later redraws go only to the screen. DrawPic has
+                ' already closed the file.
+                DXFout.DoDXF = False
             End With
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodBase.GetCurrentMethod.Name)
