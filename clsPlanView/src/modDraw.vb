@@ -20,7 +20,7 @@ Module modDraw
 
     ''' <summary>
     ''' Draws a circle, a label and a hover note for each pole in dt_profpoles, plus a two-sided
-    ''' cross-arm for poles that have construction rows. dt_constr must be loaded first.
+    ''' cross-arm for poles that have construction rows and a neighbouring pole. dt_constr must be loaded first.
     ''' </summary>
     Friend Sub DrawPoles()
         Try
@@ -87,7 +87,7 @@ Module modDraw
 
                     ConnPole = dt_constr.Select(stFilter)
 
-                    If ConnPole.Count > 0 Then
+                    If ConnPole.Count > 0 AndAlso dt_profpoles.Rows.Count > 1 Then
                         Dim r As Integer
                         ' The direction comes from the next pole, or from the previous one for the
                         ' last row.
