@@ -621,6 +621,7 @@ Public Class frmPlanView
                 DXFout.DoDXF = False
             End With
         Catch ex As Exception
+            DXFout.DoDXF = False
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
 

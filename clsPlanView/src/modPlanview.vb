@@ -106,6 +106,8 @@ Friend Class SavetoDXF
             OutF.WriteLine("ENTITIES")
 
         Catch exs As Exception
+            OutF.Close()
+            Throw
         End Try
     End Sub
 End Class
