@@ -30,6 +30,7 @@ Public Class frmBatchTip
     Dim doc1 As New Document
     Dim sec1 As New Section
     Dim tbl As Table
+    Dim logoFile As String = ""
     Sub New(ByRef TheAPI As clspnwmodel)
 
         ' This call is required by the designer.
@@ -153,6 +154,7 @@ Public Class frmBatchTip
                 ' This lets a Cancel click run between poles, so rwcnt can change before the wire
                 ' rows are read.
                 Application.DoEvents() 'yield
+                If rwcnt >= 32000 Then Throw New OperationCanceledException()
                 tTipTable.Clear() 'clear out the tipload table
                 'populate the pole data structure
                 With Polea
@@ -313,6 +315,7 @@ Public Class frmBatchTip
             MsgBox("Finished " & rws.Count.ToString & " poles", vbInformation, "Batch tiploads")
         Catch ex As Exception
             Try : sw.Close() : Catch : End Try
+            DeleteLogoFile()
             If rwcnt < 32000 Then
                 MsgBox(ex.Message, vbInformation, MethodBase.GetCurrentMethod.Name)
             Else
@@ -372,14 +375,15 @@ Public Class frmBatchTip
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         ' Cancelling works by pushing the row counter past any row the sheet range can return (at
-        ' most 20000), while staying under the Short limit of 32767. The Do While in btnGo_Click
-        ' then ends, and its Catch treats a counter of 32000 or more as a cancel rather than an
-        ' error.
+        ' most 20000), while staying under the Short limit of 32767. btnGo_Click checks it after
+        ' each yield and throws, and its Catch treats a counter of 32000 or more as a cancel
+        ' rather than an error.
         rwcnt = 32000
     End Sub
 
     Private Sub StartPrintout()
         Try
+            doc1 = New Document
             With doc1.Info
                 .Author = "SylaVia"
                 .Title = "Batch Tipload Report"
@@ -403,9 +407,13 @@ Public Class frmBatchTip
                 'logo
                 Dim bmp As New Bitmap(My.Resources.logo30mm600dpi)
                 'temp file to store logo
-                Dim fileName As String = System.IO.Path.GetTempFileName() & ".png"
+                Dim tmpName As String = System.IO.Path.GetTempFileName()
+                Dim fileName As String = tmpName & ".png"
                 'save logo to temp file
                 bmp.Save(fileName, System.Drawing.Imaging.ImageFormat.Png)
+                bmp.Dispose()
+                Try : File.Delete(tmpName) : Catch : End Try
+                logoFile = fileName
                 ' MigraDoc adds images by file path, so the logo resource is first written to a
                 ' temp PNG.
                 Dim temppic1 = par1.AddImage(fileName)
@@ -456,7 +464,17 @@ Public Class frmBatchTip
             Process.Start(aFile)
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, "Print report")
+        Finally
+            DeleteLogoFile()
         End Try
+    End Sub
+
+    Private Sub DeleteLogoFile()
+        Try
+            If logoFile <> "" Then File.Delete(logoFile)
+        Catch
+        End Try
+        logoFile = ""
     End Sub
     ''' <summary>
     ''' An empty file name writes nothing. Otherwise this writes pole attributes, both stays, and
