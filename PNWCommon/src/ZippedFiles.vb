@@ -47,7 +47,7 @@ Public Class ZippedFiles
             i += 1
             Dim definfo As String = Path.GetTempFileName + ".txt"
             i += 1
-            Dim writer As New StreamWriter(definfo)
+            Using writer As New StreamWriter(definfo)
             i += 1
             writer.WriteLine(FileVerInfo())
             writer.WriteLine("")
@@ -60,6 +60,7 @@ Public Class ZippedFiles
             ' The writer must be closed before the copy, or buffered text may be missing from the
             ' copied file.
             writer.Close()
+            End Using
             i += 1
             File.Copy(definfo, DirectoryToUse & "\" & Path.GetFileName(definfo))
             i += 1
