@@ -148,8 +148,8 @@ Public Class GroundImport
                             Dim adjConstrs As String
                             Dim plnumStr As String
                             Try
-                                adjEasting = CType(row(5), Single)
-                                adjNorthing = CType(row(6), Single)
+                                adjEasting = If(row(5).ToString.Trim = "", 0, CType(row(5), Single))
+                                adjNorthing = If(row(6).ToString.Trim = "", 0, CType(row(6), Single))
                                 adjStrOrient = CType(row(7), Single)
                             Catch ex As Exception
                             End Try
@@ -237,6 +237,7 @@ Public Class GroundImport
                                     PutInSegment(Conductor1, NumCond, Tens, TensType, ConditionsList, CondCnt, attachDetails, c, constrsList, descrList)
                                 End If
                             End If
+skipped1:
                             Conductor1 = _newRow(0).ToString.Trim
                             NumCond = _newRow(1)
 
@@ -264,10 +265,9 @@ Public Class GroundImport
                             ' gives 2.
                             CondCnt = UBound(PoleStrA)
                             attachDetails = _newRow(6) & ""
-                            c = 0
+                            c = UBound(Split(attachDetails, ","))
                             descrList = (_newRow(7) & "").ToString.Trim
                             constrsList = _newRow(8) & ""
-skipped1:
                         Else  ' part of strainsect
                             ' Continuation rows add a pole only when column 6 is non-blank.
                             ' Columns 7 and 8 are appended at the same time, so all three lists
@@ -284,8 +284,8 @@ skipped1:
                         End If
 
                         ' The last sheet row flushes the open section after that row has been
-                        ' appended. If the last row is a header, its section has a single pole and
-                        ' is rejected.
+                        ' appended. If the last row is a header, its section holds only the poles
+                        ' listed in that row's column 6.
                         If i = numconds - 1 Then ''===add last one to DB
                             J = 0
                             'first add details of previous segment
