@@ -22,10 +22,9 @@ Public Class clsModelAttHts
                 _drins.Item("pole id") = _dr.Item("id")
                 _drins.Item("chainage") = _dr.Item("distance")
                 ' Highest first, so Circuit 1 holds the top height; include must be Boolean.
-                Dim __dr() As DataRow = dt_attPts.Select("id='" & _dr.Item("id") & "' AND include", "attht DESC")  'get correct attpts for this pole
-                For _ic As Int16 = 0 To (__dr.Length - 1)
-                    ' Only ten circuit columns exist; an eleventh point throws, skipping remaining
-                    ' poles.
+                Dim __dr() As DataRow = dt_attPts.Select("id='" & _dr.Item("id").ToString.Replace("'", "''") & "' AND include", "attht DESC")  'get correct attpts for this pole
+                For _ic As Int16 = 0 To CShort(Math.Min(__dr.Length, 10) - 1)
+                    ' Only ten circuit columns exist; points beyond the tenth are not shown.
                     _drins.Item("circuit " & (_ic + 1).ToString) = __dr(_ic).Item("attht") & " : " & __dr(_ic).Item("strsection")  'insert attheight
                 Next
                 dt.Rows.Add(_drins)
