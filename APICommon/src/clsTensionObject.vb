@@ -103,12 +103,12 @@ Partial Public Class clsTensionObject
             ' Multiplying by 1.0 makes the division Double before CSng. Example: 25 kN on a CBL of
             ' 80 kN gives 31.3 after rounding to one decimal.
             _PerCBL = CSng(Math.Round(1.0 * _StandardTension / aCond.CBL * 100, 1))
-            ' If kN2Table throws, the error is swallowed and the new _PerCBL stays paired with the
+            ' If kN2Table throws, _Table is cleared so the new _PerCBL is not paired with the
             ' old _Table.
             _Table = _themodel.kN2Table(_StandardTension, _Conductor)
 
         Catch ex As Exception
-
+            _Table = String.Empty
         End Try
     End Sub
 
