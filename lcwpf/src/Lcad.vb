@@ -21,7 +21,7 @@ Partial Module Lcad
     Function PropGetStr(ByVal hObject As IntPtr, ByVal idProp As Integer) As String
         Dim k As Integer = PropGetStr2(hObject, idProp)
         If k > 0 Then
-            Dim C(k) As Char
+            Dim C(k - 1) As Char
             Dim iChar As Integer
             Dim i As Integer
             k = k - 1
