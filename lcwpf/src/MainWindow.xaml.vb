@@ -57,7 +57,7 @@ Class MainWindow
             hLcWnd = CreateWindow(Handle, 775)
             WndResize(hLcWnd, 10, 30, Wfrm - 20, Hfrm - 60)
 
-            If _StartedOK = False Then Me.Close()
+            If _StartedOK = False Then Me.Close() : Exit Sub
 
             ' Maximizing raises SizeChanged, and WindowResize then lays out the CAD window, since
             ' hLcWnd is set by now.
