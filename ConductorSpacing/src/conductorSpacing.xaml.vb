@@ -79,7 +79,7 @@ Public Class conductorSpacing
                 .SagVertical = txtSagV.Text
             End With
         Catch ex As Exception
-            MsgBox(ex.Message, vbInformation + vbOKOnly, Reflection.Assembly.GetExecutingAssembly().GetName().Name & ":" & Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
         End Try
     End Sub
 
@@ -97,7 +97,7 @@ Public Class conductorSpacing
                 .Y1 = txtVer2.ToSingle
             End With
         Catch ex As Exception
-            MsgBox(ex.Message, vbInformation + vbOKOnly, Reflection.Assembly.GetExecutingAssembly().GetName().Name & ":" & Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
         End Try
     End Sub
 
@@ -240,7 +240,7 @@ Public Class conductorSpacing
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbInformation + vbOKOnly, Reflection.Assembly.GetExecutingAssembly().GetName().Name & ":" & Reflection.MethodBase.GetCurrentMethod().Name)
         End Try
     End Sub
 
@@ -250,10 +250,11 @@ Public Class conductorSpacing
 
     Private Sub btnPrint_Click(sender As Object, e As RoutedEventArgs)
         Try
-            Dim bmp = clsScreenUtilities.ControlToImage(wnd1, 200, 200)
             Dim temp = System.IO.Path.GetTempFileName & ".png"
 
-            bmp.Save(temp, System.Drawing.Imaging.ImageFormat.Png)
+            Using bmp = clsScreenUtilities.ControlToImage(wnd1, 200, 200)
+                bmp.Save(temp, System.Drawing.Imaging.ImageFormat.Png)
+            End Using
 
             ' Opens the saved image with the program associated with .png files.
             Process.Start(temp)
