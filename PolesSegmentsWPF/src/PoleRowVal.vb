@@ -72,7 +72,7 @@ Public Class PoleRowVal
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly().GetName().Name + ":" + System.Reflection.MethodBase.GetCurrentMethod().Name)
-            Return Nothing
+            Return New ValidationResult(False, ex.Message)
         End Try
 
 
