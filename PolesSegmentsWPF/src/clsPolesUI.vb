@@ -308,7 +308,7 @@ Public Class clsPolesUI
                 Dim SavedXMLfile As XMLfilecontents = ExternalTiploads.Item(dr_CurrentPole("id"))
                 Dim s As String = SavedXMLfile.filecontents
                 outputStream = New MemoryStream
-                Dim writer As New StreamWriter(outputStream, Encoding.ASCII)
+                Dim writer As New StreamWriter(outputStream, New UTF8Encoding(False))
                 writer.Write(s)
                 writer.Flush()
 
@@ -409,7 +409,7 @@ Public Class clsPolesUI
         If rows.Count > 0 Then
             For Each rw As DataRow In rows
                 rw.BeginEdit()
-                rw("attht") = Math.Round(rw("attht") + HtDiff, 3)
+                If Not IsDBNull(rw("attht")) Then rw("attht") = Math.Round(rw("attht") + HtDiff, 3)
                 rw.EndEdit()
             Next
         End If
@@ -418,7 +418,7 @@ Public Class clsPolesUI
         If rows.Count > 0 Then
             For Each rw As DataRow In rows
                 rw.BeginEdit()
-                rw("attht") = Math.Round(rw("attht") + HtDiff, 3)
+                If Not IsDBNull(rw("attht")) Then rw("attht") = Math.Round(rw("attht") + HtDiff, 3)
                 rw.EndEdit()
             Next
         End If
