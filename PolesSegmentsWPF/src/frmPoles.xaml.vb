@@ -430,9 +430,17 @@ Public Class frmPoles
                     Dim pt As New PDFthumbnail.PDFthumbnail
                     ' GetTempFileName creates its own .tmp file. The thumbnail is written to that
                     ' name plus ".jpg", so each PDF preview gets a new path.
-                    Dim thumb As String = IO.Path.GetTempFileName & ".jpg"
+                    Dim tmp As String = IO.Path.GetTempFileName
+                    Dim thumb As String = tmp & ".jpg"
                     pt.PDFThumbnail(ps, thumb)
-                    picPhoto.Source = New BitmapImage(New Uri(thumb, UriKind.Absolute))
+                    Dim bi As New BitmapImage
+                    bi.BeginInit()
+                    bi.CacheOption = BitmapCacheOption.OnLoad
+                    bi.UriSource = New Uri(thumb, UriKind.Absolute)
+                    bi.EndInit()
+                    picPhoto.Source = bi
+                    IO.File.Delete(thumb)
+                    IO.File.Delete(tmp)
 
 
                 End If
@@ -506,7 +514,7 @@ Public Class frmPoles
 
             Select Case header
                 Case "ID"
-                    If id <> CleanInput(id) Then
+                    If val <> CleanInput(val) Then
                         MsgBox("Replace invalid characters in Pole ID", MsgBoxStyle.Information, "Pole ID")
                         e.Cancel = True
                     End If
@@ -544,7 +552,7 @@ Public Class frmPoles
                                     dr.Item("sunk") = 0
                                 End If
 
-                                AdjustAttHts(dr.Item("id"), dr.Item("heightag"))
+                                AdjustAttHts(dr.Item("id"), val)
                                 dgPoles.CommitEdit(DataGridEditingUnit.Row, True)
                             End If
 
@@ -575,6 +583,8 @@ Public Class frmPoles
                     AddHandler dgPoles.CellEditEnding, AddressOf dgPoles_CellEditEnding
             End Select
         Catch ex As Exception
+            RemoveHandler dgPoles.CellEditEnding, AddressOf dgPoles_CellEditEnding
+            AddHandler dgPoles.CellEditEnding, AddressOf dgPoles_CellEditEnding
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
 
         End Try
@@ -708,10 +718,11 @@ Public Class frmPoles
                     e.Handled = True
                 Else
 
-                    For Each row As Object In sender.selectedItems
+                    For Each row As Object In New System.Collections.ArrayList(CType(sender, DataGrid).SelectedItems)
                         Dim dr As DataRow = row.row
                         dt_constr.Rows.Remove(dr)
                     Next
+                    e.Handled = True
 
                 End If
             End If
@@ -857,7 +868,7 @@ Public Class frmPoles
                     End If
                 End If
                 ' IDoldValue is empty for new rows, so only existing poles go through RenamePole.
-                If clsUI.IDoldValue <> "" Then
+                If clsUI.IDoldValue <> "" AndAlso Not e.Cancel Then
                     If row.Item("id") <> clsUI.IDoldValue Then
 
                         Dim NewId As String = row.Item("id")
@@ -869,6 +880,8 @@ Public Class frmPoles
             End With
 
         Catch ex As Exception
+            RemoveHandler dgPoles.CellEditEnding, AddressOf dgPoles_CellEditEnding
+            AddHandler dgPoles.CellEditEnding, AddressOf dgPoles_CellEditEnding
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
             ' Any failure cancels the row commit.
             e.Cancel = True
