@@ -11,9 +11,9 @@ Public Module modTopo
                 End If
                 ' When wind-only is set and HasAloading is true, this returns the neutral 1.
                 If (windOnlySetting = False) OrElse (windOnlySetting And (HasAloading = False)) Then
-                    ' Offsets half a sector so sector 1 centres on north. Example: 90 gives 113.5,
-                    ' rounded to 114, then 114 \ 45 = 2, sector 3; 350 gives 9, wrapped to 1.
-                    Dim dirsect As Int16 = (CurrentWindDirection + 22.5 + 1) \ 45 + 1
+                    ' Offsets half a sector so sector 1 centres on north. Example: 90 gives 112.5,
+                    ' rounded to 112, then 112 \ 45 = 2, sector 3; 350 gives 9, wrapped to 1.
+                    Dim dirsect As Int16 = (CurrentWindDirection + 22.5) \ 45 + 1
                     If dirsect > 8 Then dirsect = dirsect - 8
                     Dim ltopomult As Single = PnWModel.clspnwmodel.GetPnWOpt("topomult", dirsect.ToString, 1.0!)
                     Return ltopomult
