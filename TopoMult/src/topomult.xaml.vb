@@ -188,12 +188,15 @@ Public Class topomult
     End Sub
     Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
-            Dim ImageOfScreen As System.Drawing.Bitmap = PnWModel.clsScreenUtilities.ControlToImage(canvas1, 200, 200)
-            ' The .png suffix lets Process.Start open the picture with the program registered for
-            ' PNG files.
-            Dim tempFileName As String = System.IO.Path.GetTempFileName & ".png"
-            ImageOfScreen.Save(tempFileName, System.Drawing.Imaging.ImageFormat.Png)
-            Diagnostics.Process.Start(tempFileName)
+            Using ImageOfScreen As System.Drawing.Bitmap = PnWModel.clsScreenUtilities.ControlToImage(canvas1, 200, 200)
+                ' The .png suffix lets Process.Start open the picture with the program registered for
+                ' PNG files.
+                Dim emptyTempFile As String = System.IO.Path.GetTempFileName
+                Dim tempFileName As String = emptyTempFile & ".png"
+                ImageOfScreen.Save(tempFileName, System.Drawing.Imaging.ImageFormat.Png)
+                System.IO.File.Delete(emptyTempFile)
+                Diagnostics.Process.Start(tempFileName)
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName().Name & ":" & System.Reflection.MethodBase.GetCurrentMethod.Name)
