@@ -8,8 +8,8 @@ Class MainWindow
         Try
             If cl.ContainsKey("password") Then
                 cl.Remove("password")
-                cl.Add("password", txt1.Text)
             End If
+            cl.Add("password", txt1.Text)
             sw = New IO.StreamWriter(resfile, False)
             Dim line = ""
             For i As Short = 0 To cl.Count - 1
@@ -42,7 +42,7 @@ Class MainWindow
                 Dim lines As String() = Split(pw, vbCrLf)
                 For Each line As String In lines
                     If line.Length > 0 Then
-                        Dim pair As String() = line.Split("=")
+                        Dim pair As String() = line.Split(New Char() {"="c}, 2)
                         cl.Add(pair(0), pair(1))
                     End If
                 Next
