@@ -31,19 +31,21 @@ Public Class Props
             sql.CloseConnection()
             Return pw
         Catch ex As Exception
+            Throw
         End Try
     End Function
     Private Function GetPasswordFromLocalFile()
         resfile = IO.Path.GetDirectoryName(mDBpath) & "\dbpassword.res"
         If IO.File.Exists(resfile) Then
             cl.Clear()
-            Dim sr As New IO.StreamReader(resfile)
-            Dim pw As String = Decrypt(sr.ReadToEnd)
-            sr.Close()
+            Dim pw As String
+            Using sr As New IO.StreamReader(resfile)
+                pw = Decrypt(sr.ReadToEnd)
+            End Using
             Dim lines As String() = Split(pw, vbCrLf)
             For Each line As String In lines
                 If line.Length > 0 Then
-                    Dim pair As String() = line.Split("=")
+                    Dim pair As String() = line.Split(New Char() {"="c}, 2)
                     cl.Add(pair(0), pair(1))
                 End If
             Next
