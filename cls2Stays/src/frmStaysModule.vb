@@ -382,6 +382,7 @@ Public Class frmStaysModule
             ' GetTempFileName creates a unique .tmp file. The .pdf path derived from it is the
             ' file Render writes.
             Dim RepFileString As String = IO.Path.GetTempFileName()
+            IO.File.Delete(RepFileString)
             RepFileString = RepFileString.Replace(".tmp", ".pdf")
 
             Dim s0 As New Section("Stay report")
@@ -444,6 +445,7 @@ Public Class frmStaysModule
             Dim myD As New PNWDocument(True, "")
 
             Dim RepFileString As String = IO.Path.GetTempFileName()
+            IO.File.Delete(RepFileString)
             RepFileString = RepFileString.Replace(".tmp", ".pdf")
 
             Dim s0 As New Section("Stay report")
@@ -495,6 +497,7 @@ Public Class frmStaysModule
             Dim myD As New PNWDocument(True, "")
 
             Dim RepFileString As String = IO.Path.GetTempFileName()
+            IO.File.Delete(RepFileString)
             RepFileString = RepFileString.Replace(".tmp", ".pdf")
 
             Dim s0 As New Section("Stay report")
@@ -604,7 +607,7 @@ Public Class frmStaysModule
 
     Private Sub txtTipLd0_TextChanged(sender As Object, e As EventArgs) Handles _
         txtTipDir0.TextChanged, txtPl0.TextChanged, txtSt0.TextChanged,
-        txtStDir0.TextChanged, txtTipLd0.TextChanged, txtDir0.TextChanged
+        txtStDir0.TextChanged, txtTipLd0.TextChanged, txtDir0.TextChanged, txtFlex1.TextChanged
         ClearRes0()
     End Sub
 
