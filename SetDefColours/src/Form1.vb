@@ -114,7 +114,7 @@ Public Class Form1
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
             For x As Short = 0 To 3
-                SetPnWOpt("profilerccttemp", "colour" & (x + 1).ToString, dgTemps.Rows(x).Cells("colour").Style.BackColor.ToArgb().ToString)
+                If Not SetPnWOpt("profilerccttemp", "colour" & (x + 1).ToString, dgTemps.Rows(x).Cells("colour").Style.BackColor.ToArgb().ToString) Then Exit Sub
             Next
             MsgBox("Colours saved", MsgBoxStyle.Information, "Profile colours")
         Catch ex As Exception
