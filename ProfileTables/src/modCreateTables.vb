@@ -201,6 +201,9 @@ Public Module modCreateTables
             Dt_segments.Columns("new").DefaultValue = True
             Dt_segments.Columns("Suspension").DefaultValue = False
             Dt_segments.Columns("useConstr").DefaultValue = False
+            Dt_profpoles.Columns("new").DefaultValue = True
+            Dt_profpoles.Columns("plantisNew").DefaultValue = True
+            Dt_constr.Columns("new").DefaultValue = True
 
             Return cct
 
