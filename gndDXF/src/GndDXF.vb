@@ -190,7 +190,9 @@ Public Class GroundImport
                             End If
                             PutGndPointInDatatable(x1, y1, x1, z1)
 
-                        Case "LWPOLYLINE", "POLYLINE"  'treat each co/ord as a vertex
+                        Case "POLYLINE"
+                            ' The header point is a placeholder. The points follow as VERTEX entities.
+                        Case "LWPOLYLINE"  'treat each co/ord as a vertex
                             ' In an LWPOLYLINE, each vertex is a 10/20 pair inside one entity, and
                             ' each is handled like a VERTEX.
                             For iC3 = 1 To iCnt
@@ -236,9 +238,9 @@ Public Class GroundImport
                 ' call overwrites it, and on the next pass the pairs in sEnt belong to that type.
                 sEntType = sValue
 
-                If Not sEntType = "ENDSEC" Then
+                If sEntType IsNot Nothing AndAlso Not sEntType = "ENDSEC" Then
                     iCnt = GetNextEnt()
-                ElseIf sEntType = "ENDSEC" Then
+                Else
                     Exit Do
                 End If
             Loop
@@ -320,9 +322,9 @@ Public Class GroundImport
                 End If
 
                 sEntType = sValue
-                If Not sEntType = "ENDSEC" Then
+                If sEntType IsNot Nothing AndAlso Not sEntType = "ENDSEC" Then
                     iCnt = GetNextEnt()
-                ElseIf sEntType = "ENDSEC" Then
+                Else
                     Exit Do
                 End If
             Loop
@@ -339,6 +341,7 @@ Public Class GroundImport
             ' x1 and y1 here belong to the last entity read, and lnCnt keeps counting through the
             ' second pass.
             MsgBox("Error loading groundline/profilepole data" + vbCrLf + "Error " & Err().Number & vbCrLf & Err().Description & vbCrLf & "x/y=" & x1 & "/" & y1 & vbCrLf & "line number " & lnCnt, MsgBoxStyle.Critical, "gndDXF.exe")
+            If objReader IsNot Nothing Then objReader.Close()
             frmDXF.Close()
             Exit Function
         End Try
@@ -415,7 +418,7 @@ Public Class GroundImport
                         Col.DefaultValue = 0
                     Case "stayed"
                         Col.DefaultValue = False
-                    Case "id"
+                    Case "ID"
                         Col.Unique = True
                 End Select
                 dt_pole.Columns.Add(Col)
@@ -602,7 +605,7 @@ Public Class GroundImport
             ' Poles is filled during this same pass. The match needs exact Single equality between
             ' the text insertion x and the line x after the offset. Labels start at Poles(1).
             For Each p In Poles.Skip(1)
-                If p.X = x1 Then
+                If p.ID IsNot Nothing AndAlso p.X = x1 Then
                     newID = p.ID
                     Exit For
                 End If
@@ -630,7 +633,7 @@ Public Class GroundImport
         If vVar = "" Then
             Return 0
         Else
-            Return CSng(vVar)
+            Return Single.Parse(CStr(vVar), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
         End If
     End Function
 
