@@ -6,8 +6,12 @@ Friend Class frmMain
 
     Private Sub cmdGo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGo.Click
 
-        ' CSng throws on empty or non-numeric text and reads the current culture's decimal
-        ' separator. It runs before the writes, so bad input saves no defaults.
+        ' X and Y that are not numbers are refused before the writes, so bad input saves no
+        ' defaults. CSng reads the current culture's decimal separator.
+        If Not IsNumeric(txtX.Text) OrElse Not IsNumeric(txtY.Text) Then
+            MsgBox("Please enter numbers for X and Y.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         RelX = CSng(txtX.Text)
         RelY = CSng(txtY.Text)
         ' The layer names are uppercased here, so they are also saved in upper case.
