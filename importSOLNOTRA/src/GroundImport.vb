@@ -119,7 +119,7 @@ Public Class GroundImport
             Dim s_lines() As String
             Dim arr1() As String
 
-            s_lines = Split(sText.Trim, vbCrLf)
+            s_lines = Split(sText.Trim.Replace(vbCrLf, vbLf), vbLf)
             dDist = 0
             For iRowNorm = 1 To s_lines.Length - 1
                 iCnt += 1
@@ -493,7 +493,7 @@ GoToNextSegLast:
                         ' A pole row matches a ground point when both easting and northing lie
                         ' within 0.1 of it. Only the first match is filled. A pole with no
                         ' matching ground point is dropped without any message.
-                        If (Math.Abs(dtgnd.Rows(j)(0) - dr1(0)) < 0.1) AndAlso (Math.Abs(dtgnd.Rows(j)(1) - dr1(1)) < 0.1) Then
+                        If IsNumeric(dtgnd.Rows(j)(0)) AndAlso IsNumeric(dtgnd.Rows(j)(1)) AndAlso IsNumeric(dr1(0)) AndAlso IsNumeric(dr1(1)) AndAlso (Math.Abs(dtgnd.Rows(j)(0) - dr1(0)) < 0.1) AndAlso (Math.Abs(dtgnd.Rows(j)(1) - dr1(1)) < 0.1) Then
                             'Add values
                             With dtgnd.Rows(j)
                                 For k As Short = 3 To 11
