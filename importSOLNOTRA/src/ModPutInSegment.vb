@@ -94,6 +94,7 @@ Module modPutInSegment
     Private Sub GETMES(ByVal polesString As String)
         Try
             pls = polesString.Split(","c)
+            Array.Clear(splens, 0, splens.Length)
             ' n poles give n-1 spans. For example, poles at 0, 80 and 200 give spans of 80 and
             ' 120.
             For i3 = 0 To pls.Length - 2
@@ -112,6 +113,7 @@ Module modPutInSegment
             dr("mes") = clspnwmodel.CalcMES_(splens)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & Reflection.MethodBase.GetCurrentMethod.Name)
+            Throw
         End Try
     End Sub
 End Module
