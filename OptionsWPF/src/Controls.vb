@@ -264,13 +264,13 @@ Module Controls
                         End If
                     Next
                     t.Blocks.Add(P(UIContainer(cb), "radiopar"))
-                    AddHandler cb.DropDownClosed, Sub()
+                    AddHandler cb.SelectionChanged, Sub()
                                                       Controls.FixSaveData(k, sect)
                                                       ' The loop below keeps the last choice whose label
-                                                      ' equals the shown text.
-                                                      Dim val As String = cb.Items(0)
+                                                      ' equals the selected item.
+                                                      Dim val As String = value
                                                       For Each ch In o
-                                                          If cb.Text = ch(1) Then
+                                                          If CStr(cb.SelectedItem) = ch(1) Then
                                                               val = ch(0)
                                                           End If
                                                       Next
