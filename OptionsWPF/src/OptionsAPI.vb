@@ -128,7 +128,11 @@ Public Module API
 					Form.Title = "Options - " & currentoptionsfile
 				Else
 				End If
-				Form.ShowDialog()
+				If modal Then
+					Form.ShowDialog()
+				Else
+					Form.Show()
+				End If
 			End If
 		Catch ex As Exception
 			MsgBox("Error in Options.Display" & vbCrLf & ex.ToString, MsgBoxStyle.Exclamation, "Options")
@@ -195,13 +199,13 @@ Public Module API
 					Dim pnwinipath As String = CType(Options("polesnwiresinipath"), String)
 					pnwinipath = Path.GetDirectoryName(pnwinipath)
 					' Each line of standards.res must be "value,label".
-					Dim sr As StreamReader = New StreamReader(pnwinipath & "\standards.res")
+					Using sr As StreamReader = New StreamReader(pnwinipath & "\standards.res")
 					While Not sr.EndOfStream
 						Dim line As String = sr.ReadLine
 						Dim parts() As String = line.Split(",")
 						result.Add({parts(0), parts(1)})
 					End While
-					sr.Close()
+					End Using
 			End Select
 			' An unrecognised key returns an empty collection. Only an error returns Nothing.
 			Return result
@@ -293,7 +297,17 @@ Public Module API
 		Try
 			' Saves without the confirmation message and then opens the save dialog for an option
 			' set file.
-			Save(False, True)
+			If aFile = "" Then
+				Save(False, True)
+			Else
+				Dim PasswordProtected As Boolean = checkforSQL()
+				If Not PasswordProtected OrElse CheckForValidPassword(True) Then
+					SaveEX(False)
+					Dim fSAVE As New frmOptsSave
+					fSAVE.aFile = aFile
+					fSAVE.ShowDialog()
+				End If
+			End If
 
 		Catch ex As Exception
 			MsgBox(ex.Message, vbInformation, "Save options as")
