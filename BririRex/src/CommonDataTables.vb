@@ -251,16 +251,17 @@ Public Module CommonDataTables
     End Sub
 
     ''' <summary>
-    ''' With StressStrain set, the conductors table is removed from ds0 itself and written to
-    ''' USfilename. USfilename must then name an existing file; with the empty default, File.Copy
-    ''' throws and neither file is written.
+    ''' With StressStrain set and a USfilename given, the conductors table is removed from ds0
+    ''' itself and written to USfilename, which must name an existing file. With the empty
+    ''' default, the whole data set is written to the database file.
     ''' </summary>
     Sub SaveTablestoXML(ds0 As DataSet, Optional USfilename As String = "")
         Try
 
 
             '--create a copy of the DB xml file
-            Dim TmpFile As String = System.IO.Path.GetTempFileName() & ".xml"
+            Dim TmpBase As String = System.IO.Path.GetTempFileName()
+            Dim TmpFile As String = TmpBase & ".xml"
 
             ' GetTempFileName creates an empty file under its own name. Appending .xml gives a
             ' name that does not exist yet, so File.Copy without overwrite succeeds.
@@ -288,7 +289,7 @@ Public Module CommonDataTables
 
             '-- just for now, save the conductors table in a separate xml file
 
-            If clsBririRex.StressStrain Then
+            If clsBririRex.StressStrain AndAlso USfilename <> "" Then
                 Dim TmpUSfile As String = System.IO.Path.GetTempFileName() & ".xml"
 
                 System.IO.File.Copy(USfilename, TmpUSfile)
@@ -310,8 +311,12 @@ Public Module CommonDataTables
 
             End If
 
+            System.IO.File.Delete(TmpFile)
+            System.IO.File.Delete(TmpBase)
+
         Catch ex As Exception
             MsgBox("Error in DB save" & vbCrLf & ex.Message, vbInformation, "DB")
+            Throw
         End Try
     End Sub
 
