@@ -368,7 +368,7 @@ Public Class clsBririRex
         End Get
         Set(value As Single)
             If Not CBool(GetPnWOpt("misc", "metric", True)) Then
-                mTemp = value
+                mTemp = Conv_F2C(value)
             Else
                 mTemp = Conv_F2C(value)
             End If
@@ -405,7 +405,7 @@ Public Class clsBririRex
         mSecurityCode = sCode
         Dim _cc As CultureInfo
         Dim c As New CultureInfo(CultureInfo.CurrentCulture.ToString)
-        _cc = c
+        _cc = CultureInfo.CurrentCulture
         c.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
         System.Threading.Thread.CurrentThread.CurrentCulture = c
         Dim sC As String = Trim(Decrypt(sCode))
@@ -685,6 +685,7 @@ Public Class clsBririRex
             Return r
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetCallingAssembly().GetName.Name & ":" & System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
         End Try
     End Function
 
@@ -896,7 +897,7 @@ Public Class clsBririRex
         jsonTxt.Close()
         Dim ser As New JavaScriptSerializer
         jsonDeser = ser.DeserializeObject(jsonString)
-        jsonDeser(sect) = Nothing
+        jsonDeser.Remove(sect)
         jsonS = ser.Serialize(jsonDeser)
         w = New System.IO.StreamWriter(path, False)
         w.Write(jsonS)
