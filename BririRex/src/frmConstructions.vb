@@ -90,12 +90,13 @@ Public Class frmConstructions
 
     Private Sub DrawImage()
         Try
-            Dim p1 As New Pen(Brushes.Red, 2)
-            Dim w As Int16 = Panel1.Width
-            With Panel1
-                .CreateGraphics.FillEllipse(Brushes.Azure, CInt(w / 2 - 20), CInt(w / 2 - 20), 40, 40)
-                .CreateGraphics.DrawLine(p1, 10, 20, 60, 111)
-            End With
+            Using p1 As New Pen(Brushes.Red, 2), g As Graphics = Panel1.CreateGraphics()
+                Dim w As Int16 = Panel1.Width
+                With Panel1
+                    g.FillEllipse(Brushes.Azure, CInt(w / 2 - 20), CInt(w / 2 - 20), 40, 40)
+                    g.DrawLine(p1, 10, 20, 60, 111)
+                End With
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "Draw image")
