@@ -112,6 +112,8 @@ Module modTipLoad
                         dArea = dril("diam")
                         dCondMass = dril("weight")
                         mDragFactorCond = 1
+                        aCondParams = mCondParams(didCond)
+                        dCBL = aCondParams.CBL
                     Else
                         aCondParams = mCondParams(didCond)
                         dArea = aCondParams.Diam
@@ -436,7 +438,7 @@ Module modTipLoad
                         ' The tip load is raised to the stay attachment height. Example: 10 kN,
                         ' pole 10.5 m, stay at 7 m + 0.5 m Flex gives 10 * 10.5 / 7.5 = 14 kN.
                         dStayLoad1 = stayLoadHoriz * (aPole.HtAG + aPole.Flex) / (aStays(1).AttHt + aPole.Flex)
-                        If 0 <= aStays(1).AngletoGnd < 90 Then
+                        If 0 <= aStays(1).AngletoGnd AndAlso aStays(1).AngletoGnd < 90 Then
                             ' The horizontal pull becomes the tension along the stay, and its
                             ' vertical part loads the pole downwards. Example: at 45°, 14 kN gives
                             ' 19.8 kN along the stay and 14 kN down.
