@@ -155,7 +155,8 @@ Friend Class CalcWn
             GetCatenaryLength = mCalcCondLen(Ac, aLength, aVertical)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
-            ' On failure the function returns 0, so this circuit adds no conductor wind.
+            ' On failure the function returns the span length, so this circuit still adds conductor wind.
+            GetCatenaryLength = aLength
             Exit Function
         End Try
 
@@ -171,6 +172,7 @@ Friend Class CalcWn
             CctAngle = dr.Item("angle")
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & System.Reflection.MethodInfo.GetCurrentMethod.Name)
+            Throw
         End Try
     End Sub
 
