@@ -180,11 +180,11 @@ Public Class clsCalcWorstMWL
 
             Dim formattedValue1 As String
             Dim formattedValue2 As String
-            formattedValue1 = Math.Round(WorstLoadStay1, 2).ToString
-            formattedValue2 = Math.Round(WorstLoadStay2, 2).ToString
+            formattedValue1 = Math.Round(WorstLoadStay1whenByItself, 2).ToString
+            formattedValue2 = Math.Round(WorstLoadStay2whenByItself, 2).ToString
 
 
-            If WorstLoadStay1 > 0 Then
+            If WorstLoadStay1whenByItself > 0 Then
                 MWLStayLoads = MWLStayLoads & "Worst load in stay @" & aStays(1).Direction & "°: " & formattedValue1 & sUnits & vbCrLf
 
                 ' The direction line is left out when the load case is not a wind load.
@@ -193,7 +193,7 @@ Public Class clsCalcWorstMWL
                 End If
 
             End If
-            If WorstLoadStay2 > 0 Then
+            If WorstLoadStay2whenByItself > 0 Then
 
                 MWLStayLoads = MWLStayLoads & "Worst load in stay @" & aStays(2).Direction & "°: " & formattedValue2 & sUnits & vbCrLf
 
@@ -670,7 +670,7 @@ Public Class clsCalcWorstMWL
 
             Dim pseudoStayDir As Short
             Dim maxDiff As Single = Math.Max(aStays(1).Direction, aStays(2).Direction)
-            If maxDiff + diff / 2.0! >= 360.0 Then
+            If Math.Abs(aStays(1).Direction - aStays(2).Direction) > 180.0! Then
                 pseudoStayDir = maxDiff + diff / 2.0!
             Else
                 'here instead of adding the big angle to the stay, subtract it from the small angle to get the pseudo stay angle
