@@ -164,7 +164,7 @@ Public Class clsMisc
             Dim N As Double = Dist * Math.Cos(Dirc * Math.PI / 180)
             Dim E As Double = Dist * Math.Sin(Dirc * Math.PI / 180)
 
-            Return (N, E)
+            Return (E, N)
 
         Catch ex As Exception
 
@@ -246,7 +246,7 @@ Public Class clsMisc
         ' Create a new Random instance
         Dim random As New Random()
         ' Define the characters allowed in the random string
-        Dim allowedChars As Char() = "abcdefghighlmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789".ToCharArray()
+        Dim allowedChars As Char() = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789".ToCharArray()
         ' Create a StringBuilder to concatenate the random characters
         Dim sb As New StringBuilder()
 
