@@ -431,7 +431,7 @@ Public Class clspnwmodel
         End Get
         Set(value As Single)
             Dim useMetric As Boolean = GetPnWOpt("misc", "metric", True)
-            If Not useMetric Then
+            If useMetric Then
                 mTemp = value
             Else
                 mTemp = Conv_F2C(value)
@@ -480,7 +480,7 @@ Public Class clspnwmodel
             'set the date format 
             Dim sNewFormat = New Globalization.CultureInfo(Globalization.CultureInfo.CurrentCulture.ToString)
             Dim currCulture As Globalization.CultureInfo
-            currCulture = sNewFormat
+            currCulture = Threading.Thread.CurrentThread.CurrentCulture
             sNewFormat.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
             Threading.Thread.CurrentThread.CurrentCulture = sNewFormat
             '
