@@ -18,6 +18,7 @@ Public Module modFns
                 ' Mass times G_Metric turns mass per metre into the weight per metre that
                 ' mTensCalc expects in newtons.
                 tens = mTensCalc(Sag, Mass * mAPICommon.G_Metric, Span, VertDiff)
+                If tens = -1 Then Return -1
                 Dim StrTens As Single
 
                 StrTens = mStdTensCalc(tens, MES, Temperature, CSA, ExpCoeff, ModElast, Mass, InitMass, CBL, Diam)   'metric
@@ -300,13 +301,12 @@ Public Module modFns
             Dim Diste As Single 'distance inspan to pole 2
 
             Dim resultSag As Single = -1
-            ' No check guards Diste, so DistP1 equal to Span divides by zero, giving Infinity in
-            ' Single arithmetic.
+            ' DistP1 equal to Span leaves Diste at zero, which is kept out of the division below.
             Diste = Span - DistP1
 
             Dim VertDiff As Single
             VertDiff = (InSpan + GndOffset)
-            If DistP1 > 0 And VertDiff > 0 And Span > 0 Then
+            If DistP1 > 0 And VertDiff > 0 And Span > 0 And Diste <> 0 Then
                 ' Span 100, DistP1 50, InSpan 8, offset 0 and both poles 10 give 25·(2/50 + 2/50)
                 ' = 2.00.
                 resultSag = Math.Round(Span / 4 * ((Pole1Ht - (VertDiff)) / DistP1 + (Pole2Ht - (VertDiff)) / Diste), 2)
