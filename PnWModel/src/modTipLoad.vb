@@ -104,6 +104,8 @@ Public Module modTipLoad
                     If mAPICommon.StressStrain AndAlso Not IsDBNull(newrow.Item("weight")) AndAlso newrow.Item("weight") > 0 Then
                         aDiam = CType(newrow.Item("diam"), Single)
                         aMass = CType(newrow.Item("weight"), Single)
+                        condParams = mCondParams(aCondCode)
+                        CBL = condParams.CBL
                         mAPICommon.DragFactorCond = 1
                     Else
                         condParams = mCondParams(aCondCode)
