@@ -177,7 +177,7 @@ Public Class PoleStrengthWPF
                 LSgrid.RowDefinitions.Add(RowDef)
 
                 For x = 0 To 1
-                    If y + x < Items.Count - 1 Then
+                    If y + x < Items.Count Then
                         lbl = New Label
                         lbl.Content = Items.Keys(y + x)
                         txt = New TextBox
@@ -678,12 +678,12 @@ Public Class PoleStrengthWPF
     Private Sub txtPoleAge_TextChanged(sender As Object, e As TextChangedEventArgs)
         Try
 
-            ' Blank or "0" means a new pole, so the pole life choice and tip diameter become
-            ' editable. Any other text, including " 0" or "00", disables them.
+            ' Blank or "0" means a new pole, so the pole life choice (50 years only under DraveNex)
+            ' and tip diameter become editable. Any other text, including " 0" or "00", disables them.
             If txtPoleAge.Text = "0" Or txtPoleAge.Text = "" Then
                 rad20.Content = "20 years"
                 rad50.Content = "50 years"
-                rad20.IsEnabled = True
+                rad20.IsEnabled = PnWModel.clspnwmodel.StandardToUse <> PnWModel.clspnwmodel.Standards.DraveNex
                 rad50.IsEnabled = True
                 txtTipDiam.IsEnabled = True
             Else
