@@ -713,14 +713,18 @@ Public Class PoleStrengthClassCalc
             ' Section 3 removes one central decay circle of diameter d1 from the full circle.
             area = Math.PI * (GroundlineDiameter ^ 2 / 4 - _d1 ^ 2 / 4)
         ElseIf _GroundSection = 2 Then
-            If FirstSolidSection <= 0 Or SecondSolidSection <= 0 Then
+            Dim my_s2 As Single = SecondSolidSection
+            If PoleStrengthGlobals.ParametersObj.WP Then
+                my_s2 = FirstSolidSection
+            End If
+            If FirstSolidSection <= 0 Or my_s2 <= 0 Then
                 Return 0
             End If
-            If FirstSolidSection + SecondSolidSection >= GroundlineDiameter Then
+            If FirstSolidSection + my_s2 >= GroundlineDiameter Then
                 Return 0
             End If
 
-            area = Math.PI * (GroundlineDiameter ^ 2 - (GroundlineDiameter - FirstSolidSection - SecondSolidSection) ^ 2) / 4
+            area = Math.PI * (GroundlineDiameter ^ 2 - (GroundlineDiameter - FirstSolidSection - my_s2) ^ 2) / 4
         ElseIf _GroundSection = 5 Then
             ' Section 5 is rectangular, face × side.
             area = GroundlineDiameter * FirstSolidSection
