@@ -7,6 +7,7 @@ Class ProcessBatchFile
     Dim Is3rdCalc_batch As Boolean
     Dim aSp As aSpecies
     Dim PoleDegradationType As Short
+    Dim RowCalcFailed As Boolean
     Public Property FileToProcess As String
     Public Property SavePolesToDB As Boolean
     Public Property PermTemp As Boolean
@@ -29,6 +30,7 @@ Class ProcessBatchFile
     Private Function DoTheCalcForOneRow(ByVal aDr As DataRow) As Boolean
         Try
             dr = aDr 'in case calling this routine from a dataRow type iteration
+            RowCalcFailed = False
             Is2ndCalc_batch = False
             Is3rdCalc_batch = False
             clsCalcModel.ResetForCalc()
@@ -60,7 +62,7 @@ Class ProcessBatchFile
 
                 ' Built once, after every run for this row has stored its results.
                 clsCalcModel.GenerateTableFromFactors()
-                Return True
+                Return Not RowCalcFailed
             Else
                 MsgBox("Species " & dr(4) & " is not in the database", MsgBoxStyle.Information, "Pole import")
                 Return False
@@ -112,6 +114,7 @@ Class ProcessBatchFile
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod.Name)
+            RowCalcFailed = True
         End Try
     End Sub
     Private Sub DoAThirdRun()
@@ -189,6 +192,7 @@ Class ProcessBatchFile
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod.Name)
+            RowCalcFailed = True
         End Try
     End Function
     Private Sub GetLSData()
@@ -339,7 +343,7 @@ Class ProcessBatchFile
 
     Private Sub CombineThePDFs(ByVal lstFails As List(Of String), ByVal tmpDir As String, ByVal pdfcnt As Short)
         ' With no rows counted, nothing is merged or opened.
-        If pdfcnt > 0 Then 'combine the files
+        If pdfcnt > 0 AndAlso IO.Directory.GetFiles(tmpDir).Length > 0 Then 'combine the files
             Dim fileList As String() = IO.Directory.GetFiles(tmpDir)
             'save pdf files to 1 big file 
             'loop thru the files to add their pages 1 by 1
