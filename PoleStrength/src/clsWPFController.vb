@@ -250,8 +250,8 @@ Public Class clsWPFController
 
                 .UseEnteredPhiValue = _theForm.chkUsePhi.IsChecked.Value
                 .ResistanceFactor = ParametersObj.GetPhi(_theForm.txtphi.Text)
-                ' Written back at one decimal, and this text is what GetPhi reads on the next run.
-                _theForm.txtphi.Text = .ResistanceFactor.ToString("0.0")
+                ' Written back at full precision, as this text is what GetPhi reads on the next run.
+                _theForm.txtphi.Text = .ResistanceFactor.ToString
                 .midtaper = CSng(_theForm.txtmidtaper.Text)
                 .Density = CSng(_theForm.txtdensity.Text)
 
@@ -269,6 +269,7 @@ Public Class clsWPFController
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod.Name)
+            Throw
         End Try
     End Sub
 
