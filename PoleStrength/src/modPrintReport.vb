@@ -133,6 +133,7 @@ Module modPrintReport
                 Dim newBitmap As New Bitmap(My.Resources.logo30mm600dpi) 'don't forget the system.drawing reference!!
                 Dim imgFilename As String = System.IO.Path.GetTempFileName & ".png"
                 newBitmap.Save(imgFilename, System.Drawing.Imaging.ImageFormat.Png)
+                newBitmap.Dispose()
                 Dim logo As Shapes.Image = footer.AddImage(imgFilename)
                 logo.LockAspectRatio = True
                 logo.Height = "12mm"
@@ -208,8 +209,8 @@ Module modPrintReport
                 If ParametersObj.WP Then
                     If ParametersObj.PoleAge <= 0 Then
                         ' Row 4 is the mid length taper row, added only by the limit state branch
-                        ' above; the label spans columns 0 to 2 beside it.
-                        row = tbl.Rows(4)
+                        ' above; otherwise a new row is used. The label spans columns 0 to 2.
+                        If WPFController.LSCalc Then row = tbl.Rows(4) Else row = tbl.AddRow()
                         cell = row.Cells(0)
                         cell.AddParagraph("New Pole Assessment")
                         cell.MergeRight = 2
@@ -490,9 +491,9 @@ Module modPrintReport
                 row = tbl1.Rows(0)
                 cell = row.Cells(lastcol)
                 cell.AddParagraph(str0)
-                ' Units text spans nine rows from the title row down, whatever the number of
-                ' factor rows.
-                cell.MergeDown = 8
+                ' Units text spans up to nine rows from the title row down, limited by the rows
+                ' in the table.
+                cell.MergeDown = Math.Min(8, tbl1.Rows.Count - 1)
             End With
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, Reflection.Assembly.GetCallingAssembly.GetName.Name + ":" + Reflection.MethodBase.GetCurrentMethod().Name)
@@ -569,6 +570,7 @@ Module modPrintReport
             ' If anything here throws, the empty Catch leaves the function returning Nothing and
             ' no picture file is written.
             flnm.Save(str2, System.Drawing.Imaging.ImageFormat.Png)
+            flnm.Dispose()
 
             SectionDetails = strVar
         Catch
