@@ -68,7 +68,7 @@ Public Class ClearanceChecks
         Try
             ' With the filter, only the segment's hottest temperature is kept. A segment missing
             ' from cColl throws here, and only that circuit is skipped.
-            If (bFilter = True And aCCT.Temp = cColl.Item(aCCT.Segment & "_high")) Or (bFilter = False) Then
+            If (bFilter = True AndAlso aCCT.Temp = cColl.Item(aCCT.Segment & "_high")) OrElse (bFilter = False) Then
                 Dim aClear As New ClearanceInfo
                 aClear.Clearance = aCCT.MinClearanceXY.Y
                 aClear.LPole = aCCT.LPole
