@@ -110,9 +110,9 @@ Module Common_Variables
                     lcadCol = 2
                 End If
             Else
-                ' Only this branch counts blue as on at exactly 128, so (200, 50, 128) gives 6
+                ' As in every branch, blue counts as on only above 128, so (200, 50, 128) gives 1
                 ' while (50, 50, 128) gives 0.
-                If iBlue >= 128 Then
+                If iBlue > 128 Then
                     'violet color = red + blue
                     lcadCol = 6
                 Else
