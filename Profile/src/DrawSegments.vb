@@ -140,10 +140,10 @@ Partial Class DrawSegments
             Next
           End If
 
+        Else
+          MsgBox(ConductorCode & " is not in the database. Segment will be skipped", MsgBoxStyle.Information, "Draw circuits")
         End If
 
-      Else
-        MsgBox(ConductorCode & " is not in the database. Segment will be skipped", MsgBoxStyle.Information, "Draw circuits")
       End If
 
     Catch ex As Exception
@@ -515,12 +515,16 @@ Partial Class DrawSegments
           ' This skips entries already given a clearance, so running again does not append the
           ' line twice.
           If Not msg.Contains("Min Clearance: ") Then
-            collEnt.Remove(Handle)
-            Seg.GetMinimumClearance()
-            Dim XY = Seg.MinClearanceXY
-            msg &= vbCrLf & "Min Clearance: " & XY.Y.ToString
             Try
-              collEnt.Add(Handle, msg)
+              Seg.GetMinimumClearance()
+              Dim XY = Seg.MinClearanceXY
+              collEnt.Remove(Handle)
+              Try
+                collEnt.Add(Handle, msg & vbCrLf & "Min Clearance: " & XY.Y.ToString)
+              Catch
+                collEnt.Add(Handle, msg)
+                Throw
+              End Try
             Catch ex As Exception
 
             End Try
