@@ -276,10 +276,13 @@ Partial Public Class frmProfile
     Private Sub CopyScreenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CopyScreenToolStripMenuItem.Click
         Dim Filename As String
         Dim bm As Bitmap = GetFormImage()
-        ' GetTempFileName also creates an empty .tmp file. The PNG is written to that name with
-        ' ".png" added, and the default viewer opens it.
-        Filename = Path.GetTempFileName + ".png"
+        ' GetTempFileName also creates an empty .tmp file, which is deleted once the PNG is saved.
+        ' The PNG is written to that name with ".png" added, and the default viewer opens it.
+        Dim TmpName As String = Path.GetTempFileName
+        Filename = TmpName + ".png"
         bm.Save(Filename, System.Drawing.Imaging.ImageFormat.Png)
+        bm.Dispose()
+        File.Delete(TmpName)
         System.Diagnostics.Process.Start(Filename)
     End Sub
 
@@ -291,26 +294,33 @@ Partial Public Class frmProfile
         'http://vb.net-informations.com/communications/vb-print-screen.htm
         Try
             ' Create Graphics Variable
-            Dim MyGraphic As Graphics
-            MyGraphic = Me.CreateGraphics()
-            ' Create bitmap
-            Dim MyImage As New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, MyGraphic)
-            ' Create graphic from the bitmap
-            Dim gr As Graphics = Graphics.FromImage(MyImage)
-            ' Take the screen shot from the upper left corner to the right bottom corner
-            Dim dc1 As IntPtr = gr.GetHdc
-            ' Get the handle
-            Dim dc2 As IntPtr = MyGraphic.GetHdc
-            BitBlt(dc1, 0, _
-            0, Me.ClientSize.Width, _
-            Me.ClientSize.Height, dc2, _
-            0, 0, SRCCOPY)
-            ' Both device contexts are released before the bitmap is returned, because a Graphics
-            ' can't be used while its HDC is held.
-            MyGraphic.ReleaseHdc(dc2)
-            gr.ReleaseHdc(dc1)
+            Using MyGraphic As Graphics = Me.CreateGraphics()
+                ' Create bitmap
+                Dim MyImage As New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, MyGraphic)
+                ' Create graphic from the bitmap
+                Using gr As Graphics = Graphics.FromImage(MyImage)
+                    ' Take the screen shot from the upper left corner to the right bottom corner
+                    Dim dc1 As IntPtr = gr.GetHdc
+                    Try
+                        ' Get the handle
+                        Dim dc2 As IntPtr = MyGraphic.GetHdc
+                        Try
+                            BitBlt(dc1, 0, _
+                            0, Me.ClientSize.Width, _
+                            Me.ClientSize.Height, dc2, _
+                            0, 0, SRCCOPY)
+                        Finally
+                            ' Both device contexts are released before the bitmap is returned, because a Graphics
+                            ' can't be used while its HDC is held.
+                            MyGraphic.ReleaseHdc(dc2)
+                        End Try
+                    Finally
+                        gr.ReleaseHdc(dc1)
+                    End Try
+                End Using
 
-            Return MyImage
+                Return MyImage
+            End Using
         Catch ex As Exception
             Return Nothing
         End Try
@@ -380,9 +390,9 @@ Partial Public Class frmProfile
 
     ''' <summary>
     ''' True means the six tables match the newest undo snapshot, so CreateUndoData adds nothing. It
-    ''' also returns True when every table is empty. If the compare throws, for example because
-    ''' UndoCollection is empty or a table now has more rows than its snapshot, it returns False, so
-    ''' a new snapshot is taken.
+    ''' also returns True when every table is empty. If a table's row count differs from its
+    ''' snapshot, or the compare throws, for example because UndoCollection is empty, it returns
+    ''' False, so a new snapshot is taken.
     ''' </summary>
     Private Function CompareTables() As Boolean
 
@@ -401,6 +411,7 @@ Partial Public Class frmProfile
                 ' order here must match the Add order in CreateUndoData and the Item order in
                 ' DoUndo.
                 For i = 0 To tt.Count - 1
+                    If tt(i).Rows.Count <> ColUndo(i + 1).rows.count Then Return False
                     For ii = 0 To tt(i).Rows.Count - 1
                         For iii = 0 To tt(i).Columns.Count - 1
 
