@@ -6,8 +6,8 @@ Module SegmentsStuff
     ''' <param name="SegmentToDraw">All empty if want to select all segments</param>
     ''' <returns>list of segments rows</returns>
     Friend Function WorkOutWhatSegmentsToInclude(ByVal SegmentToDraw As String) As List(Of DataRow)
-        ' Returns Nothing when no row matches or when an error is shown in the message box, so
-        ' callers must test for Nothing.
+        ' Returns Nothing when no row matches or when an error in this function is shown in the
+        ' message box, so callers must test for Nothing.
         Try
 
             Dim arrSegs As DataRow()
@@ -20,7 +20,7 @@ Module SegmentsStuff
                 arrSegs = dt_segments.Select(Nothing, "strainsect")
             Else
                 'draw only segment requested
-                arrSegs = dt_segments.Select("strainsect='" & SegmentToDraw & "'", "strainsect")
+                arrSegs = dt_segments.Select("strainsect='" & SegmentToDraw.Replace("'", "''") & "'", "strainsect")
             End If
 
             If arrSegs.Count > 0 Then
@@ -55,7 +55,7 @@ Module SegmentsStuff
             ' visited.
             For k = lst0.Count - 1 To 0 Step -1
                 oRowSeg = lst0.Item(k)
-                RowsAtt = dt_seg_attpt.Select("strsection=" & "'" & oRowSeg.Item("strainsect") & "'")
+                RowsAtt = dt_seg_attpt.Select("strsection=" & "'" & oRowSeg.Item("strainsect").ToString().Replace("'", "''") & "'")
                 'there should be 2 rows of input attachments for every segments
                 If RowsAtt.Count < 2 Then
                     MsgBox("There is an error with segment " & oRowSeg.Item("strainsect") & "." & vbNewLine & "It has been deleted.", MsgBoxStyle.Information, "Draw profile")
@@ -64,7 +64,7 @@ Module SegmentsStuff
                     'delete the row from the table too
                     Dim myView As New DataView
                     myView.Table = dt_segments
-                    myView.RowFilter = "strainsect=" & "'" & oRowSeg.Item("strainsect") & "'"
+                    myView.RowFilter = "strainsect=" & "'" & oRowSeg.Item("strainsect").ToString().Replace("'", "''") & "'"
                     ' Deletes the first dt_segments row with this name, so the table stays in step
                     ' with the list.
                     myView.Delete(0)
@@ -74,6 +74,7 @@ Module SegmentsStuff
             Return lst0
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Return lst0
         End Try
     End Function
 End Module
