@@ -163,7 +163,7 @@ Public Class clsLoadv6ProfileFile
                                 Dim tt As Single = PnWModel.clspnwmodel.GetPnWOpt("profilerccttemp", "temp" & x.ToString, "0")
                                 Dim booexists As Boolean = False
                                 ' The select also sees rows added earlier in this loop.
-                                Dim exdrs() As DataRow = Dt_seg_temps.Select("strsection='" & ndr("StrainSect") & "'")
+                                Dim exdrs() As DataRow = Dt_seg_temps.Select("strsection='" & ndr("StrainSect").ToString.Replace("'", "''") & "'")
                                 For Each dr As DataRow In exdrs
                                     If dr("temp") = tt Then
                                         booexists = True
@@ -223,7 +223,7 @@ Public Class clsLoadv6ProfileFile
                             ' first match supplies col2 or col4 as the height. With no match,
                             ' dra(0) throws, which drops the section but leaves its
                             ' temperature rows already added.
-                            Dim dra() As DataRow = dtCCTs.Select("col14='" & ndr("StrainSect") & "' and (col1='" & Att & "' or col3='" & Att & "')")
+                            Dim dra() As DataRow = dtCCTs.Select("col14='" & ndr("StrainSect").ToString.Replace("'", "''") & "' and (col1='" & Att.Replace("'", "''") & "' or col3='" & Att.Replace("'", "''") & "')")
 
                             If dra(0).Item("col1") = Att Then
                                 arrsATT(cntATT) = dra(0).Item("col2")
@@ -244,11 +244,11 @@ Public Class clsLoadv6ProfileFile
                             drPole("chain") = GetPoleCh(arrsAP(cnt))
 
                             For Each com As String In lConstr
-                                ' String.Contains is an ordinal, case-sensitive substring
-                                ' test, so an entry whose id merely ends with this id also
-                                ' matches. The first match wins, and field 2 is the
+                                ' The entry must start with id$section$ (ordinal, case-sensitive),
+                                ' so an entry whose id merely ends with this id does not
+                                ' match. The first match wins, and field 2 is the
                                 ' construction.
-                                If com.Contains(drPole("id") & "$" & drPole("strsection") & "$") Then
+                                If com.StartsWith(drPole("id") & "$" & drPole("strsection") & "$", StringComparison.Ordinal) Then
                                     Dim arrsplit() As String = com.Split("$")
                                     drPole("constr") = arrsplit(2)
                                     drPole("useconstr") = True
@@ -268,7 +268,7 @@ Public Class clsLoadv6ProfileFile
                         ' The first and last attachment points by chainage give the span.
                         ' Every profile pole inside it, ends included, that has no attachment
                         ' row gets a placeholder with height 10, flagged not included.
-                        Dim arrP() As DataRow = dt_seg_attpt.Select("strsection='" & ndr("strainsect") & "'", "chain")
+                        Dim arrP() As DataRow = dt_seg_attpt.Select("strsection='" & ndr("strainsect").ToString.Replace("'", "''") & "'", "chain")
 
                         Dim strfrom As String = arrP(0).Item("id")
                         Dim strto As String = arrP(arrP.Length - 1).Item("id")
@@ -277,7 +277,7 @@ Public Class clsLoadv6ProfileFile
                         For Each dr As DataRow In arrpole
 
                             Dim id As String = dr("id")
-                            Dim arrATT() As DataRow = dt_seg_attpt.Select("id='" & id & "' AND strsection='" & ndr("strainsect") & "'")
+                            Dim arrATT() As DataRow = dt_seg_attpt.Select("id='" & id.Replace("'", "''") & "' AND strsection='" & ndr("strainsect").ToString.Replace("'", "''") & "'")
 
                             If arrATT.Length > 0 Then
 
