@@ -515,7 +515,7 @@ Gowhere:            Exit For
                     ' This walks back past the excluded rows to the previous included row.
                     Do
                         k += 1
-                    Loop Until ((j - k) < 0) Or tab.Rows((j - k))("include")
+                    Loop Until ((j - k) <= 0) OrElse tab.Rows((j - k))("include")
                     id2 = tab.Rows(j - k)("id")
                     ' now calc the distance between polei and poleii
                     ' polei = the one selected in the list above
