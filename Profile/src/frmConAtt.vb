@@ -94,8 +94,9 @@ Public Class frmConAtt
                 ' Rows are shared by all columns, so they are added only when this construction
                 ' has more points than the grid holds. Turning off the new-row placeholder keeps
                 ' an empty row out of drag and save.
-                If Me.DataGridView1.RowCount < attrows.Length Then ' this supports more than one attachment on the same construction
-                    Me.DataGridView1.Rows.AddCopies(0, attrows.Length)
+                Dim have As Integer = Me.DataGridView1.RowCount - If(Me.DataGridView1.AllowUserToAddRows, 1, 0)
+                If have < attrows.Length Then ' this supports more than one attachment on the same construction
+                    Me.DataGridView1.Rows.Add(attrows.Length - have)
                     Me.DataGridView1.AllowUserToAddRows = False
                 End If
 
@@ -197,6 +198,8 @@ Public Class frmConAtt
 
                 For r = 0 To DataGridView1.Rows.Count - 1
                     v = DataGridView1.Item(c, r).Value
+                    ' A construction with fewer points than the grid has rows leaves empty cells.
+                    If String.IsNullOrEmpty(v) Then Continue For
                     aHo = Split(v, Sep)
 
                     'it is possible that this attachment point is not in order1
