@@ -9,8 +9,11 @@ Imports System.Data.SqlClient
 Public Class frmDropPole
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Every CSng runs before Rows.Add, so a non-numeric chainage or height throws and no row
-        ' is added.
+        ' A non-numeric chainage or height is reported and no row is added.
+        If Not IsNumeric(txtChain.Text) OrElse Not IsNumeric(txtHt.Text) Then
+            MessageBox.Show("Chainage and height must be numbers.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
         Dim NewPoleRow As DataRow = dt_profpoles.NewRow
         NewPoleRow("id") = txtID.Text
         NewPoleRow("distance") = CSng(txtChain.Text)
@@ -35,7 +38,12 @@ Public Class frmDropPole
         Try
             Dim dr As DataRow()
             Me.Icon = ApiModel.FormIcon
-            txtHt.Text = PnWModel.clspnwmodel.GetPnWOpt("poles", "defaultpolelen")
+            Try
+                txtHt.Text = PnWModel.clspnwmodel.GetPnWOpt("poles", "defaultpolelen")
+            Catch exOpt As Exception
+                ' No default length available; the height is left for the user to enter.
+                txtHt.Text = ""
+            End Try
             ' Finds the lowest unused autoN ID; with auto1 and auto2 taken it picks auto3.
             Dim r As Short = 0
             Do
@@ -50,12 +58,13 @@ Public Class frmDropPole
     End Sub
 
     Private Sub txtChain_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtChain.DoubleClick
-        Dim frmRD As New frmRelativeDistance
+        Using frmRD As New frmRelativeDistance
         frmRD.ThisPole = ""
         frmRD.ShowDialog()
         ' -9999 or lower means no distance was picked; the chainage is left as is.
         If frmRD.ReturnValue > -9999 Then
             txtChain.Text = frmRD.ReturnValue.ToString
         End If
+        End Using
     End Sub
 End Class
