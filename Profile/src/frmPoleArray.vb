@@ -8,7 +8,7 @@ Public Class frmPoleArray
         Try
             ' And/Or here do not short-circuit, so every operand is evaluated. Index 0 is the
             ' "Select one..." placeholder, so only a real type passes.
-            If txtNum.ToSingle > 0 And (txtHt.ToSingle > 0 Or cmbType.SelectedIndex > 0) Then
+            If txtNum.ToSingle > 0 And ((Not radType.Checked And txtHt.ToSingle > 0) Or (radType.Checked And cmbType.SelectedIndex > 0)) Then
                 If ValidateValues() Then
                     ' CShort rounds the count and throws above 32767; the catch below reports that
                     ' and no rows are added.
