@@ -308,13 +308,16 @@ Partial Public Class frmPoles
             With Panel1
                 ' CreateGraphics draws straight onto the panel and nothing is kept, so any repaint
                 ' of the panel erases the diagram until DrawPolar runs again.
-                .CreateGraphics.Clear(Panel1.BackColor)
-                ' Centres a 10 px red dot for the pole; with wid = 200 its box starts at (95,95).
-                .CreateGraphics.FillEllipse(Brushes.Red, CInt(wid / 2 - 5), CInt(wid / 2 - 5), 10, 10)
+                Using g As Graphics = .CreateGraphics
+                    g.Clear(Panel1.BackColor)
+                    ' Centres a 10 px red dot for the pole; with wid = 200 its box starts at (95,95).
+                    g.FillEllipse(Brushes.Red, CInt(wid / 2 - 5), CInt(wid / 2 - 5), 10, 10)
+                End Using
             End With
 
             p1.Width = 2
             p1.Color = Color.Black
+            p1.Dispose()
 
             Dim CColl As New Collection
             Dim dvAttPts As New DataView
@@ -369,27 +372,30 @@ Partial Public Class frmPoles
     Private Overloads Sub DrawPolarCCT(pole1 As String, pole2 As String)
         Try
 
-            Dim p1 As New Pen(Brushes.Aqua, 1)
-            Dim wid As Short = Panel1.Width
-            p1.Width = 2
-            p1.Color = Color.Black
+            Using p1 As New Pen(Brushes.Aqua, 1)
+                Dim wid As Short = Panel1.Width
+                p1.Width = 2
+                p1.Color = Color.Black
 
-            ' If either ID is not in dt_profpoles, dr1(0) or dr2(0) throws and the catch below
-            ' shows the message.
-            Dim dr1() As DataRow = dt_profpoles.Select("id='" & pole1 & "'")
-            Dim dr2() As DataRow = dt_profpoles.Select("id='" & pole2 & "'")
+                ' If either ID is not in dt_profpoles, dr1(0) or dr2(0) throws and the catch below
+                ' shows the message.
+                Dim dr1() As DataRow = dt_profpoles.Select("id='" & pole1 & "'")
+                Dim dr2() As DataRow = dt_profpoles.Select("id='" & pole2 & "'")
 
-            Dim angle As Single = Util.GetAngleEN(dr1(0).Item("easting"), dr1(0).Item("northing"),
+                Dim angle As Single = Util.GetAngleEN(dr1(0).Item("easting"), dr1(0).Item("northing"),
 dr2(0).Item("easting"), dr2(0).Item("northing"))
 
-            ' Radius is half the panel width, so circuit lines run from the centre to the edge;
-            ' with wid = 200 the centre is (100,100) and the line is 100 px long.
-            Dim linex As Short = CShort(wid / 2 + Sin(180 - angle) * wid / 2)
-            Dim liney As Short = CShort(wid / 2 + Cos(180 - angle) * wid / 2)
+                ' Radius is half the panel width, so circuit lines run from the centre to the edge;
+                ' with wid = 200 the centre is (100,100) and the line is 100 px long.
+                Dim linex As Short = CShort(wid / 2 + Sin(180 - angle) * wid / 2)
+                Dim liney As Short = CShort(wid / 2 + Cos(180 - angle) * wid / 2)
 
-            With Panel1
-                .CreateGraphics.DrawLine(p1, CInt(wid / 2), CInt(wid / 2), linex, liney)
-            End With
+                With Panel1
+                    Using g As Graphics = .CreateGraphics
+                        g.DrawLine(p1, CInt(wid / 2), CInt(wid / 2), linex, liney)
+                    End Using
+                End With
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Drawcct")
 
@@ -398,17 +404,20 @@ dr2(0).Item("easting"), dr2(0).Item("northing"))
     Private Sub DrawStay(ByVal StDir As Single)
         Try
 
-            Dim sg1 As New Pen(Drawing.Color.Red, 2)
-            Dim wid As Short = Panel1.Width
-            ' Stay lines use a third of the panel width, so they stay shorter than circuit lines;
-            ' with wid = 200 the radius is about 67 px.
-            Dim linex As Short = CShort((wid / 2) + (Sin(180 - StDir) * wid / 3))
-            Dim liney As Short = CShort((wid / 2) + (Cos(180 - StDir) * wid / 3))
-            With Panel1
-                .CreateGraphics.DrawLine(sg1, CInt(wid / 2), CInt(wid / 2), linex, liney)
-                .CreateGraphics.DrawEllipse(sg1, linex - 2, liney - 2, 4, 4)
+            Using sg1 As New Pen(Drawing.Color.Red, 2)
+                Dim wid As Short = Panel1.Width
+                ' Stay lines use a third of the panel width, so they stay shorter than circuit lines;
+                ' with wid = 200 the radius is about 67 px.
+                Dim linex As Short = CShort((wid / 2) + (Sin(180 - StDir) * wid / 3))
+                Dim liney As Short = CShort((wid / 2) + (Cos(180 - StDir) * wid / 3))
+                With Panel1
+                    Using g As Graphics = .CreateGraphics
+                        g.DrawLine(sg1, CInt(wid / 2), CInt(wid / 2), linex, liney)
+                        g.DrawEllipse(sg1, linex - 2, liney - 2, 4, 4)
+                    End Using
 
-            End With
+                End With
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Draw stay")
 
