@@ -48,8 +48,8 @@ Partial Public Class frmPoles
             'first load of attachment ht for all segments connected to this pole
             PolesDet.Item(ID_polesummary).getdeviations()    'deviations of conductors from pole position
             dv.Table = dt_seg_attpt
+            dv.RowFilter = "id='" & ID_polesummary & "'"
             If dv.Count > 0 Then    '*** poles are attached to segments
-                dv.RowFilter = "id='" & ID_polesummary & "'"
                 dv.Sort = "attht DESC"
                 With (dgvSegs)
                     .DataSource = dv
@@ -352,7 +352,9 @@ Partial Public Class frmPoles
         'display type of file
         Try
             ' The picture is cleared first, so a missing or unsupported file leaves it empty.
+            Dim oldImage As Image = picPhoto.Image
             picPhoto.Image = Nothing
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             Dim path As String
             If collImages.Contains(txtPhoto.Text) Then
                 path = collImages(txtPhoto.Text)
@@ -370,9 +372,17 @@ Partial Public Class frmPoles
                     Dim pdft As New PDFthumbnail.PDFthumbnail
                     ' GetTempFileName creates its own file. Appending ".jpg" gives a separate name
                     ' for the thumbnail.
-                    Dim tempfile As String = IO.Path.GetTempFileName & ".jpg"
-                    pdft.PDFThumbnail(path, tempfile)    'save image in temporary folder
-                    picPhoto.Image = Image.FromFile(tempfile)
+                    Dim basefile As String = IO.Path.GetTempFileName
+                    Dim tempfile As String = basefile & ".jpg"
+                    Try
+                        pdft.PDFThumbnail(path, tempfile)    'save image in temporary folder
+                        Using img As Image = Image.FromFile(tempfile)
+                            picPhoto.Image = New Bitmap(img)
+                        End Using
+                    Finally
+                        IO.File.Delete(tempfile)
+                        IO.File.Delete(basefile)
+                    End Try
                 End If
             End If
         Catch ex As Exception
@@ -503,7 +513,8 @@ Partial Public Class frmPoles
                     End If
                 Case Else
             End Select
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
     End Sub
 
