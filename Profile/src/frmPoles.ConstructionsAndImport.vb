@@ -338,19 +338,21 @@ Partial Public Class frmPoles
             ' Stays True while the modal tipload window is open.
             AboutToOpenTipload = True
 
-            Dim iMS As MemoryStream
+            Dim iMS As MemoryStream = Nothing
 
             If chkExternalTipload.Checked Then
                 ' If the stored file is empty, the pole's external entry is dropped and the box is
-                ' unticked. The empty stream is still passed on.
+                ' unticked. The pole's own data is then passed on.
                 Dim vbyte As Byte() = System.Text.Encoding.UTF8.GetBytes(ExternalTiploads(ID_polesummary).filecontents)
                 If Not vbyte.Length > 0 Then
                     ExternalTiploads.Remove(ID_polesummary)
                     chkExternalTipload.Checked = False
+                Else
+                    iMS = New MemoryStream(vbyte)
                 End If
-                iMS = New MemoryStream(vbyte)
 
-            Else
+            End If
+            If iMS Is Nothing Then
                 Dim p As DataRowView = BindS1.Current
                 If p Is Nothing Then Exit Sub
                 Dim d As DataRow = p.Row
@@ -363,6 +365,8 @@ Partial Public Class frmPoles
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
+        Finally
+            AboutToOpenTipload = False
         End Try
 
     End Sub
@@ -525,9 +529,8 @@ Partial Public Class frmPoles
                     ' exactly.
                     .Color = Color.FromArgb(Rws(0)("colour"))
                 End If
-                ' The result of the dialog is not checked. Closing it with Cancel still writes
-                ' back the colour it opened with.
-                .ShowDialog()
+                ' Closing the dialog with Cancel leaves the stored colour as it was.
+                If .ShowDialog() <> DialogResult.OK Then Exit Sub
                 Dim i As Integer = .Color.ToArgb
                 Rws(0).BeginEdit()
                 Rws(0)("colour") = i
