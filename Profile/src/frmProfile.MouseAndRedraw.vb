@@ -121,6 +121,7 @@ Partial Public Class frmProfile
                                 SnapPoleLeftToolStripMenuItem.Visible = True
                                 SnapPoleRightToolStripMenuItem.Visible = True
                                 RetensionfromRclickmenu.Visible = False
+                                ToolStripSeparator1.Visible = True
                                 ContextMenuStrip1.Show(Me.PointToScreen(New System.Drawing.Point(Xwin, Ywin)))
                             Case Lccts
                                 'print out the row in the hashtable collent that matches the Ent of the LayerHandle of the one clicked, 
@@ -143,6 +144,7 @@ Partial Public Class frmProfile
                                     SnapPoleRightToolStripMenuItem.Visible = False
                                     CondPropertiesToolStripMenuItem1.Visible = True
                                     RetensionfromRclickmenu.Visible = True
+                                    ToolStripSeparator1.Visible = True
                                     ContextMenuStrip1.Show(Me.PointToScreen(New System.Drawing.Point(Xwin, Ywin)))
                                 End If
                         End Select
@@ -153,8 +155,8 @@ Partial Public Class frmProfile
                     Case Else
                         Select Case hL
                             Case Lccts
-                                ' Any failure in the circuit selection is swallowed, so the click
-                                ' then saves nothing and shows no message.
+                                ' Any failure in the circuit selection saves nothing and shows a
+                                ' message.
                                 Try
                                     Dim ThisCct As New CCTDetails
                                     Dim NumSame As Int16 = 0
@@ -198,9 +200,10 @@ Partial Public Class frmProfile
                                             End With
                                             frmChoose.lblText.Text = "There are multiple wires at this height. Select which wire to measure. Horizontal positions shown, left pole to right pole." & vbCrLf & "Double click in the left grey column of the desired row."
                                             frmChoose.ShowDialog()
-                                            ' ReturnedValue is used as a row index into SameCcts;
-                                            ' a value that does not convert throws and the click
-                                            ' is dropped.
+                                            ' Closed without a choice, ReturnedValue is empty and
+                                            ' the click is dropped. Otherwise it is used as a row
+                                            ' index into SameCcts.
+                                            If frmChoose.ReturnedValue = "" Then Exit Try
                                             Chosen = CShort(frmChoose.ReturnedValue)
                                             SaveSel("cct", X, SameCcts(Chosen))
                                         Else
@@ -210,6 +213,7 @@ Partial Public Class frmProfile
                                         SaveSel("cct", X, CType(CCTSegs.Item(CStr(Ent)), CCTDetails))
                                     End If
                                 Catch ex As Exception
+                                    MsgBox("Error in circuit selection" & vbCrLf & ex.Message, MsgBoxStyle.Information, "Profile")
                                 End Try
 
                             Case Lpole
@@ -249,6 +253,7 @@ Partial Public Class frmProfile
                             aFrmtxt.ShowDialog()
 
                             Dim newText As String = aFrmtxt.theText
+                            aFrmtxt.Dispose()
                             ' A Nothing result counts as empty, and blank text adds no remark,
                             ' though DropRemark is still cleared below.
                             newText = If(newText, "").Trim
@@ -336,6 +341,7 @@ Partial Public Class frmProfile
                                 'erase the remark from collection as user pressed cancel, or deleted the existing text
                                 dt_remarks.Rows.Remove(previousRows(0))
                             End If
+                            aFrmtxt.Dispose()
                         End With
                         ' A full redraw is needed because only the table changed; the MText on
                         ' screen is rebuilt from dt_remarks.
