@@ -88,7 +88,7 @@ Loop1:
                                         'now look ahead to see if height > or < looking at
                                         If i > 0 Then
                                             'ok, its not the 1st one then
-                                            If x <> rs(i - 1).Item("clearance1") Then
+                                            If y <> rs(i - 1).Item("clearance1") Then
                                                 'heights of allowance line different so draw
                                                 .DXFPoly(2, rs(i - 1).Item("chainage"), (rs(i - 1).Item("level") + y) * Vs_DXF_, "0", col, "GROUND", lt, "-1")
                                             End If
@@ -106,7 +106,7 @@ Loop1:
                                         'now look ahead to see if height > or < looking at
                                         If i > 0 Then
                                             'ok, its not the 1st one then
-                                            If x <> rs(i - 1).Item("clearance2") Then
+                                            If y <> rs(i - 1).Item("clearance2") Then
                                                 'heights of allowance line different so draw
                                                 .DXFPoly(2, rs(i - 1).Item("chainage"), (rs(i - 1).Item("level") + y) * Vs_DXF_, "0", col, "GROUND", lt, "-1")
                                             End If
@@ -151,6 +151,8 @@ Loop1:
                                 .Item("clearance1") = clear1
                                 .Item("clearance2") = clear2
                             End With
+                            dtNew.Rows.Add(newdr)
+                            GoTo Loop1
 
                         Else
                             newdr = dtNew.NewRow
@@ -280,9 +282,9 @@ Loop1:
     Private Sub SetVerticalScalingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetVerticalScalingToolStripMenuItem.Click
         Dim x As String
         x = InputBox("Enter relative vertical scaling", "Scaling", Vs)
-        ' InputBox returns an empty string on Cancel, which leaves Vs unchanged. Any other text is
-        ' converted to Vs's type.
-        If x.Length > 0 Then
+        ' InputBox returns an empty string on Cancel; that and text that is not a number leave Vs
+        ' unchanged.
+        If x.Length > 0 AndAlso IsNumeric(x) Then
             Vs = x
         End If
     End Sub
@@ -536,9 +538,9 @@ Loop1:
 #End Region
 #Region "Clear"
     Private Sub ClearToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearToolStripMenuItem.Click
-        Clear()
-
-        GroundLine.InitialiseGroundTable()
+        If Clear() Then
+            GroundLine.InitialiseGroundTable()
+        End If
         DrawPic(Nothing, "")
     End Sub
     Private Function Clear() As Boolean
@@ -560,8 +562,10 @@ Loop1:
                 ClearTheLot()
             End If
 
-            ProjTitle = ""
-            Me.Text = "Profile module"
+            If result Then
+                ProjTitle = ""
+                Me.Text = "Profile module"
+            End If
             Return result
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodBase.GetCurrentMethod.Name)
@@ -683,9 +687,8 @@ Loop1:
 
         Me.Cursor = Cursors.WaitCursor
 
-        Clear()
         ' ImportFlag is set and the drawing refreshed only when LoadGnd succeeds.
-        If LoadGnd() Then
+        If Clear() AndAlso LoadGnd() Then
             ImportFlag = True
             DrawPic(Nothing, "")
             MsgBox("It is recommended that you save this profile then close" & vbCrLf & _

@@ -172,11 +172,17 @@ Public Class ProfileMeasureJobs
     <Fact>
     Public Sub ImportGroundDataListsThePlugin()
         Using w As New ProfileWindow
-            Dim listed As New List(Of String)
+            Dim listed As New List(Of String), titles As New List(Of String)
+            ' The window's closer answers OK; here the clear question is answered Yes.
+            Dim closer = w.MessagesTimer
+            closer.Stop()
             Using t As New Timer With {.Interval = 100}
                 AddHandler t.Tick, Sub()
                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If TypeOf f Is Profile.frmGndList Then
+                                           If f.GetType().Name = "MessageBoxForm" Then
+                                               titles.Add(f.Text)
+                                               f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = If(f.Text = "Profile", "Yes", "OK")).PerformClick()
+                                           ElseIf TypeOf f Is Profile.frmGndList Then
                                                Dim l = CType(f, Profile.frmGndList).ListBox1
                                                listed.AddRange(l.Items.Cast(Of String))
                                                l.SelectedItem = "Import Easting/Northing/Elevation, Poles with Constructions"
@@ -190,11 +196,12 @@ Public Class ProfileMeasureJobs
                 t.Start()
                 w.Click("ImportGndDataMenuItem")
             End Using
+            closer.Start()
             ' The plug-ins beside the program, sorted.
             Assert.Equal({"Import chainage/level from DXF file", "Import Easting/Northing/Elevation, Poles with Constructions", "Import Easting/Northing/Elevation/Pole/Segments data"}, listed)
-            ' The clear question (answered OK, not Yes: the profile stays), then the plug-in's "not a valid import file".
-            Assert.Equal({"Profile", "Import"}, w.Messages.Titles)
-            Assert.Equal(3, dt_profpoles.Rows.Count)
+            ' The clear question (answered Yes: the profile is cleared), then the plug-in's "not a valid import file".
+            Assert.Equal({"Profile", "Import"}, titles)
+            Assert.Equal(0, dt_profpoles.Rows.Count)
         End Using
     End Sub
 End Class
