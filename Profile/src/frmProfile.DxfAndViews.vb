@@ -97,6 +97,7 @@ Partial Public Class frmProfile
             If Not IsNothing(DXFFilename_) Then 'Run only if a DXF file was specified
                 If DXFFilename_.Length > 0 Then 'Run only if a DXF file was specified
                     If DXFfile.Create(DXFFilename_) Then
+                        Try
 
                         ' The grid is drawn first because its origin places the tables written
                         ' at the end.
@@ -128,7 +129,9 @@ Partial Public Class frmProfile
                         '5.0.11 end
                         DrawCCTDetails_DXF(Orig.X, Orig.Y)
 
-                        DXFfile.Close()
+                        Finally
+                            DXFfile.Close()
+                        End Try
                         MsgBox("DXF file created", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "DXF Export")
                     Else
                         MsgBox("Error creating DXF file", MsgBoxStyle.Critical, "Export")
@@ -280,7 +283,7 @@ Partial Public Class frmProfile
                 Next
                 ' This drops the trailing "; ". For example, " Max (50); Min (5); " becomes "
                 ' Max (50); Min (5)".
-                TempVals = TempVals.Substring(0, TempVals.Length - 2)
+                If FilTemps.Count > 0 Then TempVals = TempVals.Substring(0, TempVals.Length - 2)
                 DXFfile.DXFText((MinX + ColHdX(4)).ToString, (MinY * Vs_DXF_ - (RowCorr + 7) - rownum * 4).ToString, "0", "2", TempVals, "-1", "", "0", 0, 0, "0")
 
 
