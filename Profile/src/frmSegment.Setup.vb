@@ -151,8 +151,6 @@ Partial Public Class frmSegment
             InitialiseTempsGrid()
             Dim StressStrainModuleonly = UsingStressStrainModule
 
-            StressStrainModuleonly = False
-
             If StressStrainModuleonly Then
                 With dgTemps
                     .Columns("temp").HeaderText = "Tens"
@@ -228,7 +226,7 @@ Partial Public Class frmSegment
             End With
             ' The first row of the filtered pole grid decides whether attachment heights come from
             ' constructions. DBNull is treated as not set.
-            If dt_segments.Rows.Count > 0 Then
+            If dt_segments.Rows.Count > 0 AndAlso dgPoles.Rows.Count > 0 Then
                 If IsDBNull(dgPoles.Item("useconstr", 0).Value) = False Then
                     If dgPoles.Item("useconstr", 0).Value Then
                         dgPoles.Columns("attht").ReadOnly = True
