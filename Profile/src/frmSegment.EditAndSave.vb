@@ -250,9 +250,9 @@ Partial Public Class frmSegment
             If dr.Count > 0 Then
                 clsSeg.DvTemps.RowFilter = "strsection='" & txtStrSect.Text & "'"
             Else
-                ' A segment with no temperature rows gets default rows under the new label.
-                clsSeg.SetupTempsForNewSegment(NewSegLabel)
-                clsSeg.DvTemps.RowFilter = "strsection='" & NewSegLabel & "'"
+                ' A segment with no temperature rows gets default rows under the current label.
+                clsSeg.SetupTempsForNewSegment(txtStrSect.Text)
+                clsSeg.DvTemps.RowFilter = "strsection='" & txtStrSect.Text & "'"
             End If
             SetgridColours()
         Catch ex As Exception
@@ -446,6 +446,7 @@ redo:
                     If str <> CurrentSeg Then
                         'ie if we change the string section label need to change all the others
                         clsSeg.UpdateTablesWithNewSegID(CurrentSeg, str)
+                        CurrentSeg = str
                         dvPoles.RowFilter = "strsection='" & str & "'"
 
                     End If
@@ -519,7 +520,8 @@ redo:
     End Sub
 
     Private Sub cmbSegs_TextChanged(sender As Object, e As System.EventArgs) Handles cmbSegs.TextChanged
-        BindS1.Position = BindS1.Find("strainsect", cmbSegs.Text)
+        Dim pos As Integer = BindS1.Find("strainsect", cmbSegs.Text)
+        If pos >= 0 Then BindS1.Position = pos
     End Sub
 
     Private Sub txtMEStype_TextChanged(sender As Object, e As System.EventArgs) Handles txtMEStype.TextChanged
