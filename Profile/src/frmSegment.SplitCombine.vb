@@ -66,7 +66,7 @@ Partial Public Class frmSegment
             Dim thePoles As DataRow()
             ' Sorted by chain, so the first and last rows are the segment's end poles. A segment
             ' with no poles throws at thePoles(0) and is reported by the Catch.
-            thePoles = dt_seg_attpt.Select("strsection='" & strSect & "'", "Chain")
+            thePoles = dt_seg_attpt.Select("strsection='" & strSect.Replace("'", "''") & "'", "Chain")
             Dim idx As String = thePoles(0)("id")
             Dim ht As Single = thePoles(0)("attht")
             Dim indx As String = thePoles(thePoles.Length - 1)("id")
@@ -75,7 +75,7 @@ Partial Public Class frmSegment
             ' Finds other segments whose row for the current first or last pole has the same
             ' attachment height. A segment touching both ends matches twice and is listed twice
             ' below.
-            thePoles = dt_seg_attpt.Select("strsection<>'" & strSect & "' AND ((attht=" & ht & " AND id='" & idx & "') " & "OR (attht=" & finaht & " AND id='" & indx & "'))")
+            thePoles = dt_seg_attpt.Select("strsection<>'" & strSect.Replace("'", "''") & "' AND ((attht=" & ht.ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND id='" & idx & "') " & "OR (attht=" & finaht.ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND id='" & indx & "'))")
 
             Dim poleatts As New List(Of String)
 
@@ -83,7 +83,7 @@ Partial Public Class frmSegment
                 For Each dRow As DataRow In thePoles
                     Dim strSect_p As String = dRow("strsection")
 
-                    Dim theSeg = dt_segments.Select("strainsect='" & strSect_p & "'")
+                    Dim theSeg = dt_segments.Select("strainsect='" & strSect_p.Replace("'", "''") & "'")
                     Dim conduc_run As String = theSeg(0)("conductor")
                     ' Under Option Compare Text, conductor and tension match regardless of case.
                     If conduc_run = dr("conductor") Then
@@ -97,6 +97,7 @@ Partial Public Class frmSegment
             End If
 
             Dim frmGrid0 = New frmGrid0
+            Try
             frmGrid0.Text = "Select segment to combine"
             With frmGrid0.DataGridView1
                 .RowHeadersVisible = False
@@ -115,14 +116,14 @@ Partial Public Class frmSegment
 
             If Not res = System.Windows.Forms.DialogResult.Cancel Then  '180410 fix for combining when one seg
                 Dim strSectDel As String = frmGrid0Return
-                thePoles = dt_seg_attpt.Select("strsection='" & strSectDel & "'", "chain")
+                thePoles = dt_seg_attpt.Select("strsection='" & strSectDel.Replace("'", "''") & "'", "chain")
 
                 '1st poles of deleted seg are attached to the end ... delete 1st pole or last pole
-                Dim currterm() As DataRow = dt_seg_attpt.Select("strsection='" & strSect & "' AND id='" & thePoles(0)("id") & "'")
+                Dim currterm() As DataRow = dt_seg_attpt.Select("strsection='" & strSect.Replace("'", "''") & "' AND id='" & thePoles(0)("id") & "'")
                 If currterm.Count > 0 Then
                     dt_seg_attpt.Rows.Remove(currterm(0))
                 Else
-                    currterm = dt_seg_attpt.Select("strsection='" & strSect & "' AND id='" & thePoles(thePoles.Count - 1)("id") & "'")
+                    currterm = dt_seg_attpt.Select("strsection='" & strSect.Replace("'", "''") & "' AND id='" & thePoles(thePoles.Count - 1)("id") & "'")
                     dt_seg_attpt.Rows.Remove(currterm(0))
                 End If
 
@@ -141,7 +142,7 @@ Partial Public Class frmSegment
                     End If
                 Next
 
-                Dim Dt_seg_temps_delcurr() As DataRow = Dt_seg_temps.Select("strsection='" & strSectDel & "'")
+                Dim Dt_seg_temps_delcurr() As DataRow = Dt_seg_temps.Select("strsection='" & strSectDel.Replace("'", "''") & "'")
                 For Each dRow In Dt_seg_temps_delcurr
                     Dt_seg_temps.Rows.Remove(dRow)
                 Next
@@ -154,7 +155,9 @@ Partial Public Class frmSegment
                 TheProfForm.DrawPic(Nothing, "")
 
             End If '180410 fix
+            Finally
             frmGrid0.Dispose()
+            End Try
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "Combine segments")
         End Try
@@ -176,12 +179,15 @@ Partial Public Class frmSegment
             'get a new segment name
             Dim str As String = dr("strainsect")
             Dim str_new As String = GetaNewSegmentName(str)
+            Do While dt_segments.Select("strainsect='" & str_new.Replace("'", "''") & "'").Length > 0
+                str_new = GetaNewSegmentName(str_new)
+            Loop
 
             dr("strainsect") = str_new
             dt_segments.Rows.Add(dr)
 
             'add poles details
-            Dim drss() As DataRow = dt_seg_attpt.Select("strsection='" & str & "'")
+            Dim drss() As DataRow = dt_seg_attpt.Select("strsection='" & str.Replace("'", "''") & "'")
             For Each drs As DataRow In drss
                 dr = dt_seg_attpt.NewRow
                 dr.ItemArray = drs.ItemArray.Clone  '(10)
@@ -193,7 +199,7 @@ Partial Public Class frmSegment
 
             Next
             'temps
-            drss = Dt_seg_temps.Select("strsection='" & str & "'")
+            drss = Dt_seg_temps.Select("strsection='" & str.Replace("'", "''") & "'")
             For Each drs As DataRow In drss
                 dr = Dt_seg_temps.NewRow
                 dr.ItemArray = drs.ItemArray.Clone  '(14)
@@ -204,8 +210,8 @@ Partial Public Class frmSegment
                 Dt_seg_temps.Rows.Add(dr)
 
             Next
-            ' On any error the Catch exits with Nothing. The caller's filter then becomes
-            ' strsection='' and deletes nothing from the copy.
+            ' On any error the Catch exits with Nothing, and the split caller then stops before
+            ' deleting any poles.
             Return str_new
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "CopySeg")
@@ -245,7 +251,7 @@ Partial Public Class frmSegment
             dr = (BindS1.Current.row)
             strSectCurr = dr("strainsect")
             Dim thePoles As DataRow()
-            thePoles = dt_seg_attpt.Select("strsection='" & strSectCurr & "'", "chain")
+            thePoles = dt_seg_attpt.Select("strsection='" & strSectCurr.Replace("'", "''") & "'", "chain")
             Dim poleIds(thePoles.Count - 1) As String
             Dim i, j As Int16
             For i = 0 To thePoles.Count - 1
@@ -278,8 +284,9 @@ Partial Public Class frmSegment
                 ' segments share the split pole, which is the shared end pole CombineSegments
                 ' looks for.
                 strsectCopy = CopyCurrentSeg()
+                If strsectCopy Is Nothing Then frmGrid0.Dispose() : Exit Sub
                 'delete the poles below .. for both segments
-                thePoles = dt_seg_attpt.Select("strsection='" & strSectCurr & "'", "chain")
+                thePoles = dt_seg_attpt.Select("strsection='" & strSectCurr.Replace("'", "''") & "'", "chain")
                 ' thePoles is a fixed array, so Delete inside the loop does not shift the indexes.
                 ' Deleting from the end keeps the split pole.
                 For i = 0 To thePoles.Count - 1
@@ -291,7 +298,7 @@ Partial Public Class frmSegment
                     End If
                 Next
                 'other segment
-                thePoles = dt_seg_attpt.Select("strsection='" & strsectCopy & "'", "chain")
+                thePoles = dt_seg_attpt.Select("strsection='" & strsectCopy.Replace("'", "''") & "'", "chain")
                 ' In the copy, only the poles before the split pole are deleted.
                 For i = 0 To thePoles.Count - 1
                     If thePoles(i)("id") = strdeleteBelow Then
@@ -371,13 +378,15 @@ Partial Public Class frmSegment
                     If (Not IsDBNull(dgPoles.Item("useconstr", Irw).Value)) AndAlso (dgPoles.Item("useconstr", Irw).Value) Then
                         'when turning back to useconstr being true.. useconstr on all becomes true
                         For i As Int16 = 0 To dgPoles.Rows.Count - 1
-                            dgPoles.Item("useconstr", i).Value = True
                             ' Concatenating with "" turns DBNull into an empty string, so Length
                             ' can be read.
-                            If (dgPoles.Item("constr", Irw).Value & "").ToString.Length = 0 Then
+                            If (dgPoles.Item("constr", i).Value & "").ToString.Length = 0 Then
                                 MsgBox("Please select constructions before continuing", MsgBoxStyle.Information, "Constructions")
                                 Exit Sub
                             End If
+                        Next
+                        For i As Int16 = 0 To dgPoles.Rows.Count - 1
+                            dgPoles.Item("useconstr", i).Value = True
                         Next
                         chkUseConstr.Checked = True
                         btnConstr.Enabled = True
