@@ -85,7 +85,7 @@ Partial Public Class frmSegment
 
                 ' Existing rows for this section are dropped so that repeated visits replace them
                 ' rather than add to them.
-                findrows = dt_seg_temps.Select("strsection='" & txtStrSect.Text & "'")
+                findrows = dt_seg_temps.Select("strsection='" & txtStrSect.Text.Replace("'", "''") & "'")
                 For Each r In findrows
                     dt_seg_temps.Rows.Remove(r)
                 Next
@@ -230,7 +230,7 @@ Partial Public Class frmSegment
                         Next
                     End If
 
-                    If Not IsDBNull((r.Cells("constr").Value)) And cmbVoltage.Text <> "All" Then
+                    If Not IsDBNull((r.Cells("constr").Value)) And cmbVoltage.Text <> "All" And cmbVoltage.Text <> "" Then
                         constr = r.Cells("constr").Value
                         ' The stored text is expected as "name (...)". The key into ConstrDB is
                         ' everything before the space ahead of the last "(", so "ABC (11kV)" gives
@@ -241,7 +241,7 @@ Partial Public Class frmSegment
                         ' When the pole's construction belongs to another voltage, the first match
                         ' replaces it. Rows are sorted by attht descending, so that is the highest
                         ' attachment.
-                        If aCon.nomVoltLL <> CSng(cmbVoltage.Text) Then 'this repopulates the construct with the first att_jumper of the selected voltage
+                        If aCon.nomVoltLL <> CSng(cmbVoltage.Text) AndAlso Linq.Enumerable.Count(rowsbycoll) > 0 Then 'this repopulates the construct with the first att_jumper of the selected voltage
                             r.Cells("construct").Value = rowsbycoll(0)("descr")
                         End If
                     End If
