@@ -61,11 +61,13 @@ Module modImport
                 Next
                 frmList.ListBox1.Sorted = True
                 frmList.ShowDialog()
-                If Not IsNothing(frmList.Selectedgnd) Then
+                Dim sSelectedGnd As String = frmList.Selectedgnd
+                frmList.Dispose()
+                If Not IsNothing(sSelectedGnd) Then
 
                     ' The key maps the chosen description back to its DLL path, so sorting the
                     ' list box does not affect the lookup.
-                    gndimport = listgndimports(frmList.Selectedgnd)
+                    gndimport = listgndimports(sSelectedGnd)
                     Dim params As New Microsoft.VisualBasic.Collection
 
                     sFN = gndimport
@@ -89,7 +91,7 @@ Module modImport
                     ' This importer is chosen by its exact description text and called
                     ' directly with the databases and clearances. If that text changes, it
                     ' falls to Case Else and GndImp is invoked with no arguments.
-                    Select Case frmList.Selectedgnd
+                    Select Case sSelectedGnd
                         Case "Import easting/northing/elevation, Poles with constructions"
 
                             Dim fAdjustFirstClear As Single = PnWModel.clspnwmodel.GetPnWOpt("profiler", "clear1", 5.5)
@@ -172,7 +174,7 @@ Module modImport
             Dim drcchtstr() As DataRow
             For Each dr As DataRow In dt_segments.Rows
                 Dim ss As String = dr("strainsect")
-                drcchtstr = Dt_seg_temps.Select("strsection='" & ss & "'")
+                drcchtstr = Dt_seg_temps.Select("strsection='" & ss.Replace("'", "''") & "'")
                 If drcchtstr.Count < 4 Then
                     For i As Int16 = 1 To 4 - drcchtstr.Count
                         Dim drTS As DataRow = Dt_seg_temps.NewRow
