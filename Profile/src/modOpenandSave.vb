@@ -15,8 +15,8 @@ Public Module modOpenandSave
 
 #Region "V6 files"
     ''' <summary>
-    ''' LoadV6Gnd, LoadV6Poles and GetCondFromv6 catch and report their own errors, so a failure
-    ''' inside them still lets this return True.
+    ''' GetCondFromv6 catches and reports its own errors, so a failure inside it still lets this
+    ''' return True. LoadV6Gnd and LoadV6Poles report and pass theirs on, so this returns False.
     ''' </summary>
     Friend Function v6FileLoaded(sfile As String) As Boolean
         Try
@@ -46,7 +46,7 @@ Public Module modOpenandSave
             '        'load the cross arms plus sww data
             Dim lv6seg As New clsLoadv6ProfileFile
             ' This takes the pole and segment list from LoadV6Poles, so poles must be loaded
-            ' first. If LoadV6Poles failed, it receives Nothing.
+            ' first.
             lv6seg.LoadV6segs(im_open, lPoleSegs)
             Return True
 
@@ -129,6 +129,7 @@ Public Module modOpenandSave
 
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
         End Try
     End Sub
 
@@ -336,9 +337,10 @@ Public Module modOpenandSave
             Return lu
 
         Catch ex As Exception
-            ' After this message the function ends without a Return, so the caller gets Nothing.
+            ' After this message the error is passed on to the caller.
             ' Poles and constructions added so far stay in their tables.
             MsgBox(ex.Message, vbInformation, System.Reflection.Assembly.GetExecutingAssembly.GetName().Name & ":" & System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
         End Try
 
     End Function
