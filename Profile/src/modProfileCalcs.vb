@@ -119,7 +119,7 @@ Module modProfileCalcs
             ' Runs 1 to Count, so CCTSegs is indexed from 1.
             For i As Int16 = 1 To CCTSegs.Count
                 cct2 = CCTSegs(i)
-                If cct1.LPole = cct2.LPole AndAlso cct2.RPole = cct2.RPole AndAlso cct2.Segment = cct1.Segment Then
+                If cct1.LPole = cct2.LPole AndAlso cct1.RPole = cct2.RPole AndAlso cct2.Segment = cct1.Segment Then
                     If cct2.Temp > HotCCT.Temp Then
                         HotCCT = cct2
                     End If
@@ -168,11 +168,11 @@ Module modProfileCalcs
         Try
             Dim drsLeft(), drsRight() As DataRow
             If bObject = True Then
-                drsLeft = Dt_profobject.Select("distance<=" & Ch, "distance DESC")
-                drsRight = Dt_profobject.Select("distance>" & Ch, "distance")
+                drsLeft = Dt_profobject.Select("distance<=" & Ch.ToString(Globalization.CultureInfo.InvariantCulture), "distance DESC")
+                drsRight = Dt_profobject.Select("distance>" & Ch.ToString(Globalization.CultureInfo.InvariantCulture), "distance")
             Else
-                drsLeft = dt_profpoles.Select("distance<=" & Ch, "distance DESC")
-                drsRight = dt_profpoles.Select("distance>" & Ch, "distance")
+                drsLeft = dt_profpoles.Select("distance<=" & Ch.ToString(Globalization.CultureInfo.InvariantCulture), "distance DESC")
+                drsRight = dt_profpoles.Select("distance>" & Ch.ToString(Globalization.CultureInfo.InvariantCulture), "distance")
             End If
 
             If drsLeft.Count <= 0 Then
@@ -360,10 +360,11 @@ Module modProfileCalcs
                         MsgBox("Can't calculate", MsgBoxStyle.Information, "Retension span")
                         Exit Sub
                     End If
-                    ProcessRetentionedTension(CCTDet, newSagnull)
-                    LastSelected(0) = Nothing
-                    LastSelected(1) = Nothing
-                    MsgBox("Retensioned", MsgBoxStyle.Information, "Retension")
+                    If ProcessRetentionedTension(CCTDet, newSagnull) Then
+                        LastSelected(0) = Nothing
+                        LastSelected(1) = Nothing
+                        MsgBox("Retensioned", MsgBoxStyle.Information, "Retension")
+                    End If
                 End If
             Else
                 MsgBox("Nothing selected", MsgBoxStyle.Information, "Retension span")
@@ -390,7 +391,7 @@ Module modProfileCalcs
     ''' </summary>
     Private Function ProcessRetentionedTension(cctDet As CCTDetails, newSag As Single?) As Boolean
         Try
-            Dim newtension As Single = clspnwmodel.StrTensfromSag(newSag.Value, cctDet.Temp, cctDet.SpanLength, cctDet.Cond, GetSegmentMES(cctDet.Segment, cctDet.SpanLength), GroundLine.GroundHeightAtChainage(cctDet.Rch) + cctDet.RattAbs - (GroundLine.GroundHeightAtChainage(cctDet.Lch) + cctDet.LattAbs))
+            Dim newtension As Single = clspnwmodel.StrTensfromSag(newSag.Value, cctDet.Temp, cctDet.SpanLength, cctDet.Cond, GetSegmentMES(cctDet.Segment, cctDet.SpanLength), cctDet.RattAbs - cctDet.LattAbs)
 
             Dim drseg() As DataRow = dt_segments.Select("strainsect='" & Replace(cctDet.Segment, "'", "''") & "'")
 
