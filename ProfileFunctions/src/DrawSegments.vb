@@ -341,6 +341,7 @@ Partial Public MustInherit Class DrawSegments
             Dim CCT As CCTDetails
             ' Collection indexes start at 1.
             For i As Short = 1 To CShort(CCTsegs.Count)
+                Try
                 CCT = CType(CCTsegs.Item(i), CCTDetails)
                 If CCT.UpliftCheckonly = False Then
                     Dim Hnde As Integer = CCT.Handle
@@ -358,8 +359,12 @@ Partial Public MustInherit Class DrawSegments
                         End Try
                     End If
                 End If
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
+                End Try
             Next
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
         End Try
     End Sub
     Private Sub OneSpanAllTemps(lAtt As String, rAtt As String, VertDiff As Single, Loutr As Single, Routr As Single)
