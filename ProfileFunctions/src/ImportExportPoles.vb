@@ -26,6 +26,7 @@ Public Class ImportExportPoles
             End If
 
             Dim dt_table As DataTable = CreateTableForPoleInfo()
+            If dt_table Is Nothing Then Exit Sub
             Dim ef As New ExcelFile(fname, False)
             Dim sh As New WBSheet("Poles")
             ef.AddSheet(sh)
