@@ -9,9 +9,8 @@ Public Module PoleStuffMore
 
             For Each attpt As DataRow In dt_seg_attpt.Rows
                 Dim rw = dt_profpoles.Select(("id='" & attpt!id & "'"))
-                ' A missing pole id throws here. The catch then stops the loop, so later rows keep
-                ' their old chainage.
-                attpt!chain = rw(0)!distance
+                ' A missing pole id is skipped, so later rows still get their chainage.
+                If rw.Length > 0 Then attpt!chain = rw(0)!distance
             Next
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, Reflection.Assembly.GetExecutingAssembly().GetName().Name & ":" & System.Reflection.MethodBase.GetCurrentMethod().Name)
@@ -43,7 +42,7 @@ Public Module PoleStuffMore
             ' New points cover poles from the left pole's chainage up to, but not including, the
             ' earliest existing chainage. The equal point is left out because it already has a
             ' row.
-            extrarws = dt_profpoles.Select("distance>=" & LeftPoleCh & " AND distance<" & EarliestCh, "distance")
+            extrarws = dt_profpoles.Select("distance>=" & Convert.ToString(LeftPoleCh, System.Globalization.CultureInfo.InvariantCulture) & " AND distance<" & Convert.ToString(EarliestCh, System.Globalization.CultureInfo.InvariantCulture), "distance")
             For Each extrarw In extrarws
                 Dim attrw = dt_seg_attpt.NewRow
                 attrw!id = extrarw!id
@@ -146,7 +145,7 @@ Public Module PoleStuffMore
             Dim extrarws As DataRow()
             ' New points cover poles after the last existing chainage, up to and including the
             ' right pole.
-            extrarws = dt_profpoles.Select(("distance>" & LastCh & " AND distance<=" & RightPoleCh), "distance")
+            extrarws = dt_profpoles.Select(("distance>" & Convert.ToString(LastCh, System.Globalization.CultureInfo.InvariantCulture) & " AND distance<=" & Convert.ToString(RightPoleCh, System.Globalization.CultureInfo.InvariantCulture)), "distance")
             For Each extrarw In extrarws
                 Dim attrw = dt_seg_attpt.NewRow
                 attrw!id = extrarw!id
