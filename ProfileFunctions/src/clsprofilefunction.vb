@@ -226,9 +226,9 @@ Public Class clsProfileFunctions
                 Else
                     selBrushSpacing = LastSelected(1).X
                 End If
-                ' Only the first circuit's span is tested against the chosen chainage; the
-                ' second circuit is evaluated there whether or not its span covers it.
-                If cct01.Lch <= selBrushSpacing And cct01.Rch >= selBrushSpacing Then
+                ' Both circuits' spans are tested against the chosen chainage.
+                If cct01.Lch <= selBrushSpacing And cct01.Rch >= selBrushSpacing And
+                    cct02.Lch <= selBrushSpacing And cct02.Rch >= selBrushSpacing Then
                     'same span
 
                     Dim g_lcct As Single
@@ -284,7 +284,7 @@ Public Class clsProfileFunctions
                         End If
                     Next
                     mindist = Math.Round(mindist, 2)
-                    distmin = "Vertical spacing " & Math.Round(v_dist, 2) & " @ chainage " & Math.Round(selBrushSpacing, 1) & vbCrLf & "[Horizontal spacing " & Math.Round(h_dist, 2) & "]" & vbCrLf & "[Horozontal spacing " & Math.Round(horizSpacing, 2) & "]" & vbCrLf & "Closest " & mindist & " @ chainage " & min_ch
+                    distmin = "Vertical spacing " & Math.Round(v_dist, 2) & " @ chainage " & Math.Round(selBrushSpacing, 1) & vbCrLf & "[Direct spacing " & Math.Round(h_dist, 2) & "]" & vbCrLf & "[Horozontal spacing " & Math.Round(horizSpacing, 2) & "]" & vbCrLf & "Closest " & mindist & " @ chainage " & min_ch
                     Return distmin
                 Else
 
@@ -404,12 +404,12 @@ Public Class clsProfileFunctions
             Dim nearestDistance As Single
 
             If bObject Then 'bobject
-                poleRowsNearest = Dt_profobject.Select("distance<=" & Ch, "distance DESC")
-                poleRowsFurthest = Dt_profobject.Select("distance>" & Ch, "distance")
+                poleRowsNearest = Dt_profobject.Select("distance<=" & Ch.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance DESC")
+                poleRowsFurthest = Dt_profobject.Select("distance>" & Ch.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance")
 
             Else    'not object - just poles
-                poleRowsNearest = dt_profpoles.Select("distance<=" & Ch, "distance DESC")
-                poleRowsFurthest = dt_profpoles.Select("distance>" & Ch, "distance")
+                poleRowsNearest = dt_profpoles.Select("distance<=" & Ch.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance DESC")
+                poleRowsFurthest = dt_profpoles.Select("distance>" & Ch.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance")
             End If
             If poleRowsNearest.Count > 0 Then
                 If poleRowsFurthest.Count > 0 Then
