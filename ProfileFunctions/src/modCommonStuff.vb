@@ -225,7 +225,7 @@ Public Module modCommonStuff
                 ' Ruling span is the square root of the sum of cubes over the sum of lengths.
                 ' Spans of 100 and 200 give sqrt((1,000,000 + 8,000,000) / 300) = sqrt(30,000) ≈
                 ' 173.21.
-                GetSegmentMES = Math.Round(Math.Sqrt(r / sumlenptd), 2) 'already ft
+                GetSegmentMES = If(sumlenptd > 0, Math.Round(Math.Sqrt(r / sumlenptd), 2), 0) 'already ft
                 Exit Function
             End If
             If mest = -1 Then 'equivalent span required
@@ -277,8 +277,8 @@ Public Module modCommonStuff
         ' On failure a message is shown and a default CCTReportData with no table is returned.
         Try
             Dim dt As New DataTable, heads() As String = {"Circuit ID", "L pole", "L att ht", "R pole", "R att ht", "Conductor", "Sag", "Span", "Temperature", "MES/RS", "Tension", "Tension Units", "Segment", "Actual no wind tens", "Min clearance @ Ch", "Blowout"}, x As Short
-            Dim head As String, oldheads() As String = {"Circuit ID", "Cond", "Sag", "Span", "Temp", "MES/RS", "Tension", "Act no wind tens"},
-                NewHeads() As String = {"Circuit ID", "Cond", "Sag", "Span", "Temp", "MES/RS"}, usedheads() As String
+            Dim head As String, oldheads() As String = {"Circuit ID", "Conductor", "Sag", "Span", "Temperature", "MES/RS", "Tension", "Actual No Wind Tens"},
+                NewHeads() As String = {"Circuit ID", "Conductor", "Sag", "Span", "Temperature", "MES/RS"}, usedheads() As String
             If clspnwmodel.StressStrain Then
                 ReDim usedheads(NewHeads.Length - 1)
                 Array.Copy(NewHeads, usedheads, NewHeads.Length)
@@ -291,8 +291,8 @@ Public Module modCommonStuff
                     ' Walks backwards so that shifting later names down does not skip an entry.
                     ' Each removal shrinks heads by one.
                     For q As Integer = heads.Length - 1 To 0 Step -1
-                        ' Only an exact name match removes a column.
-                        If heads(q) = head Then
+                        ' Names match regardless of case: the details list holds "Actual No Wind Tens".
+                        If String.Compare(heads(q), head, True) = 0 Then
                             For x = q To heads.Length - 2
                                 heads(x) = heads(x + 1)
                             Next
@@ -355,7 +355,7 @@ Public Module modCommonStuff
                         aRow(cnt) = drs(0).Item("mes").ToString
                         cnt += 1
                     End If
-                    If DetailstoPrint.Contains("Tension") Then
+                    If clspnwmodel.StressStrain OrElse DetailstoPrint.Contains("Tension") Then
                         aRow(cnt) = drs(0).Item("tension").ToString
                         cnt += 1
                     End If
@@ -364,7 +364,7 @@ Public Module modCommonStuff
                         aRow(cnt) = t
                         cnt += 1
                     Next
-                    If DetailstoPrint.Contains("Actual No Wind Tens") Then
+                    If clspnwmodel.StressStrain OrElse DetailstoPrint.Contains("Actual No Wind Tens") Then
                         aRow(cnt) = cctd.ActTens.ToString
                         cnt += 1
                     End If
@@ -374,7 +374,7 @@ Public Module modCommonStuff
                         aRow(cnt) = cctd.MinClearanceXY.Y.ToString & " @ " & cctd.MinClearanceXY.X.ToString
                     End If
                     cnt += 1
-                    If clspnwmodel.StressStrain Then aRow(cnt) = "N/A" Else aRow(cnt) = cctd.Blowout.ToString
+                    If clspnwmodel.StressStrain Then aRow(cnt) = Nothing Else aRow(cnt) = cctd.Blowout.ToString
                     cnt += 1
                     ReDim Preserve aRow(cnt - 1)
                     dt.Rows.Add(aRow)
@@ -550,7 +550,7 @@ Public Module modCommonStuff
                     Return 2
                 End If
             Else
-                If iBlue >= 128 Then
+                If iBlue > 128 Then
                     Return 6
                 Else
                     Return 1
