@@ -127,7 +127,7 @@ Public Module modCreateDTs
             Next
             dsToUse.Tables.Add(Dt_conds)
             'work out the name of the table just created
-            CondTableName = "Table" & dsToUse.Tables.Count.ToString
+            CondTableName = Dt_conds.TableName
             'CCT data
             ColArray =
                 {New DataColumn("Name", GetType(String)),
@@ -213,15 +213,15 @@ Public Module modCreateDTs
                             Select Case col.DataType
                                 Case GetType(Int16), GetType(Integer), GetType(Single), GetType(Double), GetType(Long)
                                     'search for default value
-                                    If col.DefaultValue IsNot Nothing Then
+                                    If col.DefaultValue Is DBNull.Value Then
                                         col.DefaultValue = 0
                                     End If
                                 Case GetType(Boolean)
-                                    If col.DefaultValue IsNot Nothing Then
+                                    If col.DefaultValue Is DBNull.Value Then
                                         col.DefaultValue = False
                                     End If
                                 Case Else
-                                    If col.DefaultValue IsNot Nothing Then
+                                    If col.DefaultValue Is DBNull.Value Then
                                         col.DefaultValue = ""
                                     End If
                             End Select
@@ -301,7 +301,7 @@ Public Module modCreateDTs
     End Function
     ''' <summary>
     ''' Builds the pole table with per-column defaults and uniqueness. The generic loop in
-    ''' CreateProfileDBTables later resets these defaults.
+    ''' CreateProfileDBTables only fills defaults left unset here.
     ''' </summary>
     Private Function SetupProfPolesTable() As DataTable
         Try
@@ -422,8 +422,7 @@ Public Module modCreateDTs
             For Each cc As DataColumn In ColArray
                 dt_seg_attpt.Columns.Add(cc)
             Next
-            ' These defaults are also reset by the generic loop, which gives the same False and
-            ' "", so they hold either way.
+            ' The generic loop only fills defaults left unset, so these hold as set here.
             dt_seg_attpt.Columns("useconstr").DefaultValue = False
             dt_seg_attpt.Columns("constr").DefaultValue = ""
             dt_seg_attpt.Columns("deviation").AllowDBNull = True
