@@ -84,6 +84,7 @@ Module modDatatablesStuff
         ' first snapshot gets stored.
         NewColl = UndoCollection.Item(UndoCollection.Count)
         For tbl As Short = 0 To TablesArr.Count - 1
+          If TablesArr(tbl).Rows.Count <> NewColl.Item(tbl + 1).rows.count Then Return False
           For r As Short = 0 To TablesArr(tbl).Rows.Count - 1
             For c As Short = 0 To TablesArr(tbl).Columns.Count - 1
               Select Case TablesArr(tbl).Columns(c).ColumnName
