@@ -339,11 +339,12 @@ Public Module modProfile
         Try
             ' FileMode.Create truncates any existing file before the text is decoded. If the input
             ' is not valid base64, the target is left empty and False is returned.
-            Dim oFile As New System.IO.FileStream(sFilePath, IO.FileMode.Create)
-            Dim oBinaryWriter As New System.IO.BinaryWriter(oFile)
-            bFileData = System.Convert.FromBase64String(sFileData)
-            oBinaryWriter.Write(bFileData)
-            oBinaryWriter.Close()
+            Using oFile As New System.IO.FileStream(sFilePath, IO.FileMode.Create)
+                Dim oBinaryWriter As New System.IO.BinaryWriter(oFile)
+                bFileData = System.Convert.FromBase64String(sFileData)
+                oBinaryWriter.Write(bFileData)
+                oBinaryWriter.Close()
+            End Using
 
         Catch _Exception As Exception
             MsgBox("Error reconstituting file from the XML data: " & _Exception.Message)
@@ -499,7 +500,7 @@ Public Module modProfile
                 SaveElem(xEle, "stay1_dir", .Item("staydir"))
                 SaveElem(xEle, "stay1_angle", .Item("stayangle"))
                 SaveElem(xEle, "stay1_att_ht", .Item("stayht"))
-                SaveElem(xEle, "stay1_checked", CStr(.Item("stayed")))
+                SaveElem(xEle, "stay1_checked", If(IsDBNull(.Item("stayed")), CStr(False), CStr(.Item("stayed"))))
                 SaveElem(xEle, "stay2_dir", "0")
                 SaveElem(xEle, "stay2_angle", "0")
                 SaveElem(xEle, "stay2_att_ht", "0")
