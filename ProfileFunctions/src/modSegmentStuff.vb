@@ -232,6 +232,9 @@ Public Module modSegmentStuff
             CurrentSegID = drNewSeg("strainsect")
             ' The ID is derived from the source segment's name rather than from the SS counter.
             NewSegID = GetNewSegmentID(CurrentSegID)
+            Do While dt_segments.Select("strainsect='" & NewSegID & "'").Length > 0
+                NewSegID = GetNewSegmentID(NewSegID)
+            Loop
             drNewSeg("strainsect") = NewSegID
 
             ' The segment row is added before its child rows are copied.
@@ -291,6 +294,7 @@ Public Module modSegmentStuff
                 ' now copy the segment
                 Dim NewSegID As String
                 NewSegID = CopyCurrentSeg(CurrentSeg)
+                If NewSegID Is Nothing Then Exit Sub
 
                 'now make sure they both have the poles in common and split at the selected pole
                 ds = dt_seg_attpt.Select("strsection='" & CurrentSegID & "'", "chain")
@@ -382,7 +386,7 @@ Public Module modSegmentStuff
                 RemoveSegment(OtherSegment)
                 'and fix the dt_seg_attpt strsection
                 For Each dr In dt_seg_attpt.Rows
-                    If dr("strsection") = OtherSegment Then
+                    If dr.RowState <> DataRowState.Deleted AndAlso dr("strsection") = OtherSegment Then
                         dr.BeginEdit()
                         dr("strsection") = CurrentSegID
                         dr.EndEdit()
