@@ -37,7 +37,7 @@ Partial Module Lcad
         Dim iChar As Integer
         iLen = PropGetStr2(hObject, idProp)
         If iLen > 0 Then
-            ReDim c(iLen)
+            ReDim c(iLen - 1)
             ' The loop bound becomes length minus one, so characters 0 to length-1 are read.
             iLen = iLen - 1
             For i = 0 To iLen
