@@ -267,7 +267,6 @@ Partial Public Class Profiler
             ElseIf Xmax - Xmin > 2000 Then
                 xint = 100
             End If
-            xint = 50
             ' CLng rounds the bounds, and ticks run through Xmax + 20. Example: Xmin 0 and Xmax
             ' 230 give ticks 0, 50, ... 250. Labels sit 2.5 drawing units below the base line.
             For x = CLng(Xmin) To CLng(Xmax + 20) Step xint
@@ -293,15 +292,15 @@ Partial Public Class Profiler
         Try
             If IsNothing(PolesForm) Then
                 ST = New List(Of String)
-                ' Working sets are taken from each checked item's Name, not its Header, skipping
-                ' "All". Replace removes every "mnu" in the name, not just the leading one.
+                ' Working sets are taken from each checked item's Header, skipping
+                ' "All". The Header holds the working set name as listed by the model.
                 For Each item As MenuItem In mnuSetTypes.Items
                     Select Case item.Name
                         Case "mnuSetTypesAll"
                             'skip this one
                         Case Else
                             If item.IsChecked Then
-                                ST.Add(item.Name.Replace("mnu", "").Replace("~", " "))
+                                ST.Add(CStr(item.Header))
                             End If
                     End Select
                 Next
@@ -509,9 +508,6 @@ Partial Public Class Profiler
             ' Loading goes ahead only when DoYouWantToSaveCurrentProject returns False.
             Dim bContinue As Boolean = DoYouWantToSaveCurrentProject()
             If Not bContinue Then
-                ' The profile is cleared before the file dialog opens, so cancelling the dialog
-                ' leaves an empty profile.
-                ClearTheLot()
                 If aFile = "" Then
                     Dim openFileDialog As New OpenFileDialog
                     With openFileDialog
@@ -523,6 +519,9 @@ Partial Public Class Profiler
                 Else
                     sfile = aFile
                 End If
+                ' The profile is cleared once a file has been chosen, so cancelling the dialog
+                ' leaves the current profile in place.
+                ClearTheLot()
 
                 SetProjectTitle(sfile)
                 ' The extension test is case-sensitive. Any other extension, including ".PNWX",
@@ -558,6 +557,8 @@ Partial Public Class Profiler
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Exit Sub
+        Finally
+            Me.Cursor = Nothing
         End Try
     End Sub
 
@@ -598,8 +599,10 @@ Partial Public Class Profiler
                 Cleared = True
                 ClearTheLot()
             End If
-            ProjTitle = ""
-            Title = "Profile module"
+            If Cleared Then
+                ProjTitle = ""
+                Title = "Profile module"
+            End If
             Return Cleared
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodInfo.GetCurrentMethod.Name)
