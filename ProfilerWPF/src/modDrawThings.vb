@@ -67,7 +67,7 @@ DrawGround:
                                 ' and this row clearance 8: the line gets (100, 58) before this
                                 ' row's point, times Vs.
                                 If i > 0 Then
-                                    If clr <> dr1(i - 1)("clearance1") Then
+                                    If clr <> If(dr1(i - 1)("clearance1").ToString = "", clear1, CSng(dr1(i - 1)("clearance1"))) Then
                                         If bDrawClearance1 Then
                                             GUI.PolylineVertex(hClear1, 0, CDbl(dr1(i - 1)("chainage")), CDbl((dr1(i - 1)("level") + clr) * Vs))
                                         End If
@@ -82,7 +82,7 @@ DrawGround:
                             Else
                                 clr = CSng(dr1(i)("clearance2"))
                                 If i > 0 Then
-                                    If clr <> dr1(i - 1)("clearance2") Then
+                                    If clr <> If(dr1(i - 1)("clearance2").ToString = "", clear2, CSng(dr1(i - 1)("clearance2"))) Then
                                         If bDrawClearance2 Then
                                             GUI.PolylineVertex(hClear2, 0, CDbl(dr1(i - 1)("chainage")), CDbl((dr1(i - 1)("level") + clr) * Vs))
                                         End If
@@ -122,6 +122,8 @@ DrawGround:
                                 .Item("clearance1") = PnWModel.clspnwmodel.GetPnWOpt("profiler", "clear1")
                                 .Item("clearance2") = PnWModel.clspnwmodel.GetPnWOpt("profiler", "clear2")
                             End With
+                            GlTable.Rows.Add(Dr)
+                            GoTo DrawGround
                         Else
                             ' For other ground types, two level-0 rows at chainage 0 and at the
                             ' furthest pole plus 5 are added, then drawn by jumping back.
