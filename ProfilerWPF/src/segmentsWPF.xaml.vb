@@ -420,6 +420,7 @@ Public Class segmentsWPF
             ' The radio Click handlers are detached while the radios are set from the code, so
             ' setting them here cannot start a mode change.
             MEShandlersRemove()
+            RemoveHandler txtMESSpecified.TextChanged, AddressOf TxtMESSpecified_TextChanged
 
             Dim mes As Single
             ' An empty code is treated as 0, which lands in the Specified branch.
@@ -441,6 +442,8 @@ Public Class segmentsWPF
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information,
                    Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" & Reflection.MethodInfo.GetCurrentMethod.Name)
+        Finally
+            AddHandler txtMESSpecified.TextChanged, AddressOf TxtMESSpecified_TextChanged
         End Try
 
     End Sub
@@ -835,7 +838,9 @@ Public Class segmentsWPF
 
             ' InputBox returns an empty string on Cancel. That, or an unchanged ID, is ignored.
             Dim myResponse = InputBox(msg, mytitle, SegmentID_old).Trim
-            If myResponse <> SegmentID_old AndAlso myResponse.Length > 0 Then
+            If myResponse <> Structures.modFunctions.CleanInput(myResponse) Then
+                MsgBox("Replace invalid characters in Segment ID", MsgBoxStyle.Information, "Pole ID")
+            ElseIf myResponse <> SegmentID_old AndAlso myResponse.Length > 0 Then
 
                 'update all points belonging to the current segment with the new ID
                 UpdateTablesWithNewSegID(SegmentID_old, myResponse)
@@ -855,7 +860,7 @@ Public Class segmentsWPF
 
         Try
 
-            If cmbTensionType.Text = "% span length" Then
+            If CStr(cmbTensionType.SelectedItem) = "% span length" Then
                 ' A "% span length" tension type forces the MES code to -1 (independent). The
                 ' TextChanged handler then ticks the matching radio.
                 txtMEStype.Text = "-1"
