@@ -132,12 +132,12 @@ Public Class Reporting
                             ' The first ten columns are blank so the span lines up under its
                             ' section's row.
                             wbsheet3.AddRow(rowcnt, {"", "", "", "", "", "", "", "", "", "", drow.Item("span"), Math.Round(drow.Item("spanlen"), 2),
-                                            drow.Item("temp"), Math.Round(drow("sag"), 2)}, False, ExcelCell.ExcelAlignment.AlignLeft)
+                                            drow.Item("temp"), If(IsDBNull(drow("sag")), "", Math.Round(drow("sag"), 2))}, False, ExcelCell.ExcelAlignment.AlignLeft)
                         Else
                             rowcnt += 1
                             ' Both the section and span columns are blank, leaving only
                             ' temperature and sag.
-                            wbsheet3.AddRow(rowcnt, {"", "", "", "", "", "", "", "", "", "", "", "", drow.Item("temp"), Math.Round(drow("sag"), 2)}, False, ExcelCell.ExcelAlignment.AlignLeft)
+                            wbsheet3.AddRow(rowcnt, {"", "", "", "", "", "", "", "", "", "", "", "", drow.Item("temp"), If(IsDBNull(drow("sag")), "", Math.Round(drow("sag"), 2))}, False, ExcelCell.ExcelAlignment.AlignLeft)
                         End If
                     Next
                     ' The second increment leaves one empty row between the data and the footer.
@@ -184,9 +184,13 @@ Public Class Reporting
     ''' </summary>
     Private Sub InsertTempsForThisSpan(adatarw As DataRow, tbl As DataTable, Lpole As String, Rpole As String, SS As String)
         Try
-            ' With no included temperature for the section, dr_temps(0) throws, and the catch
-            ' below reports it.
+            ' With no included temperature for the section, adatarw is added with temperature
+            ' and sag left blank.
             Dim dr_temps() As DataRow = dt_seg_temps.Select("strsection='" & SS & "' AND include", "temp")
+            If dr_temps.Count = 0 Then
+                tbl.Rows.Add(adatarw)
+                Exit Sub
+            End If
             adatarw("temp") = dr_temps(0)("temp")
             ' A VB Collection is indexed from 1, so the loop runs 1 to Count.
             For l As Int16 = 1 To mCCTsegs.Count
@@ -229,9 +233,9 @@ Public Class Reporting
         Try
             Dim aRow() As Object = {dr7.Item("polefrom"), dr7.Item("poleto"), dr7.Item("strsection"),
                                     dr7.Item("numwires"), dr7.Item("cond"), dr7.Item("numspans"),
-                                    dr7.Item("distance"), Math.Round(dr7.Item("MES"), 2), dr7.Item("tension"),
+                                    dr7.Item("distance"), If(IsDBNull(dr7.Item("MES")), "", Math.Round(dr7.Item("MES"), 2)), dr7.Item("tension"),
                                     dr7.Item("tensiontype"), dr7.Item("span"), Math.Round(dr7.Item("spanlen"), 2),
-                                    dr7.Item("temp"), Math.Round(dr7.Item("sag"), 2)}
+                                    dr7.Item("temp"), If(IsDBNull(dr7.Item("sag")), "", Math.Round(dr7.Item("sag"), 2))}
             CreateFullRowArray = aRow
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, System.Reflection.MethodBase.GetCurrentMethod().Name)
