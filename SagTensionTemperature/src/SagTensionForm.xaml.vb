@@ -194,7 +194,11 @@ Public Class SagTension
             txtCode.Text = GetPnWOpt("misc", "defcond")
 
             'Standard temp
-            modVariables.TempFromSagTenForm = Nothing
+            If clspnwmodel.StandardToUse = StandardsList.Mexico Then
+                modVariables.TempFromSagTenForm = clspnwmodel.StandardTemperature
+            Else
+                modVariables.TempFromSagTenForm = Nothing
+            End If
 
             lblStdTemp.Content = clspnwmodel.StandardTemperature
             txtStdTemp.Text = clspnwmodel.StandardTemperature
@@ -530,7 +534,7 @@ Public Class SagTension
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -574,27 +578,30 @@ Public Class SagTension
 
         Try
             ' The buttons are hidden so they do not appear in the captured image. They are shown
-            ' again after the viewer starts.
+            ' again once the viewer starts or an error has been reported.
             btnPrint.Visibility = Windows.Visibility.Hidden
             btnClear.Visibility = Windows.Visibility.Hidden
 
             'Create a bitmap of the scroll viewer and print from there
-            Dim bitMap As System.Drawing.Bitmap = clsScreenUtilities.ControlToImage(scrl1, 200, 200)
-            ' GetTempFileName creates its own empty file. Appending ".png" gives a separate name,
-            ' which the bitmap is saved under.
-            Dim temp_file As String = System.IO.Path.GetTempFileName & ".png"
+            Using bitMap As System.Drawing.Bitmap = clsScreenUtilities.ControlToImage(scrl1, 200, 200)
+                ' GetTempFileName creates its own empty file, which is removed. Appending ".png"
+                ' gives a separate name, which the bitmap is saved under.
+                Dim empty_file As String = System.IO.Path.GetTempFileName
+                Dim temp_file As String = empty_file & ".png"
+                System.IO.File.Delete(empty_file)
 
-            'Save and print..
-            bitMap.Save(temp_file, System.Drawing.Imaging.ImageFormat.Png)
+                'Save and print..
+                bitMap.Save(temp_file, System.Drawing.Imaging.ImageFormat.Png)
 
-            'Start the viewer
-            System.Diagnostics.Process.Start(temp_file)
-
-            btnPrint.Visibility = Windows.Visibility.Visible
-            btnClear.Visibility = Windows.Visibility.Visible
+                'Start the viewer
+                System.Diagnostics.Process.Start(temp_file)
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, vbInformation, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+        Finally
+            btnPrint.Visibility = Windows.Visibility.Visible
+            btnClear.Visibility = Windows.Visibility.Visible
         End Try
 
     End Sub
