@@ -40,8 +40,8 @@ Module modStays
             ' With Diff 60: F1 = 8.66, F2 = 5, A is about 40.9 degrees, F0 = sqrt(F1^2+AttH^2) =
             ' 13.23 and C is about 20.7 degrees.
             Dim A = Math.Atan(H1 * Math.Sin(Diff / 180 * Math.PI) / AttH)
-            ' When Diff is 0, F1 and A are 0, so F0 and C are NaN. No exception is raised.
-            Dim F0 = F1 / Math.Sin(A)
+            ' When Diff is 0, F1 and A are 0, so F0 takes its limiting value AttH.
+            Dim F0 = If(F1 = 0, AttH, F1 / Math.Sin(A))
             Dim C = Math.Atan(F2 / F0)
             ' Item1 is C and Item2 is A.
             Return (C, A)
