@@ -28,8 +28,7 @@ Module modMisc
             With myDTpicker
                 .Filter = "*.xml|*.xml"
                 .FileName = IIf(ProjectName.Length > 0, ProjectName, Descrip)
-                .ShowDialog()
-                If .FileName <> "" Then
+                If .ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso .FileName <> "" Then
                     ' The schema is written inline so that reading the file back restores the
                     ' column types.
                     ds.WriteXml(.FileName, XmlWriteMode.WriteSchema)
