@@ -444,7 +444,7 @@ Public Class clsLoadAndCalc
 
             'put creep temps into list
             If CreepTemperature > 0 Then
-                If Not TempList.Contains(CreepTemperature) Then
+                If Not TempList.Contains(F2C(CreepTemperature)) Then
                     TempList(cnt) = F2C(CreepTemperature)
                     cnt += 1
                 End If
