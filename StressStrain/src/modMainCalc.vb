@@ -231,6 +231,7 @@ Public Module modMainCalc
                     helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.IceLoad.PcntRTS = RTS
                     helper.CalcParamsOrig = helper.controller.performCalc(helper.CalcParamsOrig)
                     finalColumnList = CType(helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.AfterWindIceLoadCalc, AfterLoadCalculationType).AfterLoadCalcOutput 'worst wind_ice final
+                    initialColumnList = helper.CalcParamsOrig.Conductor.OneCaseOfInstallation.StringingChartCalc.StringingChartOutout
 
                 ElseIf lastFinalLoad.SagFt.Value > lastYears30.SagFt.Value Then
                     ' Loading governs, so the limits and lists from MainCalculationCallex are kept
@@ -307,8 +308,8 @@ Public Module modMainCalc
                             ' FinalLimit as a fraction, e.g. 40 becomes 0.40.
                             Dim RTSstart As Double = .CalcParamsOrig.Conductor.OneCaseOfInstallation.AutoSaggingCriteria.IceLoad.PcntRTS + 0.001
                             Dim RTSend As Double = FinalLimit / 100
-                            ' Tolerance is 30 % of FinalLimit. With FinalLimit 40, any result from
-                            ' 28 to 52 percent ends the search.
+                            ' Tolerance is 30 % of FinalLimit, below it only. With FinalLimit 40,
+                            ' any result from 28 to 40 percent ends the search.
                             Const tolerance As Single = 0.3F
                             Dim j As Int16 = 0
                             Do
@@ -325,7 +326,7 @@ Public Module modMainCalc
                                 If j >= 100 Then
                                     GoTo ERR1
                                 End If
-                                If Math.Abs(calcdRTS * 100 - FinalLimit) <= FinalLimit * tolerance Then Exit Do
+                                If calcdRTS * 100 <= FinalLimit AndAlso FinalLimit - calcdRTS * 100 <= FinalLimit * tolerance Then Exit Do
                                 If calcdRTS * 100 > FinalLimit Then
                                     RTSstart = RTS1
                                 Else
