@@ -118,6 +118,7 @@ Public Class clsOpenTiploadFile
                                     ' becomes "Attach Ht", and any "CBL" in a name becomes "%CBL".
                                     s1 = s1.Replace("_", " ")
                                     s1 = s1.Replace("CBL", "%CBL")
+                                    s2 = s1
                                     If tipClassmodel.dt_Tip.Columns.Contains(s1) Then
                                         ' Blank text would not convert to Boolean or Single, so
                                         ' those columns get False or 0. Other types take the text
@@ -166,7 +167,7 @@ Public Class clsOpenTiploadFile
 
         Catch ex As Exception
             MsgBox("Error in Load" & vbCrLf & ex.Message & vbCrLf & "record " & ccts & vbCrLf & "column " & _
-                   tipClassmodel.dt_Tip.Columns(l).ColumnName & vbCrLf & "s1=" & s2, _
+                   color & vbCrLf & "s1=" & s2, _
                    MsgBoxStyle.Critical, "Load file")
         End Try
     End Sub
@@ -488,9 +489,9 @@ Public Class clsOpenTiploadFile
 
             Dim bytes As Byte() = Convert.FromBase64String(contents)
 
-            ' GetTempFileName creates an empty file. The image is written to a second name with
-            ' the original extension added, such as tmp1A2B.tmp.png.
-            Dim tempfilename = Path.GetTempFileName() & extn
+            ' The image is written under a random temporary name with its original extension, such
+            ' as x1a2b3c4.d5e.png; no empty placeholder file is made.
+            Dim tempfilename = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & extn)
             File.WriteAllBytes(tempfilename, bytes)
             ' The first image with a given name is kept. A repeat still writes a temp file but is
             ' not registered.
@@ -940,7 +941,7 @@ Public Class clsOpenTiploadFile
     ''' </summary>
     Private Function Extract1(ByVal str1 As String) As String
         Dim arr As String() = Split(str1, ",")
-        If arr.Length > 0 Then
+        If arr.Length > 2 Then
             Return CStr(arr(2))
         Else
             Return CStr(0)
