@@ -58,12 +58,14 @@ Public Class clsPDFReport
         Static cnt As Int16
         Dim tmpfile_Report As String, tmpfile_options As String
         Dim tmpFile_final As String
+        Dim tmpBase_Report As String = "", tmpBase_options As String = ""
 
         cnt += 1
 
         Try
             ' The .pdf name comes from a fresh temp name, so each call writes to its own file.
-            tmpfile_Report = Path.GetTempFileName().Replace(".tmp", ".pdf")
+            tmpBase_Report = Path.GetTempFileName()
+            tmpfile_Report = tmpBase_Report.Replace(".tmp", ".pdf")
 
             With myDoc.Info
                 .Author = "SylaVia"
@@ -95,7 +97,8 @@ Public Class clsPDFReport
                 'add options report first...
 
                 Dim optDoc As New PNWReports.Structures.PNWDocument("")
-                tmpfile_options = Path.GetTempFileName & ".pdf"
+                tmpBase_options = Path.GetTempFileName
+                tmpfile_options = tmpBase_options & ".pdf"
                 optDoc.Add(OptionsReport({"General", "Sag Tension", "Tiploads", "Conductor Windage", "poles", "Span reduction Factor", "Load Combinations"}))
                 optDoc.Render(tmpfile_options)
 
@@ -123,8 +126,7 @@ Public Class clsPDFReport
 
                 Next
 
-                ' Derived from the report temp name, so the merged file is also unique per call
-                ' and the unmerged report is kept.
+                ' Derived from the report temp name, so the merged file is also unique per call.
                 tmpFile_final = tmpfile_Report & ".options.pdf"
                 MasterDoc.Save(tmpFile_final)
 
@@ -140,10 +142,23 @@ Public Class clsPDFReport
             MsgBox(ex.Message, MsgBoxStyle.Information,
                    Assembly.GetCallingAssembly.GetName.Name & ":" & System.Reflection.MethodBase.GetCurrentMethod.Name)
             Return False
+        Finally
+            DeleteTempFile(tmpBase_Report)
+            DeleteTempFile(tmpfile_Report)
+            DeleteTempFile(tmpBase_options)
+            DeleteTempFile(tmpfile_options)
+            DeleteTempFile(tmpFile_final)
         End Try
 
 
     End Function
+
+    Private Sub DeleteTempFile(ByVal f As String)
+        Try
+            If Not String.IsNullOrEmpty(f) AndAlso File.Exists(f) Then File.Delete(f)
+        Catch ex As Exception
+        End Try
+    End Sub
 
     Private Sub InsertHeading()
 
@@ -335,9 +350,10 @@ Public Class clsPDFReport
                             al.Add("Fixed load mag.")
                             al.Add(TipModel.oPlant1.Load & " " & LoadIM)
                             ' Plant 1 is always the second column when included. The blanks pad
-                            ' the row toward the four-cell width used elsewhere.
-                            al.Add("")
-                            al.Add("")
+                            ' the row with one cell per other included item.
+                            If TipModel.oPlant2.Include Then al.Add("")
+                            If TipModel.oStay1.Include Then al.Add("")
+                            If TipModel.oStay2.Include Then al.Add("")
 
                             AddaRow(tbl, al)
                         End If
@@ -529,6 +545,9 @@ Public Class clsPDFReport
 
                         Dim GotInfo As Boolean = False
                         rowContent(0) = Labels2(rowIDX)
+                        For i As Int16 = 1 To numConditions
+                            rowContent(i) = "" 'reset all fields in that row
+                        Next
 
                         For colIDX = 0 To TipModel.ResultsAll.Count - 1 'For each circuit...
 
@@ -703,7 +722,7 @@ Public Class clsPDFReport
 
                 For Each SR_attht In attht_List
                     'Get SortedResults.
-                    drs_KingboltResults = TipModel.dtKingboltResults.Select("attht=" & CStr(SR_attht), "load DESC")
+                    drs_KingboltResults = TipModel.dtKingboltResults.Select("attht=" & SR_attht.ToString(System.Globalization.CultureInfo.InvariantCulture), "load DESC")
 
                     dr = drs_KingboltResults(0)
                     'table shows attht, load, direction,
