@@ -862,7 +862,7 @@ Public Class clsTiploadModel
             'transfer the result into the array of reports
             Dim IntArray(359) As loadsByWindAngle
             If Not IsNothing(_dictRes("array")) Then
-                Array.Copy(_dictRes("array"), IntArray, 359)
+                Array.Copy(_dictRes("array"), IntArray, 360)
                 For i = 0 To 359
                     FullReport(LoadsTicked, i) = IntArray(i)
                 Next
@@ -1160,10 +1160,10 @@ Public Class clsTiploadModel
     Private Function DoBiaxialCheck(ByRef _dictRes As Dictionary(Of String, Object), sPole As StructParameters, ByVal PoleVertStrength As Single, ByVal StRedfact As Single) As (String, String)
         Try
 
-            Dim vertLoadPu As Single = Math.Abs(_dictRes("vert") / (StRedfact * PoleVertStrength))
+            Dim vertLoadPu As Single = Math.Abs(_dictRes("vert") / (StRedfact * api.ConvkN2lbs(PoleVertStrength, False)))
             If vertLoadPu < 0.7 Then
-                Dim FaceLoadPu As Single = Math.Abs(_dictRes("worst-face") / (StRedfact * sPole.limitultimate))
-                Dim SideLoadPu As Single = Math.Abs(_dictRes("worst-side") / (StRedfact * sPole.limitTrans))
+                Dim FaceLoadPu As Single = Math.Abs(_dictRes("worst-face") / (StRedfact * api.ConvkN2lbs(sPole.limitultimate, False)))
+                Dim SideLoadPu As Single = Math.Abs(_dictRes("worst-side") / (StRedfact * api.ConvkN2lbs(sPole.limitTrans, False)))
                 Dim power As Single = 0.92 + 0.83 * vertLoadPu
                 Dim biaxial As Single = (FaceLoadPu ^ power) + (SideLoadPu ^ power)
 
@@ -1226,7 +1226,7 @@ Public Class clsTiploadModel
                 FtX = 0
                 FtY = 0
                 ' Only rows whose windangle equals WindAngle exactly contribute to a height.
-                drArr = RawData.Select("attht=" & Ht & " AND windangle=" & WindAngle)
+                drArr = RawData.Select("attht=" & Ht.ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND windangle=" & WindAngle.ToString(System.Globalization.CultureInfo.InvariantCulture))
                 For j As Int16 = 0 To drArr.Count - 1 Step 1
                     FtX += (((drArr(j).Item("ftx") * Ftfactor) + (drArr(j).Item("wnx cond") * Wnfactor)) * (drArr(j).Item("num conductors")))
                     FtY += (((drArr(j).Item("fty") * Ftfactor) + (drArr(j).Item("wny cond") * Wnfactor)) * (drArr(j).Item("num conductors")))
@@ -1404,12 +1404,17 @@ Public Class clsTiploadModel
             If api.StandardToUse = SelectedStandard.kN Then
                 With e.Row
                     Dim new_value As Object = e.ProposedValue
+                    Dim condCode As Object = .Item("conductor")
+                    If e.Column.ColumnName = "conductor" Then
+                        new_value = .Item("tensvalue")
+                        condCode = e.ProposedValue
+                    End If
                     Select Case (.Item("tenstype") & "").ToString.ToLower
                         Case "%cbl"
                             'get cbl from conductor and work out the tensionkn
-                            If Not IsDBNull(.Item("conductor")) Then
+                            If Not IsDBNull(condCode) Then
                                 If IsNumeric(new_value) Then
-                                    Dim cond As CondParameters = CondsDB.Item(.Item("conductor"))
+                                    Dim cond As CondParameters = CondsDB.Item(condCode)
                                     .Item("tensionkn") = Math.Round(new_value * cond.CBL / 100, 2)
                                 End If
                             End If
