@@ -277,7 +277,7 @@ Partial Public Class frmTipLoad
                                                     thisrow.Item(indx) = 1
                                                 Case "sectlen"
                                                     'if its blank, put in spanlength
-                                                    If CDbl(value) = 0.0 Then value = CStr(thisrow.Item("span length"))
+                                                    If Trim(value) = "" OrElse CDbl(value) = 0.0 Then value = CStr(thisrow.Item("span length"))
                                                     thisrow.Item(indx) = value
                                                 Case "tenstype"
                                                     ' Both tenstype and tensvalue are set here. A
