@@ -85,10 +85,13 @@ Partial Public Class frmTipLoad
                 ptp(3).X = CInt(width / 2 + Cosd(Dir) + 2 * yScale * Cosd(Dir) + 1 * xScale * Sind(Dir))
                 ptp(2).Y = CInt(width / 2 + Sind(Dir) + 2 * yScale * Sind(Dir) + 1 * xScale * Cosd(Dir))
                 ptp(2).X = CInt(width / 2 + Cosd(Dir) + 2 * yScale * Cosd(Dir) - 1 * xScale * Sind(Dir))
-                .CreateGraphics().DrawPolygon(p, ptp)
+                Using g As Graphics = .CreateGraphics()
+                    g.DrawPolygon(p, ptp)
+                End Using
             End With
             p.Width = 2
             p.Color = Color.Black
+            p.Dispose()
         Catch ex As Exception
 
         End Try
@@ -141,7 +144,7 @@ Partial Public Class frmTipLoad
     Private Function GetPtFlex(rawvalue As Single) As Single
         Try
             Select Case CShort(api.GetPnWOpt("tiploads", "pointflex"))
-                Case 1 ' flex is percent of length
+                Case 1 ' flex is a fraction of the sinking depth
                     Return CSng(Math.Round(rawvalue * txtSunk.ToSingle, 2))
                 Case 2 ' height above ground
                     ' Example: rawvalue 10 on a 12.5 pole gives d = 1.25, and with sunk 1.85 the
@@ -312,7 +315,9 @@ Partial Public Class frmTipLoad
             HtmlPanel1.Text = ""
             TipResult = ""
 
-            Panel1.CreateGraphics().Clear(Panel1.BackColor)
+            Using g As Graphics = Panel1.CreateGraphics()
+                g.Clear(Panel1.BackColor)
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "Clear results")
@@ -343,6 +348,7 @@ Partial Public Class frmTipLoad
             If FileName <> "" Then
                 Dim sT As New MemoryStream
                 sT = SavetoStream()
+                If sT Is Nothing Then Exit Sub
                 Dim sw As New StreamWriter(FileName)
                 sT.Position = 0
                 Dim sr As New StreamReader(sT)
