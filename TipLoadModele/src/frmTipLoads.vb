@@ -367,6 +367,8 @@ Partial Public Class frmTipLoad
                         .AutoCompleteSource = AutoCompleteSource.CustomSource
                     End With
 
+                ElseIf TypeOf e.Control Is TextBox Then
+                    CType(e.Control, TextBox).AutoCompleteMode = AutoCompleteMode.None
                 End If
             End If
 
@@ -398,10 +400,12 @@ Partial Public Class frmTipLoad
                     f.PoleHt = txtHt.ToSingle
                     f.ShowDialog()
                     dgCcts(e.ColumnIndex, e.RowIndex).Value = f.RetVal
+                    f.Dispose()
                 Case "MES"
                     Dim f As New LoadMESform.frmMESfromSag
                     f.ShowDialog()
                     dgCcts(e.ColumnIndex, e.RowIndex).Value = f.MES
+                    f.Dispose()
                 Case "tensvalue"
                     If clsBririRex.StressStrain = False Then
                     Else
@@ -409,6 +413,7 @@ Partial Public Class frmTipLoad
                         ' OrElse keeps a DBNull cell from being compared with "".
                         If IsDBNull(dgCcts("circuit id", e.RowIndex).Value) OrElse dgCcts("circuit id", e.RowIndex).Value = "" Then
                             L2ccid = InputBox("Enter a unique ID for this circuit", "ID")
+                            dgCcts("circuit id", e.RowIndex).Value = L2ccid
                         Else
                             L2ccid = dgCcts("circuit id", e.RowIndex).Value
                         End If
