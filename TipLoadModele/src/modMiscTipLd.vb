@@ -19,6 +19,7 @@ Module modMiscTipLd
 
     Friend api As New clsBririRex
     Private theForm As frmTipLoad
+    Private logoFile As String
 
     Public Structure aStay
         Friend AttHt As Single
@@ -110,6 +111,7 @@ Module modMiscTipLd
             renderer.Document = doc
             renderer.RenderDocument()
             renderer.PdfDocument.Save(pdffile)
+            If IO.File.Exists(logoFile) Then IO.File.Delete(logoFile)
 
             'add options report
             Dim doc2 As PNWReports.Structures.PNWDocument, pdfFile2 As String
@@ -178,11 +180,15 @@ Module modMiscTipLd
                 para.AddPageField()
                 para.AddTab()
                 para.AddText("Report by Poles 'n' Wires " & vers & "/" & Assembly.GetExecutingAssembly().GetName().Version.ToString & " #" & Util.LicenceFileValues("serial"))
-                bmp = New Bitmap(My.Resources.logo30mm600dpi)
+                Using logoRes As System.Drawing.Image = My.Resources.logo30mm600dpi
+                    bmp = New Bitmap(logoRes)
+                End Using
                 ' AddImage takes a file path, so the logo resource is first written to a temporary
                 ' PNG.
                 Dim pic As String = System.IO.Path.GetTempFileName() & ".png"
                 bmp.Save(pic, System.Drawing.Imaging.ImageFormat.Png)
+                bmp.Dispose()
+                logoFile = pic
                 Dim gfximage As MigraDoc.DocumentObjectModel.Shapes.Image = para.AddImage(pic)
                 gfximage.LockAspectRatio = True
                 gfximage.Height = "12mm"
@@ -419,7 +425,7 @@ Module modMiscTipLd
                 ' countRows counts every cell written above, so this is roughly the number of rows
                 ' per load. For example, 3 loads with 8 filled rows give 24 cells, and (24 + 1) /
                 ' 3 rounds to 8 when stored in the Short.
-                countRows = (countRows + 1) / dictResults.Count 'calc num of rows per load
+                If dictResults.Count > 0 Then countRows = (countRows + 1) / dictResults.Count 'calc num of rows per load
 
                 'write face, side results
                 If theForm.txtFace.Text.Length > 0 AndAlso theForm.txtFace.ToSingle > 0 Then
@@ -430,6 +436,9 @@ Module modMiscTipLd
 
                         WrittenAHeaderRow = False
                         s(0) = p3(j)
+                        For x As Short = 1 To lTicked
+                            s(x) = ""
+                        Next
 
                         For i As Short = 0 To (dictResults.Count - 1)
                             Try
@@ -444,7 +453,7 @@ Module modMiscTipLd
                         Next
                         If WrittenAHeaderRow Then AddaRow(tableAr, s)
                     Next
-                    countRows += countRows2 / dictResults.Count 'calc num of rows per load
+                    If dictResults.Count > 0 Then countRows += countRows2 / dictResults.Count 'calc num of rows per load
                 End If
 
 
@@ -721,7 +730,7 @@ Module modMiscTipLd
                 ' After sorting by load descending, the first row is the largest load at this
                 ' height across every load case. Its direction and load case name are printed with
                 ' it.
-                drs = dtResult.Select("attht=" & A, "load DESC")
+                drs = dtResult.Select("attht=" & A.ToString(System.Globalization.CultureInfo.InvariantCulture), "load DESC")
 
                 dr = drs(0)
 
