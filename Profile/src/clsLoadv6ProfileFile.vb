@@ -273,7 +273,7 @@ Public Class clsLoadv6ProfileFile
                         Dim strfrom As String = arrP(0).Item("id")
                         Dim strto As String = arrP(arrP.Length - 1).Item("id")
 
-                        Dim arrpole() As DataRow = dt_profpoles.Select("distance>=" & GetPoleCh(strfrom) & " and distance<=" & GetPoleCh(strto), "distance")
+                        Dim arrpole() As DataRow = dt_profpoles.Select("distance>=" & GetPoleCh(strfrom).ToString(System.Globalization.CultureInfo.InvariantCulture) & " and distance<=" & GetPoleCh(strto).ToString(System.Globalization.CultureInfo.InvariantCulture), "distance")
                         For Each dr As DataRow In arrpole
 
                             Dim id As String = dr("id")

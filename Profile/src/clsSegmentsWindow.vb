@@ -196,7 +196,7 @@ Public Class clsSegmentsWindow
                 chEnd = GetPoleCh(LastPoleID)
                 ' The range is inclusive, so the first and last poles themselves become attachment
                 ' points.
-                Rws = dt_profpoles.Select("distance>=" & chStart & " and distance <=" & chEnd, "distance")
+                Rws = dt_profpoles.Select("distance>=" & chStart.ToString(System.Globalization.CultureInfo.InvariantCulture) & " and distance <=" & chEnd.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance")
 
                 'the attpt dlg only shows attpts in the current segment, so it is not possible to delete one outside of the original values 
                 'so attpts not between the first and last pole are removed
@@ -204,7 +204,7 @@ Public Class clsSegmentsWindow
                 If Not Binds1JustMoving Then  ' if the binding is 1 just moving and CurSegmnt is false then the 1st pole is changing and the current attpts must be enhanced, not replaced
                     'remove existing rows from attViewI for points outside the new (or current) range - these will be removed from the main table
                     AttViewI.Table = dt_seg_attpt
-                    AttViewI.RowFilter = "strsection='" & StrainSection & "' AND (chain<" & chStart & " OR chain >" & chEnd & ")"
+                    AttViewI.RowFilter = "strsection='" & StrainSection & "' AND (chain<" & chStart.ToString(System.Globalization.CultureInfo.InvariantCulture) & " OR chain >" & chEnd.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
                     AttViewI.Sort = "chain"
                     ' Rows are deleted from the end backwards because each Delete shrinks the view
                     ' and shifts the later indices. The deletes are marked in dt_seg_attpt itself.

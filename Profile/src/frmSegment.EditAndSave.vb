@@ -27,7 +27,7 @@ Partial Public Class frmSegment
 
                 ' Only poles strictly beyond the start distance, in distance order, so the start
                 ' pole never appears as a finish choice.
-                drs2 = dt_profpoles.Select("distance>" & drs(0)("distance"), "distance")
+                drs2 = dt_profpoles.Select("distance>" & Convert.ToString(drs(0)("distance"), System.Globalization.CultureInfo.InvariantCulture), "distance")
                 cmbFinishPole.Items.Clear()
                 For i = 0 To drs2.Count - 1
                     cmbFinishPole.Items.Add(clsSeg.CmbString(drs2(i)("id"), drs2(i)("distance")))

@@ -478,14 +478,14 @@ Module modProfileCalcs
             ' nearest strictly after. If there is no ground point on that side, the index throws
             ' and the function returns False.
             If bLeft = True Then
-                drs = dt_ground.Select("chainage<" & drspoles(0)("distance").ToString, "chainage")
+                drs = dt_ground.Select("chainage<" & Convert.ToString(drspoles(0)("distance"), System.Globalization.CultureInfo.InvariantCulture), "chainage")
                 newchl = drs(drs.Count - 1)("chainage")
             Else
-                drs = dt_ground.Select("chainage>" & drspoles(0)("distance").ToString, "chainage")
+                drs = dt_ground.Select("chainage>" & Convert.ToString(drspoles(0)("distance"), System.Globalization.CultureInfo.InvariantCulture), "chainage")
                 newchl = drs(0)("chainage")
             End If
 
-            drspoles = dt_profpoles.Select("distance=" & newchl)
+            drspoles = dt_profpoles.Select("distance=" & newchl.ToString(System.Globalization.CultureInfo.InvariantCulture))
             ' Refuses the move when another pole already sits at the target chainage.
             If drspoles.Count > 0 Then
                 MsgBox("Pole cannot be moved to that position", MsgBoxStyle.Information, "Snap pole")

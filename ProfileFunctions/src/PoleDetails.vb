@@ -194,7 +194,7 @@ Public Class PoleDetails
                 ' A pole at chainage 0 gets no span label.
                 If Ch > 0 Then
                     'Search the pole profile datatable for the first pole which has a previous chainage 
-                    Spandatarow = dt_profpoles.Select("distance < " & Ch.ToString, "distance")
+                    Spandatarow = dt_profpoles.Select("distance < " & Ch.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance")
                     If Spandatarow.Count > 0 Then 'we have a previous pole 
 
                         earlierPole = Spandatarow(Spandatarow.Length - 1)
@@ -386,7 +386,7 @@ Public Class PoleDetails
                     Dim Spanlen As Single
                     Dim GLAtChainage As Single
 
-                    Spandatarow = dt_profpoles.Select("distance < " & Ch.ToString, "distance")
+                    Spandatarow = dt_profpoles.Select("distance < " & Ch.ToString(System.Globalization.CultureInfo.InvariantCulture), "distance")
                     If Spandatarow.Count > 0 Then 'we have a previous pole 
                         Dim earlierPole As DataRow
                         earlierPole = Spandatarow(Spandatarow.Length - 1)

@@ -593,9 +593,9 @@ Public Module modCommonStuff
         Try
             If _GLTable.Rows.Count > 0 Then
                 Dim LowE As Double, LowN As Double, dr As DataRow(), chi As Single, easting, northing As Double, lowch As Single, niwx As Double, niwy As Double
-                dr = _GLTable.Select("chainage>=" & Chainage, "chainage")
+                dr = _GLTable.Select("chainage>=" & Chainage.ToString(System.Globalization.CultureInfo.InvariantCulture), "chainage")
                 If dr.Count = 0 Then 'chainage is after the end of the GL
-                    dr = _GLTable.Select("chainage<" & Chainage, "chainage")
+                    dr = _GLTable.Select("chainage<" & Chainage.ToString(System.Globalization.CultureInfo.InvariantCulture), "chainage")
                     LowE = dr(dr.Count - 1).Item("easting")
                     LowN = dr(dr.Count - 1).Item("northing")
                     lowch = dr(dr.Count - 1).Item("chainage")
@@ -607,7 +607,7 @@ Public Module modCommonStuff
                     niwx = LowE + (Chainage - lowch)
                 Else
                     easting = dr(0).Item("easting") : northing = dr(0).Item("northing") : chi = dr(0).Item("chainage")
-                    dr = _GLTable.Select("chainage<" & Chainage, "chainage") 'find point immediately before Chainage
+                    dr = _GLTable.Select("chainage<" & Chainage.ToString(System.Globalization.CultureInfo.InvariantCulture), "chainage") 'find point immediately before Chainage
                     If dr.Count > 0 Then
                         LowE = dr(dr.Count - 1).Item("easting")
                         LowN = dr(dr.Count - 1).Item("northing")

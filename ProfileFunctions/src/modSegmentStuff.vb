@@ -347,7 +347,7 @@ Public Module modSegmentStuff
             LastPole = ds(ds.Length - 1)("id")
             LastPoleAttPt = ds(ds.Length - 1)("attht")
             ' find poles with the same IDs as the first or last pole in the current segment with the selected attachment point height
-            ds = dt_seg_attpt.Select("strsection<>'" & CurrentSegID & "' AND ((attht=" & FirstPoleAttPt & " AND id='" & FirstPole & "') OR (attht=" & LastPoleAttPt & " AND id='" & LastPole & "'))")
+            ds = dt_seg_attpt.Select("strsection<>'" & CurrentSegID & "' AND ((attht=" & FirstPoleAttPt.ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND id='" & FirstPole & "') OR (attht=" & LastPoleAttPt.ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND id='" & LastPole & "'))")
             Dim PartnerSegsList As New List(Of String)
             If ds.Count > 0 Then
                 Dim sSag, sTension As String

@@ -184,7 +184,7 @@ Public Class segmentsWPF
             dv_First.Sort = "distance"
             ' The last pole is left out of the start list, so a segment cannot start at the final
             ' pole.
-            dv_First.RowFilter = "distance<" & ProfileFunctions.PoleStuffMore.ChainageOfLastPole().ToString
+            dv_First.RowFilter = "distance<" & ProfileFunctions.PoleStuffMore.ChainageOfLastPole().ToString(System.Globalization.CultureInfo.InvariantCulture)
             dv_LastPole.Table = dt_profpoles
             dv_LastPole.Sort = "distance"
             cmbStartPole.ItemsSource = dv_First
@@ -383,7 +383,7 @@ Public Class segmentsWPF
             Dim StartPoleChainage As Single = GetPoleCh(StartPole)
             ' The finish list keeps only poles beyond the start chainage, so finish is always
             ' strictly after start.
-            dv_LastPole.RowFilter = "distance>" & StartPoleChainage.ToString
+            dv_LastPole.RowFilter = "distance>" & StartPoleChainage.ToString(System.Globalization.CultureInfo.InvariantCulture)
             FixAttPtsBeforeLeftPole(txtStrSect.Text, StartPole)
 
         Catch ex As Exception
@@ -402,8 +402,8 @@ Public Class segmentsWPF
 
             AdjustAttPtsAfterLast(txtStrSect.Text, cmbFinishPole.Text)
             dv_attPts.RowFilter = "strsection='" & txtStrSect.Text & "'" &
-                                        " AND chain>=" & GetPoleCh(cmbStartPole.Text).ToString &
-                                        " AND chain<=" & GetPoleCh(cmbFinishPole.Text).ToString
+                                        " AND chain>=" & GetPoleCh(cmbStartPole.Text).ToString(System.Globalization.CultureInfo.InvariantCulture) &
+                                        " AND chain<=" & GetPoleCh(cmbFinishPole.Text).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information,
