@@ -164,7 +164,7 @@ Partial Public Class frmPoles
                 saveElem(ele, "stay1_dir", dr.Item("staydir"))
                 saveElem(ele, "stay1_angle", dr.Item("stayangle"))
                 saveElem(ele, "stay1_att_ht", dr.Item("stayht"))
-                saveElem(ele, "stay1_checked", CStr(dr.Item("stayed")))
+                saveElem(ele, "stay1_checked", If(IsDBNull(dr.Item("stayed")), CStr(False), CStr(dr.Item("stayed"))))
                 ' Only one stay is taken from the pole row. The second stay is always written as
                 ' zero and unchecked.
                 saveElem(ele, "stay2_dir", "0")
@@ -276,7 +276,7 @@ Partial Public Class frmPoles
                     If dr.Count > 0 Then
                         For Each iRow In dr
                             iRow.BeginEdit()
-                            iRow("attht") = Round(iRow("attht") + hdif, 3)
+                            If Not IsDBNull(iRow("attht")) Then iRow("attht") = Round(iRow("attht") + hdif, 3)
                             iRow.EndEdit()
                         Next
                     End If
@@ -284,7 +284,7 @@ Partial Public Class frmPoles
                     If dr.Count > 0 Then
                         For Each iRow In dr
                             iRow.BeginEdit()
-                            iRow("attht") = Round(iRow("attht") + hdif, 3)
+                            If Not IsDBNull(iRow("attht")) Then iRow("attht") = Round(iRow("attht") + hdif, 3)
                             iRow.EndEdit()
                         Next
                     End If

@@ -429,7 +429,7 @@ Public Module modCommonStuff
             SaveElem(thing, "stay1_angle", dP.Item("stayangle"))
             SaveElem(thing, "stay1_att_ht", dP.Item("stayht"))
             SaveElem(thing, "stay1_wire", dP.Item("staycode"))
-            SaveElem(thing, "stay1_checked", CStr(dP.Item("stayed")))
+            SaveElem(thing, "stay1_checked", If(IsDBNull(dP.Item("stayed")), CStr(False), CStr(dP.Item("stayed"))))
             ' The second stay is always written as unused defaults.
             SaveElem(thing, "stay2_dir", "0")
             SaveElem(thing, "stay2_angle", "0")
