@@ -304,9 +304,8 @@ Public Module modProfile
                     Next
                     ' Ruling span, sqrt(sum of span³ / sum of spans). Spans of 100 and 200 give
                     ' sqrt((1,000,000 + 8,000,000) / 300) = sqrt(30,000) = 173.21. With fewer than
-                    ' two included attachments both sums are 0 and the result is NaN, not an
-                    ' error.
-                    Return Math.Round(Math.Sqrt(sum13 / sum2), 2)
+                    ' two included attachments both sums are 0 and the result is 0.
+                    Return If(sum2 > 0, Math.Round(Math.Sqrt(sum13 / sum2), 2), 0)
 
                 Case -1
                     Return SpLen 'the span length

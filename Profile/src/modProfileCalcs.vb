@@ -223,8 +223,8 @@ Module modProfileCalcs
                     Ch = LastSelected(1).X
                 End If
 
-                ' Only the first circuit's span is checked against Ch.
-                If CCTDet1.Lch <= Ch And CCTDet1.Rch >= Ch Then
+                ' Both circuits' spans are checked against Ch.
+                If CCTDet1.Lch <= Ch And CCTDet1.Rch >= Ch And CCTDet2.Lch <= Ch And CCTDet2.Rch >= Ch Then
                     Dim pp1, pp2 As Single
                     'vertical offset at mouse ch
                     pp1 = ProfileCommon.ProfilePoint(CCTDet1.Lch, CCTDet1.LattAbs, CCTDet1.Rch, CCTDet1.RattAbs, Ch - CCTDet1.Lch, CCTDet1.Sag)
