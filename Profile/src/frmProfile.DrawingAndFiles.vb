@@ -88,7 +88,7 @@ Loop1:
                                         'now look ahead to see if height > or < looking at
                                         If i > 0 Then
                                             'ok, its not the 1st one then
-                                            If y <> rs(i - 1).Item("clearance1") Then
+                                            If y <> If(rs(i - 1).Item("clearance1").ToString = "", clear1, CSng(rs(i - 1).Item("clearance1"))) Then
                                                 'heights of allowance line different so draw
                                                 .DXFPoly(2, rs(i - 1).Item("chainage"), (rs(i - 1).Item("level") + y) * Vs_DXF_, "0", col, "GROUND", lt, "-1")
                                             End If
@@ -106,7 +106,7 @@ Loop1:
                                         'now look ahead to see if height > or < looking at
                                         If i > 0 Then
                                             'ok, its not the 1st one then
-                                            If y <> rs(i - 1).Item("clearance2") Then
+                                            If y <> If(rs(i - 1).Item("clearance2").ToString = "", clear2, CSng(rs(i - 1).Item("clearance2"))) Then
                                                 'heights of allowance line different so draw
                                                 .DXFPoly(2, rs(i - 1).Item("chainage"), (rs(i - 1).Item("level") + y) * Vs_DXF_, "0", col, "GROUND", lt, "-1")
                                             End If
@@ -440,9 +440,6 @@ Loop1:
             Dim sFile As String
             If Not DoYouWantToSaveCurrentProject() Then
 
-                ' The profile is cleared before the dialog is shown, so cancelling the dialog
-                ' still leaves it empty.
-                ClearTheLot()
                 If aFile = "" Then
                     With OpenFileDialog1
                         .Filter = "*.pnw,*.pnwx|*.pnw;*.pnwx"
@@ -460,7 +457,9 @@ Loop1:
                 Else
                     sFile = aFile
                 End If
-
+                ' The profile is cleared once a file has been chosen, so cancelling the dialog
+                ' leaves the current profile in place.
+                ClearTheLot()
 
                 ' Option Compare Text makes this test case-insensitive, so ".PNWX" also opens as
                 ' XML. Every other extension goes to the v6 reader.
@@ -498,10 +497,11 @@ Loop1:
             SetProjectTitle(sFile, ProjTitle)
             m_MruList.Add(sFile)
             DrawPic(Nothing, "")
-            Me.Cursor = Cursors.Default
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodBase.GetCurrentMethod.Name)
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
