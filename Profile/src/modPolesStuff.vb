@@ -16,9 +16,10 @@ Module modPolesStuff
             If sfm.ShowDialog AndAlso sfm.FileName <> "" Then
                 fname = sfm.FileName
 
-                ' On error this returns Nothing after showing its own message. Reading its rows
-                ' then throws, and the catch below reports that too.
+                ' On error this returns Nothing after showing its own message, and the export
+                ' stops there.
                 Dim dt = CreateTableForPoleInfo()
+                If dt Is Nothing Then Exit Sub
                 'now create new blank workbook
                 Dim spof As New ExcelWrapper.ExcelFile(fname, False)
                 Dim wsheet As New ExcelWrapper.WBSheet("Poles")
