@@ -74,6 +74,7 @@ Partial Public Class frmPoles
                         dgPoles.Item("distance", rw).Value = frm.ReturnValue
                         dgpoles_CellEndEdit(sender, e)
                     End If
+                    frm.Dispose()
                 Case Else
             End Select
         Catch ex As Exception

@@ -247,6 +247,7 @@ Partial Public Class frmProfile
                             DropPole = False
 
                             RefreshProfile(cur.txtID.Text)
+                            cur.Dispose()
                         End If
                         If DropRemark = True Then
                             Dim aFrmtxt As New frmText1

@@ -520,6 +520,7 @@ Public Module modProfile
                 bmpLogo = New Bitmap(My.Resources.logo30mm600dpi)
                 sLogo = System.IO.Path.GetTempFileName & ".png"
                 bmpLogo.Save(sLogo, ImageFormat.Png)
+                bmpLogo.Dispose()
                 Dim imgLogo As MigraDoc.DocumentObjectModel.Shapes.Image = para.AddImage(sLogo)
                 imgLogo.LockAspectRatio = True
                 imgLogo.Height = "10mm"

@@ -348,6 +348,8 @@ Public Class frmStaysModule
         ' Each GetHdc must be released before its Graphics is used again.
         myGraphics.ReleaseHdc(frm_dc)
         bm_graphics.ReleaseHdc(bm_dc)
+        bm_graphics.Dispose()
+        myGraphics.Dispose()
 
         Return bm
     End Function
