@@ -87,7 +87,7 @@ Public Class frmPlanView
 
     End Sub
 
-    Private Sub frmplanview_Leave(sender As Object, e As EventArgs) Handles Me.FormClosed
+    Private Sub frmplanview_FormClosed(sender As Object, e As EventArgs) Handles Me.FormClosed
         ' The drawing and window are released when the form closes.
         DeleteDrawing(hLcDrw2)
         DeleteWindow(hLcWnd2)
