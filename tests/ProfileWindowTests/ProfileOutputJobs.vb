@@ -176,6 +176,17 @@ Public Class ProfileOutputJobs
     End Sub
 
     <Fact>
+    Public Sub ImportsASolnotraTextFileWithUnixLineEndings()
+        Dim file = Temp("survey-lf.txt")
+        IO.File.WriteAllText(file, String.Join(vbLf, {"Easting,Northing,Elevation,ID,Height,Length", "1000,5000,100", "1030,5040,101,T1,10.5,12", "1060,5080,99,edge", "1090,5120,98,T2,9"}))
+        Using w As New ProfileWindow
+            Assert.Equal(Imported, Import(w, "Import Easting/Northing/Elevation/Pole", file))
+            Assert.Equal({"0", "50", "100", "150"}, Col(dt_ground, "chainage"))
+            Assert.Equal({"T1", "T2"}, Col(dt_profpoles, "id"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImportsGroundAndPolesFromASolnotraDxfFile()
         Dim file = Temp("survey.dxf")
         ' Ground points in 3D on pnwground; on pnwpoles a pole 10.5 high at the middle point named by its text, and an unnamed one at the end.
@@ -234,22 +245,29 @@ Public Class ProfileOutputJobs
         Next
     End Sub
 
-    <Fact>
-    Public Sub ImportsGroundAndPolesFromADxfFile()
+    <Theory>
+    <InlineData("LINE")>
+    <InlineData("POLYLINE")>
+    Public Sub ImportsGroundAndPolesFromADxfFile(drawn As String)
         Dim file = Temp("ground.dxf")
         ' frmMain keeps its settings in the program's options file in the data folder an install makes.
         Dim dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "SylaVia", "polesnwires")
         IO.Directory.CreateDirectory(dir)
         Dim ini = IO.Path.Combine(dir, "options.ini")
         Dim saved = If(IO.File.Exists(ini), IO.File.ReadAllText(ini), Nothing)
-        ' Ground drawn at 1 unit a metre from (500, 100); poles 10 and 9 high at its ends, the first named by a text before it.
-        IO.File.WriteAllLines(file, {"0", "SECTION", "2", "HEADER", "9", "$ACADVER", "1", "AC1009", "0", "ENDSEC", "0", "SECTION", "2", "ENTITIES",
-                                     "0", "LINE", "8", "ground", "10", "500", "20", "100", "11", "600", "21", "102",
-                                     "0", "LINE", "8", "ground", "10", "600", "20", "102", "11", "700", "21", "98",
+        ' Ground drawn at 1 unit a metre from (500, 100), as two lines or as a polyline of vertices; poles 10 and 9 high at its ends, the first named by a text before it.
+        Dim ground = If(drawn = "LINE", {"0", "LINE", "8", "ground", "10", "500", "20", "100", "11", "600", "21", "102",
+                                         "0", "LINE", "8", "ground", "10", "600", "20", "102", "11", "700", "21", "98"},
+                                        {"0", "POLYLINE", "8", "ground", "66", "1", "10", "0", "20", "0", "30", "0",
+                                         "0", "VERTEX", "8", "ground", "10", "500", "20", "100", "30", "0",
+                                         "0", "VERTEX", "8", "ground", "10", "600", "20", "102", "30", "0",
+                                         "0", "VERTEX", "8", "ground", "10", "700", "20", "98", "30", "0",
+                                         "0", "SEQEND", "8", "ground"})
+        IO.File.WriteAllLines(file, {"0", "SECTION", "2", "HEADER", "9", "$ACADVER", "1", "AC1009", "0", "ENDSEC", "0", "SECTION", "2", "ENTITIES"}.Concat(ground).Concat({
                                      "0", "TEXT", "8", "poles", "10", "500", "20", "111", "40", "2", "1", "D1",
                                      "0", "LINE", "8", "poles", "10", "500", "20", "100", "11", "500", "21", "110",
                                      "0", "LINE", "8", "poles", "10", "700", "20", "98", "11", "700", "21", "107",
-                                     "0", "ENDSEC", "0", "EOF"})
+                                     "0", "ENDSEC", "0", "EOF"}))
         Using w As New ProfileWindow
             Dim texts = Import(w, "Import chainage/level from DXF", file, Sub(f)
                                                                 If f.Name = "frmMain" AndAlso f.Visible Then
