@@ -170,6 +170,21 @@ Public Class ProfileMeasureJobs
     End Sub
 
     <Fact>
+    Public Sub SagToMatchOnSlopingGroundKeepsTheTensionOfTheSameSag()
+        Using w As New ProfileWindow
+            ' Ground at P2 raised 20 m: the attachments of P1-P2 are 22 m apart in level.
+            dt_ground.Rows(1)("level") = 122
+            w.Form.RefreshProfile("")
+            ' The hot circuit matched to its own sag keeps the section's 20 %CBL.
+            Pick(w, 30, Lev(Cct(1, 50), 30))
+            Pick(w, 70, Lev(Cct(1, 50), 70))
+            w.Click("mnuSagToMatch")
+            Assert.Equal({"Match Sag"}, w.Messages.Titles)
+            Assert.InRange(CSng(dt_segments.Rows(0)("tension")), 19.9F, 20.1F)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImportGroundDataListsThePlugin()
         Using w As New ProfileWindow
             Dim listed As New List(Of String), titles As New List(Of String)

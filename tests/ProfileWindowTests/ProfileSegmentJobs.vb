@@ -24,6 +24,24 @@ Public Class ProfileSegmentJobs
         Return String.Join(",", dt_seg_attpt.Select("strsection='" & seg & "'", "chain").Select(Function(r) CStr(r("id"))))
     End Function
 
+    ''' <summary>A construction of the database with n attachment points.</summary>
+    Private Shared Function Constr(n As Integer) As Structures.aConstr
+        Return PnWModel.clspnwmodel.ConstrDB.Cast(Of Structures.aConstr).First(Function(x) x.attachOutreach.Split(";"c).Length = n)
+    End Function
+
+    ''' <summary>Gives pole i of SS1 construction cs(i), as frmPoles adds one.</summary>
+    Private Shared Sub GiveConstructions(ParamArray cs() As Structures.aConstr)
+        For i = 0 To cs.Length - 1
+            Dim c = cs(i), a = dt_seg_attpt.Rows(i), r = dt_constr.NewRow
+            r("code") = c.code : r("attht") = 9.5 : r("pole") = a("id") : r("voltage") = c.nomVoltLL : r("segment") = "SS1"
+            r("attachht") = c.attachHt : r("attachoutreach") = c.attachOutreach
+            r("attachorder") = String.Join(";", Enumerable.Range(1, c.attachOutreach.Split(";"c).Length))
+            dt_constr.Rows.Add(r)
+            r("descr") = c.code & " (" & r("unique").ToString & ")"
+            a("constr") = r("descr") : a("useconstr") = True
+        Next
+    End Sub
+
     <Fact>
     Public Sub ConductorTensionTemperatureAndHeightsAreSavedAndDrawn()
         Using w As New ProfileWindow
@@ -71,6 +89,24 @@ Public Class ProfileSegmentJobs
                 Assert.Equal(GroundLine.GroundHeightAtChainage(c.Lch) + 9.15F, c.LattAbs, 2)
                 Assert.Contains(c.Handle, ents)
             Next
+            Assert.Empty(w.Messages.Titles)
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenamedTwiceTheSegmentKeepsItsPointsAndTemperatures()
+        Using w As New ProfileWindow
+            Dim f = OpenSegments(w)
+            For Each name In {"A", "B"}
+                f.txtStrSect.Text = name
+                f.SaveToolStripButton.PerformClick()
+                Application.DoEvents()
+            Next
+            ' The second save renames the rows the first put under "A".
+            Assert.Equal("P1,P2,P3", Ids("B"))
+            Assert.Equal(2, Dt_seg_temps.Select("strsection='B'").Length)
+            Assert.Equal({"B"}, dt_segments.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("strainsect"))))
             Assert.Empty(w.Messages.Titles)
             f.Close()
         End Using
@@ -131,16 +167,9 @@ Public Class ProfileSegmentJobs
     <Fact>
     Public Sub ConstructionAttachmentOrderIsSaved()
         Using w As New ProfileWindow
-            ' Each pole carries a three-point construction, as frmPoles adds one.
-            Dim c = PnWModel.clspnwmodel.ConstrDB.Cast(Of Structures.aConstr).First(Function(x) x.attachOutreach.Split(";"c).Length = 3)
-            For Each a As DataRow In dt_seg_attpt.Rows
-                Dim r = dt_constr.NewRow
-                r("code") = c.code : r("attht") = 9.5 : r("pole") = a("id") : r("voltage") = c.nomVoltLL : r("segment") = "SS1"
-                r("attachht") = c.attachHt : r("attachoutreach") = c.attachOutreach : r("attachorder") = "1;2;3"
-                dt_constr.Rows.Add(r)
-                r("descr") = c.code & " (" & r("unique").ToString & ")"
-                a("constr") = r("descr") : a("useconstr") = True
-            Next
+            ' Each pole carries a three-point construction.
+            Dim c = Constr(3)
+            GiveConstructions(c, c, c)
             Dim f = OpenSegments(w)
             Assert.True(f.btnConstr.Enabled)
             Dim shown As New List(Of String)
@@ -159,6 +188,23 @@ Public Class ProfileSegmentJobs
             Dim p1 = dt_constr.Rows(0)
             Assert.Equal({"2;1;3", o(1) & ";" & o(0) & ";" & o(2), ht(1) & ";" & ht(0) & ";" & ht(2)}, {p1("attachorder"), p1("attachoutreach"), p1("attachht")})
             Assert.Equal("1;2;3", dt_constr.Rows(1)("attachorder"))
+            Assert.Empty(w.Messages.Titles)
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConstructionsOfThreeAndFourPointsAreSaved()
+        Using w As New ProfileWindow
+            GiveConstructions(Constr(3), Constr(4), Constr(4))
+            Dim f = OpenSegments(w)
+            Using OnModal(Of Profile.frmConAtt)(Sub(m)
+                                                        m.btnSave.PerformClick()
+                                                        m.btnCancel.PerformClick()
+                                                    End Sub)
+                f.btnConstr.PerformClick()
+            End Using
+            Assert.Equal({"1;2;3", "1;2;3;4", "1;2;3;4"}, dt_constr.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("attachorder"))))
             Assert.Empty(w.Messages.Titles)
             f.Close()
         End Using
