@@ -500,16 +500,15 @@ Public Class clsPDFReport
                             Else
 
                                 ' And binds tighter than Or, so this reads (label is "Result" And
-                                ' the key exists) Or label is not "Result". If any load case lacks
-                                ' "result", Exit For drops the whole Result row, even when earlier
-                                ' cases had one.
+                                ' the key exists) Or label is not "Result". A load case that lacks
+                                ' "result" leaves its cell blank; the Result row still prints if
+                                ' any case had one.
                                 If Labels(rowIDX) = "Result" And valuesCollection.Keys.Contains("result") Or Labels(rowIDX) <> "Result" Then
                                     rowContent(colIDX + 1) = valuesCollection.Item(fields(rowIDX)).ToString
                                     GotInfo = True
                                     CountValuesWeWantIs += 1
                                 Else
-                                    GotInfo = False
-                                    Exit For
+                                    Continue For
 
                                 End If
 
@@ -529,7 +528,7 @@ Public Class clsPDFReport
 
                 Next
 
-                CountValuesWeWantIs = ((CountValuesWeWantIs + 1) / TipModel.ResultsAll.Count)
+                If TipModel.ResultsAll.Count > 0 Then CountValuesWeWantIs = ((CountValuesWeWantIs + 1) / TipModel.ResultsAll.Count)
 
                 'now add face and  side stuff - not for round poles...
                 If TipModel.TiploadPoleObject.Face.ToString.Length > 0 AndAlso TipModel.TiploadPoleObject.Face > 0 Then
@@ -566,7 +565,7 @@ Public Class clsPDFReport
 
                     Next
 
-                    CountValuesWeWantIs += (CountValuesActuallyFound / TipModel.ResultsAll.Count)
+                    If TipModel.ResultsAll.Count > 0 Then CountValuesWeWantIs += (CountValuesActuallyFound / TipModel.ResultsAll.Count)
 
                 End If
                 tbl.SetEdge(0, 0, numConditions + 1, tbl.Rows.Count, Tables.Edge.Box Or Tables.Edge.Interior, _
