@@ -402,8 +402,7 @@ Module modMiscTipLd
                                 WrittenAHeaderRow = True
                                 countRows += 1
                             Else 'when picking up results, only if there's a result
-                                WrittenAHeaderRow = False
-                                Exit For
+                                Continue For
                             End If
 
                         Catch ex As Exception
@@ -802,7 +801,7 @@ Module modMiscTipLd
             For Each h As Single In AttHElst
                 kingy = 0
                 kingx = 0
-                drkingy = RawData.Select("attht=" & h & " AND windangle=" & WindAngle) 'only use loads that were calcd at selected wind angle
+                drkingy = RawData.Select("attht=" & h.ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND windangle=" & WindAngle.ToString(System.Globalization.CultureInfo.InvariantCulture)) 'only use loads that were calcd at selected wind angle
 
                 'apply ft and wn factors 
                 For i As Short = 0 To drkingy.Count - 1
