@@ -440,12 +440,12 @@ Partial Public Class frmTipLoad
             'deal with the ultimate termination
             value = opini.ReadString("struc", "limitLong", "")
             ' limitLong is a comma list whose third item becomes limitultimate, e.g. "10,20,30"
-            ' gives "30"; with fewer than three items this throws and the pole is not added.
+            ' gives "30"; with fewer than three items it becomes "0".
             Dim vArr() As String = Split(value, ",")
-            thisrow.Item("limitultimate") = vArr(2)
+            thisrow.Item("limitultimate") = If(vArr.Length > 2, vArr(2), "0")
             value = opini.ReadString("struc", "limitDownload", "")
             vArr = Split(value, ",")
-            thisrow.Item("limitdownult") = vArr(2)
+            thisrow.Item("limitdownult") = If(vArr.Length > 2, vArr(2), "0")
             'now make sure this pole isn't already in the table
             AddPoleTypeIfNotThere(thisrow)
 
