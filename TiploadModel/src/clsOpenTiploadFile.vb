@@ -649,7 +649,7 @@ Public Class clsOpenTiploadFile
                                         ' The zero check reads "span length" from the same row, so
                                         ' that column must come before sectlen in dt_Tip's column
                                         ' order, or the row's default is copied instead.
-                                        If CDbl(val) = 0 Then
+                                        If Trim(val) = "" OrElse CDbl(val) = 0 Then
                                             val = CStr(drRowTip1.Item("span length"))
                                         End If
                                         drRowTip1.Item(j) = val
