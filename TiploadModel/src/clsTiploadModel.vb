@@ -602,6 +602,7 @@ Public Class clsTiploadModel
             If sFile <> "" Then
                 Dim resultStream As MemoryStream = New MemoryStream()
                 resultStream = SavetoStream()
+                If resultStream Is Nothing Then Exit Sub
                 APICommon.clsAPICommon.SaveAstreamToAfile(sFile, resultStream)
             End If
             dt_Tip.AcceptChanges()
