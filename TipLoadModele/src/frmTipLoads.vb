@@ -503,7 +503,8 @@ Partial Public Class frmTipLoad
             End If
             Return HtmlPanel1.Text
         Catch ex As Exception
-            ' Any failure returns "", the same result as an empty report.
+            ' Any failure is shown and returns "", the same result as an empty report.
+            MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.MethodBase.GetCurrentMethod.Name)
             Return ""
         End Try
     End Function
