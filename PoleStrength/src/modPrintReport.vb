@@ -29,6 +29,7 @@ Module modPrintReport
     ''' point at the intended table before each helper call.
     ''' </summary>
     Private tbl As MigraDoc.DocumentObjectModel.Tables.Table
+    Private tmpFiles As New System.Collections.Generic.List(Of String)
 
     Public Sub Printout2(Optional Filenm As String = "")
 
@@ -41,7 +42,9 @@ Module modPrintReport
             Else
                 ' GetTempFileName creates an empty .tmp file; appending ".pdf" gives a separate
                 ' new path for the report.
-                aFilename = System.IO.Path.GetTempFileName + ".pdf"
+                Dim sTmp As String = System.IO.Path.GetTempFileName
+                tmpFiles.Add(sTmp)
+                aFilename = sTmp + ".pdf"
             End If
             With aDoc.Info
                 .Author = "SylaVia"
@@ -68,7 +71,10 @@ Module modPrintReport
             If CBool(PnWModelApi.GetPnWOpt("misc", "printoptions")) Then
                 'build a new document with the options
                 Dim PNWDoc As New PNWReports.Structures.PNWDocument("")
-                Dim tmpfile As String = System.IO.Path.GetTempFileName & ".pdf"
+                Dim tmpfile As String = System.IO.Path.GetTempFileName
+                tmpFiles.Add(tmpfile)
+                tmpfile &= ".pdf"
+                tmpFiles.Add(tmpfile)
 
                 PNWDoc.Add(OptionsReport(New String() {"General", "poles", "Pole Strength"}))
                 PNWDoc.Render(tmpfile)
@@ -90,10 +96,11 @@ Module modPrintReport
                     pg = sdoc.Pages(i)
                     newDoc.AddPage(pg)
                 Next
-                ' The plain report stays at aFilename and the combined file is saved beside it,
-                ' e.g. report.pdf gives report.pdf.options.pdf.
+                ' The combined file is saved beside the plain report, e.g. report.pdf gives
+                ' report.pdf.options.pdf. A caller-named plain report stays; a temp one is deleted.
                 ofile = aFilename + ".options.pdf"
                 newDoc.Save(ofile)
+                If Filenm = "" Then tmpFiles.Add(aFilename)
             Else
                 ofile = aFilename
             End If
@@ -105,6 +112,14 @@ Module modPrintReport
             ' Errors are only shown, not rethrown, so callers cannot tell whether the file was
             ' written.
             MsgBox(ex.Message, vbInformation, Reflection.Assembly.GetCallingAssembly.GetName.Name + ":" + Reflection.MethodBase.GetCurrentMethod().Name)
+        Finally
+            For Each f As String In tmpFiles
+                Try
+                    File.Delete(f)
+                Catch
+                End Try
+            Next
+            tmpFiles.Clear()
         End Try
     End Sub
 
@@ -131,7 +146,10 @@ Module modPrintReport
                 ' The logo is written to a temp PNG because AddImage is given a path; the file
                 ' must still exist when RenderDocument runs.
                 Dim newBitmap As New Bitmap(My.Resources.logo30mm600dpi) 'don't forget the system.drawing reference!!
-                Dim imgFilename As String = System.IO.Path.GetTempFileName & ".png"
+                Dim imgFilename As String = System.IO.Path.GetTempFileName
+                tmpFiles.Add(imgFilename)
+                imgFilename &= ".png"
+                tmpFiles.Add(imgFilename)
                 newBitmap.Save(imgFilename, System.Drawing.Imaging.ImageFormat.Png)
                 newBitmap.Dispose()
                 Dim logo As Shapes.Image = footer.AddImage(imgFilename)
@@ -230,7 +248,10 @@ Module modPrintReport
                 meas(1) = (clsCalcModel.GroundlineDiameter_raw * 1000).ToString()
                 ' Tip diameter shows only for age 0; other ages print N/A.
                 If ParametersObj.PoleAge = 0 Then meas(2) = (clsCalcModel.TipDiameter * 1000).ToString Else meas(2) = "N/A"
-                str2 = System.IO.Path.GetTempFileName & ".png"
+                str2 = System.IO.Path.GetTempFileName
+                tmpFiles.Add(str2)
+                str2 &= ".png"
+                tmpFiles.Add(str2)
                 ' Six columns: label, two load-name values, a gap, then two for the cross section.
                 tbl = .AddTable()
                 tbl.BottomPadding = Unit.FromMillimeter(1)
