@@ -463,6 +463,7 @@ Module modClsCT
                 Dim bm As New Bitmap(My.Resources.logo30mm600dpi)
                 Dim imageFile = Path.GetTempFileName & ".png"
                 bm.Save(imageFile, Imaging.ImageFormat.Png)
+                bm.Dispose()
                 Dim anImg As MigraDoc.DocumentObjectModel.Shapes.Image = parftr.AddImage(imageFile)
                 anImg.LockAspectRatio = True
                 anImg.Height = "12mm"
