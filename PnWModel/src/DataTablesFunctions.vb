@@ -361,7 +361,7 @@ Public Class DataTablesFunctions
                 End If
                 ' Rows are saved once, after all structures are read. An exception before this
                 ' point saves nothing.
-                SaveTablestoXML(ds0)
+                If Not modCommonAPI_model.mAPICommon.SaveTablestoXML(ds0) Then Exit Sub
                 MsgBox($"Import completed{vbCrLf}{ik.ToString} records added{vbCrLf}{rep.ToString} records replaced", MsgBoxStyle.Information, "Import")
                 MsgBox("Data has been saved. You will need to restart the program" & vbCrLf & "in order to use the updated data", MsgBoxStyle.Information, "Databases")
             Else
