@@ -920,7 +920,7 @@ Public Class clspnwmodel
             Return sr
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod.Name)
-            Return Nothing
+            Throw
         End Try
 
     End Function
