@@ -10,13 +10,15 @@ Public Class clsScreenUtilities
         Using ms As New IO.MemoryStream
             RenderToPng(target, dpiX, dpiY, ms)
             ms.Position = 0
-            Return New System.Drawing.Bitmap(New System.Drawing.Bitmap(ms))
+            Using inner As New System.Drawing.Bitmap(ms)
+                Return New System.Drawing.Bitmap(inner)
+            End Using
         End Using
     End Function
 
     ''' <summary>The visual rendered at scale × 96 dpi into a temporary .png file, whose path is returned.</summary>
     Public Function CaptureScreenObject(target As System.Windows.Media.Visual, scale As Single) As String
-        Dim fileName As String = IO.Path.GetTempFileName & ".png"
+        Dim fileName As String = IO.Path.Combine(IO.Path.GetTempPath, IO.Path.GetRandomFileName & ".png")
         Using fs As New IO.FileStream(fileName, IO.FileMode.Create)
             RenderToPng(target, 96 * scale, 96 * scale, fs)
         End Using
