@@ -482,6 +482,7 @@ Public Class frmPoles
 
 
     Private Sub GrdConstructions_CellEditEnding(sender As Object, e As DataGridCellEditEndingEventArgs)
+        If e.EditAction <> DataGridEditAction.Commit Then Exit Sub
         Try
             Dim dr As DataRow = e.Row.Item.row
 
@@ -501,6 +502,7 @@ Public Class frmPoles
         End Try
     End Sub
     Private Sub dgPoles_CellEditEnding(sender As Object, e As DataGridCellEditEndingEventArgs)
+        If e.EditAction <> DataGridEditAction.Commit Then Exit Sub
         Try
 
             Dim header As String = e.Column.Header.ToString
