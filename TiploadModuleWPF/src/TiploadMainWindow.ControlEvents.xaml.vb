@@ -66,6 +66,7 @@ Partial Public Class TiploadMainWindow
         End Try
     End Sub
     Private Sub GridCCTs_CellEditEnding(sender As Object, e As DataGridCellEditEndingEventArgs) Handles GridCCTs.CellEditEnding
+        If e.EditAction <> DataGridEditAction.Commit Then Exit Sub
         Debug.Print("GridCCTs_CellEditEnding")
         ' CommitEdit raises CellEditEnding again, so the handler is detached first to stop it from
         ' calling itself. It is attached again afterwards so the next edit is still caught.
