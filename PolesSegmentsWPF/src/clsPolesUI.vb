@@ -236,17 +236,19 @@ Public Class clsPolesUI
         Try
             AboutToOpenTipload = True
 
-            Dim ms As MemoryStream
+            Dim ms As MemoryStream = Nothing
 
             If bExternal Then
-                ' Stored contents that are empty are dropped from ExternalTiploads, but the window
-                ' is still opened on the empty stream.
+                ' Stored contents that are empty are dropped from ExternalTiploads, and the window
+                ' is opened on the pole's own data instead.
                 Dim bytes() As Byte = System.Text.Encoding.UTF8.GetBytes(ExternalTiploads.Item(ID_polesummary).filecontents)
                 If Not bytes.Length > 0 Then
                     ExternalTiploads.Remove(ID_polesummary)
+                Else
+                    ms = New MemoryStream(bytes)
                 End If
-                ms = New MemoryStream(bytes)
-            Else
+            End If
+            If ms Is Nothing Then
                 LoadTipDataAndGetReport1(dr_CurrentPole, False)
                 ms = CreateAtiploadStream(dr_CurrentPole)
             End If
@@ -256,6 +258,8 @@ Public Class clsPolesUI
             AboutToOpenTipload = False
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod.Name)
+        Finally
+            AboutToOpenTipload = False
         End Try
     End Sub
 
