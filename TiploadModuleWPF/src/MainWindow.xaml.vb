@@ -224,8 +224,7 @@ Partial Public Class TiploadMainWindow
                     .FileName = txtID.Text
                     .DefaultExt = "pnwx"
                     .OverwritePrompt = True
-                    .ShowDialog()
-                    If .FileName <> "" Then
+                    If .ShowDialog() = True AndAlso .FileName <> "" Then
                         'Update the model from the form
                         PassInfoToModel()
                         ClsModel.SaveProjectToXML(.FileName)
