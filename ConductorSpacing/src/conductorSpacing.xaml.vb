@@ -250,11 +250,13 @@ Public Class conductorSpacing
 
     Private Sub btnPrint_Click(sender As Object, e As RoutedEventArgs)
         Try
-            Dim temp = System.IO.Path.GetTempFileName & ".png"
+            Dim emptyTemp = System.IO.Path.GetTempFileName
+            Dim temp = emptyTemp & ".png"
 
             Using bmp = clsScreenUtilities.ControlToImage(wnd1, 200, 200)
                 bmp.Save(temp, System.Drawing.Imaging.ImageFormat.Png)
             End Using
+            System.IO.File.Delete(emptyTemp)
 
             ' Opens the saved image with the program associated with .png files.
             Process.Start(temp)
