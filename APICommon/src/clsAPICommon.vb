@@ -1694,7 +1694,7 @@ Partial Public Class clsAPICommon
     ''' <summary>
     ''' Before saving, the current database file is copied to a uniquely named file in the temp
     ''' folder. Tables are removed from ds0 as they are split off, so the caller's dataset changes.
-    ''' In stress-strain mode the conductors table goes to USfilename unless that is "dont save us".
+    ''' In stress-strain mode the conductors table goes to USfilename unless that is "" or "dont save us".
     ''' For the main database, poles-temp goes to the custom pole file with a copy of the info
     ''' table. The rest goes to SQL or XML by licence type.
     ''' </summary>
@@ -1705,7 +1705,7 @@ Partial Public Class clsAPICommon
             System.IO.File.Copy(DBfile, TempUSXMLfile, True) 'put an updated backup in the temp folder for now
 
             Dim dtInfo As DataTable = SetupInfoTable(ds0)
-            If _StressStrain AndAlso USfilename <> "dont save us" Then 'This is the US workingset xml file
+            If _StressStrain AndAlso USfilename <> "" AndAlso USfilename <> "dont save us" Then 'This is the US workingset xml file
                 TempUSXMLfile = System.IO.Path.GetTempFileName & ".xml"
                 System.IO.File.Copy(USfilename, TempUSXMLfile)
                 Dim dt0 As New DataTable
