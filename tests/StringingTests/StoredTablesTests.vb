@@ -53,6 +53,28 @@ Public Class StoredTablesTests
         End Using
     End Sub
 
+    ' A lower neighbour whose marked tension carries both markers ("3295*!") still interpolates.
+    <Fact>
+    Public Sub InterpolatesFromATensionWithBothMarkers()
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N"))).FullName
+        Dim copy = IO.Path.Combine(dir, "strtable.xml")
+        IO.File.WriteAllText(copy, IO.File.ReadAllText(Sample).Replace(";3295*;", ";3295*!;"))
+        IO.File.Copy(IO.Path.ChangeExtension(Sample, ".loads.xml"), IO.Path.ChangeExtension(copy, ".loads.xml"))
+        Using closer As New ModalCloser, f As New frmMain
+            f.Show()
+            f.OpenStoredTable(copy)
+            f.cmbConds.Text = "AAAC7/4.50"
+            f.cmbLoads.SelectedIndex = 0
+            f.txtRS.Text = "80"
+            f.Button1.PerformClick()
+            Dim grid = CType(f.dgv1.DataSource, DataTable)
+            Assert.Equal(3, grid.Rows.Count)
+            Assert.Equal("3076*", grid.Rows(0)(8))
+            Assert.Empty(closer.Titles)
+        End Using
+        IO.Directory.Delete(dir, True)
+    End Sub
+
     ' The load-case table shows the rows of the load case picked (its own number is the combo's
     ' zero-based index).
     <Fact>

@@ -173,6 +173,49 @@ Public Class TipLoadWindowTests
         End Using
     End Sub
 
+    ' With tiploads/step 1 the full report lists every degree, and 359° carries its loads too.
+    <Fact>
+    Public Sub FullReportAtOneDegreeStepFillsAngle359()
+        Using closer As New ModalCloser, f = TipSetup.Window()
+            clspnwmodel.SetPnWOpt("tiploads", "step", "1")
+            PnWModel.modCommonAPI_model.ReloadAndResetOptions()
+            Try
+                TipSetup.Fill(f, 0, 90)
+                f.btnCalc.PerformClick()
+                f.FullReportToolStripMenuItem1.PerformClick()
+                Dim full As DataTable = f.OwnedForms.Last.Controls.OfType(Of DataGridView).Single.DataSource
+                Assert.Equal(1 + 360 + 360, full.Rows.Count)
+                ' Maximum wind from 359° is within a whisker of its load from 0° (37 kN).
+                Assert.Equal({"Maximum wind", "359"}, {CStr(full.Rows(360)(0)), CStr(full.Rows(360)(1))})
+                Dim at0 = CDbl(full.Rows(1)("Tipload"))
+                Assert.InRange(CDbl(full.Rows(360)("Tipload")), at0 - 0.5, at0 + 0.5)
+                Assert.Empty(closer.Titles)
+            Finally
+                clspnwmodel.SetPnWOpt("tiploads", "step", "10")
+                PnWModel.modCommonAPI_model.ReloadAndResetOptions()
+            End Try
+        End Using
+    End Sub
+
+    ' Saving again after a circuit is deleted fails in SavetoStream; the saved file is left as it was.
+    <Fact>
+    Public Sub FailedSaveLeavesTheFileAsItWas()
+        Dim pnwx = IO.Path.GetTempFileName & ".pnwx"
+        Dim save = GetType(frmTipLoad).GetMethod("SavetoXML", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Using closer As New ModalCloser, f = TipSetup.Window()
+            TipSetup.Fill(f, 0, 90)
+            save.Invoke(f, {pnwx})
+            Dim saved = IO.File.ReadAllText(pnwx)
+            Assert.Contains("<Circuit_ID>C90</Circuit_ID>", saved)
+            ' The Delete key on the first circuit's row.
+            f.dgCcts.Rows(0).Selected = True
+            GetType(DataGridView).GetMethod("ProcessDeleteKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgCcts, {Keys.Delete})
+            save.Invoke(f, {pnwx})
+            Assert.Contains("SavetoStream", closer.Titles)
+            Assert.Equal(saved, IO.File.ReadAllText(pnwx))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PdfReportsAreWritten()
         Dim pdf1 = IO.Path.GetTempFileName & ".pdf", pdf2 = IO.Path.GetTempFileName & ".pdf"
