@@ -428,8 +428,8 @@ Partial Public Class frmTipLoad
             Dim ccts As XmlElement = xmldoc.CreateElement("ccts")
             Debug.Print("{0} rows in dt_dtip", dt_Tip.Rows.Count)
             For Each dr As DataRow In dt_Tip.Rows
-                ' Circuit rows with an empty angle are left out of the file.
-                If dr.Item("angle").ToString <> "" Then
+                ' Deleted circuit rows and rows with an empty angle are left out of the file.
+                If dr.RowState <> DataRowState.Deleted AndAlso dr.Item("angle").ToString <> "" Then
                     ccts.AppendChild(InsertDRintoXML(dr, dt_Tip, xmldoc, "cct"))
                 End If
             Next

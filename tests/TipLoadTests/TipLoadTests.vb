@@ -197,9 +197,9 @@ Public Class TipLoadWindowTests
         End Using
     End Sub
 
-    ' Saving again after a circuit is deleted fails in SavetoStream; the saved file is left as it was.
+    ' Saving again after a circuit is deleted writes the project without it.
     <Fact>
-    Public Sub FailedSaveLeavesTheFileAsItWas()
+    Public Sub SaveAfterACircuitIsDeletedLeavesItOut()
         Dim pnwx = IO.Path.GetTempFileName & ".pnwx"
         Dim save = GetType(frmTipLoad).GetMethod("SavetoXML", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Using closer As New ModalCloser, f = TipSetup.Window()
@@ -211,8 +211,11 @@ Public Class TipLoadWindowTests
             f.dgCcts.Rows(0).Selected = True
             GetType(DataGridView).GetMethod("ProcessDeleteKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgCcts, {Keys.Delete})
             save.Invoke(f, {pnwx})
-            Assert.Contains("SavetoStream", closer.Titles)
-            Assert.Equal(saved, IO.File.ReadAllText(pnwx))
+            ' The delete's own question, then no message from the save.
+            Assert.Equal({"Delete row"}, closer.Titles)
+            saved = IO.File.ReadAllText(pnwx)
+            Assert.DoesNotContain("<Circuit_ID>C0</Circuit_ID>", saved)
+            Assert.Contains("<Circuit_ID>C90</Circuit_ID>", saved)
         End Using
     End Sub
 
