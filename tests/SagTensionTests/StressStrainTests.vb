@@ -8,23 +8,7 @@ Public Class StressStrainTests
     ''' </summary>
     <Fact>
     Public Sub InitialAndFinalSagTensionOverTemperatures()
-        SagTensionSetup.Api()
-        Dim calc As New StressStrain.clsLoadAndCalc
-        Using mc As New ModalCloser
-            calc.Setup()
-            StressStrain.modClsCT.initUTSetc(Cond)
-            StressStrain.modClsCT.SetUpDTs()
-            StressStrain.modMisc.GetaLoadCaseEX("heavy")
-            StressStrain.modMisc.ChooseCondEX(Cond, False)
-            calc.CreepIsTicked = True
-            calc.CreepTemperature = 59
-            calc.IceDens = 56.6563
-            calc.SpanFT = 600
-            calc.ConcantenatedConductorName = Cond
-            Assert.True(calc.LoadandCalcEX())
-            Assert.Empty(mc.Titles)
-        End Using
-
+        Dim calc = Run(59)
         Dim rows = calc.TotalReport.Rows.Cast(Of DataRow).ToList
         ' The heaviest initial line of the load case (-18 °C, 12.7 mm ice, 190 Pa wind, k 0.31)
         ' comes first, its weight the resultant of iced weight and wind on the iced diameter, plus k.
@@ -44,4 +28,32 @@ Public Class StressStrainTests
         Next
         Assert.Equal("Creep governs the final sag", calc.ReportingCase)
     End Sub
+
+    ''' <summary>A creep temperature of 50 °F (10 °C) gets its row, though the load case has 50 °C (122 °F).</summary>
+    <Fact>
+    Public Sub CreepTemperatureRowIsAddedByItsCelsiusValue()
+        Dim bare = Run(50).TotalReport.Rows.Cast(Of DataRow).Where(Function(r) CDbl(r("Wind")) = 0 AndAlso CDbl(r("ice")) = 0)
+        Assert.Equal({-4.0F, 32, 50, 59, 60, 86, 122, 167}, bare.Select(Function(r) CSng(r("TC"))))
+    End Sub
+
+    ''' <summary>The run described above, with the creep temperature creepF in °F.</summary>
+    Private Function Run(creepF As Single) As StressStrain.clsLoadAndCalc
+        SagTensionSetup.Api()
+        Dim calc As New StressStrain.clsLoadAndCalc
+        Using mc As New ModalCloser
+            calc.Setup()
+            StressStrain.modClsCT.initUTSetc(Cond)
+            StressStrain.modClsCT.SetUpDTs()
+            StressStrain.modMisc.GetaLoadCaseEX("heavy")
+            StressStrain.modMisc.ChooseCondEX(Cond, False)
+            calc.CreepIsTicked = True
+            calc.CreepTemperature = creepF
+            calc.IceDens = 56.6563
+            calc.SpanFT = 600
+            calc.ConcantenatedConductorName = Cond
+            Assert.True(calc.LoadandCalcEX())
+            Assert.Empty(mc.Titles)
+        End Using
+        Return calc
+    End Function
 End Class

@@ -144,21 +144,29 @@ End Class
 Public Class TipLoadTests
     Private ReadOnly api As clspnwmodel = ModelSetup.Api()
 
-    ''' <summary>Two circuits of three AAAC conductors at 5 kN, spans leaving at 0° and 90°, attached at 10.8 m.</summary>
-    Private Function Calc(windOnConductors As Single, stays As Short) As Dictionary(Of String, Object)
+    ''' <summary>
+    ''' Two circuits of three AAAC conductors at 5 kN, spans leaving at first and first + 90°, attached at
+    ''' 10.8 m; stays (at 180° unless given) at 45° to the ground, attached at 10.5 m; weight (lb/ft) as
+    ''' the stress-strain module hands it over.
+    ''' </summary>
+    Private Function Calc(windOnConductors As Single, stays As Short, Optional first As Short = 0,
+                          Optional stayDirs As Short() = Nothing, Optional weight As Single = 0) As Dictionary(Of String, Object)
         api.WindPressOnPole = windOnConductors * 1.4F : api.WindPressOnConductors = windOnConductors : api.WindPressPlant = 0
         api.Ftfactor = 1 : api.Wnfactor = 1 : api.Gsfactor = 1 : api.Gcfactor = 1 : api.Temp = 15 : api.Loading = "None"
         api.NumStays = stays
-        api.Stay1_dir = 180 : api.Stay1_angle = 45 : api.Stay1_attht = 10.5 : api.Stay1Code = "STAY1"
-        Dim pole As New modStructures.PoleData With {.ID = "P1", .HtAG = 11, .Length = 12.5, .Sinking = 1.85, .AveDiam = 300, .Type = "12.5/8", .Round = True}
+        Dim dirs = If(stayDirs, {180S, 0S})
+        api.Stay1_dir = dirs(0) : api.Stay1_angle = 45 : api.Stay1_attht = 10.5 : api.Stay1Code = "STAY1"
+        api.Stay2_dir = dirs(1) : api.Stay2_angle = 45 : api.Stay2_attht = If(stays = 2, 10.5F, 0) : api.Stay2Code = "STAY1"
+        Dim pole As New modStructures.PoleData With {.ID = "P1", .HtAG = 11, .Length = 12.5, .Sinking = 1.85, .AveDiam = 300, .GndDiam = 300, ._Class = "", .Type = "12.5/8", .Round = True}
         Dim c As New Collection
         For n = 1 To 2
             Dim p = Format(n, "00") & "_"
-            c.Add(True, p & "Include") : c.Add("C" & n, p & "Circuit ID") : c.Add((n - 1) * 90, p & "Angle")
+            c.Add(True, p & "Include") : c.Add("C" & n, p & "Circuit ID") : c.Add(first + (n - 1) * 90, p & "Angle")
             c.Add("AAAC7/4.50", p & "Conductor") : c.Add(3, p & "Num Conductors") : c.Add(10.8, p & "Attach Ht")
             c.Add(100, p & "Span Length") : c.Add(100, p & "MES") : c.Add(0, p & "vertical")
             c.Add("S" & n, p & "strsect") : c.Add(100, p & "sectlen") : c.Add(0, p & "iceperc")
             c.Add("tension", p & "tenstype") : c.Add(5, p & "tensvalue")
+            If weight > 0 Then c.Add(weight, p & "weight") : c.Add(0.531F, p & "diam")
         Next
         c.Add(2, "rowcount")
         api.LoadTipData(pole, c)
@@ -187,6 +195,28 @@ Public Class TipLoadTests
         Assert.Equal(90.0F, CSng(r("direction")))
         Assert.StartsWith("Stay @ 180°: 21.82 kN", CStr(r("stayloads")))
         Assert.Equal(20.83F, CSng(r("worst load unstayed")), 2)
+    End Sub
+
+    <Fact>
+    Public Sub TwoStaysEitherSideOfNorthActAsOneMidwayBetweenThem()
+        ' Circuits at 133° and 223° pull 20.83 kN toward 178°; stays at 354° and 2° act as one at 358°,
+        ' straight behind the load, so none is left on the pole.
+        Dim r = Calc(0, 2, 133, {354S, 2S})
+        Assert.Equal(0.0F, CSng(r("load")), 2)
+    End Sub
+
+    <Fact>
+    Public Sub StressStrainTensionsAreCheckedAgainstTheConductorsBreakingLoad()
+        ' As Start_WPF sets them for misc/metric = 0; 5 lb is far under half the CBL.
+        Try
+            clspnwmodel.Metric = False
+            clspnwmodel.StressStrain = True
+            Dim r = Calc(0, 0, weight:=0.203F)
+            Assert.DoesNotContain("overlimit", r.Keys)
+        Finally
+            clspnwmodel.Metric = True
+            clspnwmodel.StressStrain = False
+        End Try
     End Sub
 End Class
 

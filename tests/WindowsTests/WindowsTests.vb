@@ -176,7 +176,7 @@ Public Class WindowsTests
             Sub()
                 ' As the topomult window saves: the eight sectors, then windonly 1 (all wind) or 2.
                 For i = 1 To 8
-                    clspnwmodel.SetPnWOpt("topomult", i.ToString, If(i = 3, "1.2", "1"))
+                    clspnwmodel.SetPnWOpt("topomult", i.ToString, If(i = 3, "1.2", If(i = 1, "1.3", "1")))
                 Next
                 clspnwmodel.SetPnWOpt("topomult", "windonly", "1")
                 api.LoadOpts()
@@ -186,6 +186,8 @@ Public Class WindowsTests
                 api.LoadOpts()
                 Assert.Equal(1.0F, modTopo.TopographicMult(90, True))
                 Assert.Equal(1.2F, modTopo.TopographicMult(90, False))
+                ' North's sector 1 runs to 22.5 degrees.
+                Assert.Equal(1.3F, modTopo.TopographicMult(22, False))
             End Sub)
     End Sub
 
