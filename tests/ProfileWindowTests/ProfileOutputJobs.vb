@@ -161,10 +161,12 @@ Public Class ProfileOutputJobs
         Return t.Rows.Cast(Of DataRow).Select(Function(r) r(name).ToString).ToArray
     End Function
 
-    <Fact>
-    Public Sub ImportsGroundAndPolesFromASolnotraTextFile()
+    <Theory>
+    <InlineData(vbCrLf)>
+    <InlineData(vbLf)>
+    Public Sub ImportsGroundAndPolesFromASolnotraTextFile(lineEnd As String)
         Dim file = Temp("survey.txt")
-        IO.File.WriteAllText(file, String.Join(vbCrLf, {"Easting,Northing,Elevation,ID,Height,Length", "1000,5000,100", "1030,5040,101,T1,10.5,12", "1060,5080,99,edge", "1090,5120,98,T2,9"}))
+        IO.File.WriteAllText(file, String.Join(lineEnd, {"Easting,Northing,Elevation,ID,Height,Length", "1000,5000,100", "1030,5040,101,T1,10.5,12", "1060,5080,99,edge", "1090,5120,98,T2,9"}))
         Using w As New ProfileWindow
             Assert.Equal(Imported, Import(w, "Import Easting/Northing/Elevation/Pole", file))
             Assert.Equal({"0", "50", "100", "150"}, Col(dt_ground, "chainage"))
@@ -172,17 +174,6 @@ Public Class ProfileOutputJobs
             Assert.Equal({"T1", "T2"}, Col(dt_profpoles, "id"))
             Assert.Equal({"50", "150"}, Col(dt_profpoles, "distance"))
             Assert.Equal({"12", "9"}, Col(dt_profpoles, "length"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ImportsASolnotraTextFileWithUnixLineEndings()
-        Dim file = Temp("survey-lf.txt")
-        IO.File.WriteAllText(file, String.Join(vbLf, {"Easting,Northing,Elevation,ID,Height,Length", "1000,5000,100", "1030,5040,101,T1,10.5,12", "1060,5080,99,edge", "1090,5120,98,T2,9"}))
-        Using w As New ProfileWindow
-            Assert.Equal(Imported, Import(w, "Import Easting/Northing/Elevation/Pole", file))
-            Assert.Equal({"0", "50", "100", "150"}, Col(dt_ground, "chainage"))
-            Assert.Equal({"T1", "T2"}, Col(dt_profpoles, "id"))
         End Using
     End Sub
 
