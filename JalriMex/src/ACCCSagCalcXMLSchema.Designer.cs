@@ -164,12 +164,7 @@ namespace JalriMex {
                 return this.wUnitWeightField;
             }
             set {
-                if (this.isTWField)
-                {
-                    this.wUnitWeightField = (value * 2.0D);
-                }
-                else
-                    this.wUnitWeightField = value;
+                this.wUnitWeightField = value;
             }
         }
         
@@ -178,12 +173,7 @@ namespace JalriMex {
                 return this.aConductorAreaField;
             }
             set {
-                if (this.isTWField)
-                {
-                    this.aConductorAreaField = (value * 2.0D);
-                }
-                else
-                    this.aConductorAreaField = value;
+                this.aConductorAreaField = value;
             }
         }
         
@@ -192,12 +182,7 @@ namespace JalriMex {
                 return this.outsieDiameterField;
             }
             set {
-                if (this.isTWField)
-                {
-                    this.outsieDiameterField = (value * 1.64);
-                }
-                else
-                    this.outsieDiameterField = value;
+                this.outsieDiameterField = value;
             }
         }
 
@@ -212,12 +197,7 @@ namespace JalriMex {
                 return this.rTSUltimateTensionField;
             }
             set {
-                if (this.isTWField)
-                {
-                    this.rTSUltimateTensionField = (value * 2.0D);
-                }
-                else
-                    this.rTSUltimateTensionField = value;
+                this.rTSUltimateTensionField = value;
             }
         }
         

@@ -100,9 +100,12 @@ Module modClsCT
         ' ROs(0) throws and the message box shows the error.
         Dim ROs() As DataRow = conductorPopertyDataTable.Select("ConcantenatedConductorName='" & helper.condctrName.Replace("'", "''") & "'")
         helper.CalcParamsOrig.Conductor.ConductorProperty.MaxOperTempr = ROs(0)!MaxOpTemp_C
-        helper.CalcParamsOrig.Conductor.ConductorProperty.RTSUltimateTension = ROs(0)!TotalRTS_lbf
+        ' A TW pair has twice the strength and weight of one conductor, as JalriMex's controller
+        ' takes them.
+        Dim pair As Short = If(helper.CalcParamsOrig.Conductor.ConductorProperty.IsTW, 2, 1)
+        helper.CalcParamsOrig.Conductor.ConductorProperty.RTSUltimateTension = ROs(0)!TotalRTS_lbf * pair
         ' The property table gives lb per 1000 ft; for example, 1094 lb/kft becomes 1.094 lb/ft.
-        helper.CalcParamsOrig.Conductor.ConductorProperty.wUnitWeight = ROs(0)!TotalNominalWeight_lbpkft / 1000
+        helper.CalcParamsOrig.Conductor.ConductorProperty.wUnitWeight = ROs(0)!TotalNominalWeight_lbpkft / 1000 * pair
       End If
     Catch ex As Exception
       MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodInfo.GetCurrentMethod.Name)

@@ -106,6 +106,31 @@ public class JalriMexTests
         }
     }
 
+    // A twinned (TW) pair: the controller doubles the table's area, strength and weight once and
+    // scales the diameter by 1.64; saving the project as XML and opening it again keeps them.
+    [Fact]
+    public void TwinnedPairIsScaledOnceAndKeptThroughASavedProject()
+    {
+        string outDir = Path.Combine(Path.GetTempPath(), "jalrimex-" + Guid.NewGuid());
+        var model = DrakeModel(outDir);
+        model.Conductor.ConductorProperty = new ConductorProperty { IsTW = true };
+        try
+        {
+            var res = new ACCCSagCalcController { ConductorTable = DrakeTable() }.performCalc(model);
+            Func<ConductorProperty, double[]> values = c => new[] { c.RTSUltimateTension, c.wUnitWeight, c.AConductorArea, c.OutsieDiameter }.Select(v => Math.Round(v, 9)).ToArray();
+            Assert.Equal(new[] { 2 * Rts, 2 * W, 2 * Area, 1.64 * 1.108 }.Select(v => Math.Round(v, 9)), values(res.Conductor.ConductorProperty));
+            var xs = new System.Xml.Serialization.XmlSerializer(typeof(ACCCSagCalc));
+            var sw = new StringWriter();
+            xs.Serialize(sw, res);
+            var back = (ACCCSagCalc)xs.Deserialize(new StringReader(sw.ToString()));
+            Assert.Equal(values(res.Conductor.ConductorProperty), values(back.Conductor.ConductorProperty));
+        }
+        finally
+        {
+            if (Directory.Exists(outDir)) Directory.Delete(outDir, true);
+        }
+    }
+
     // Creep with no wind-and-ice case: no extreme load is on record, so the ten-year table after
     // the extreme load starts from the installed history, the same as the plain one.
     [Fact]
