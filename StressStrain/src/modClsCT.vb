@@ -371,11 +371,12 @@ Module modClsCT
             Next
             InsertResultsHeaderRow(Tbl)
             ' Overwrites the first sorted row of dtTotalReport with the values saved in ob on the
-            ' first pass.
+            ' first pass, and converts the table to metric again.
             If IsMessenger And Not (FirsttimeThrough) Then
                 For ij As Int16 = 0 To tblReport.Columns.Count - 1
                     dtTotalReport.Rows(0).Item(ij) = ob(ij)
                 Next
+                dtTotalReport_metric = ConvertReportTableToMetric(dtTotalReport)
             End If
             nof_rows = InsertResultsGrid(Tbl)
             Tbl.SetEdge(0, 0, dtTotalReport.Columns.Count, nof_rows + 1, Edge.Box Or Edge.Interior, MigraDoc.DocumentObjectModel.BorderStyle.Single, Unit.FromMillimeter(0.1))
