@@ -562,11 +562,11 @@ Module modClsCT
       tblReport.Columns.Remove("currentPcentRTS")
       tblReport.Columns.Remove("TlTsn")
 
-      tblReport.Columns.Add("Wind")
+      tblReport.Columns.Add("Wind", GetType(Double))
       tblReport.Columns("wind").SetOrdinal(1)
-      tblReport.Columns.Add("ice")
+      tblReport.Columns.Add("ice", GetType(Double))
       tblReport.Columns("ice").SetOrdinal(2)
-      tblReport.Columns.Add("k")
+      tblReport.Columns.Add("k", GetType(Double))
       tblReport.Columns("k").SetOrdinal(3)
       'stuff the loading rows with new data
       If Not windiceline < 0 Then

@@ -36,8 +36,20 @@ Public Class StressStrainTests
         Assert.Equal({-4.0F, 32, 50, 59, 60, 86, 122, 167}, bare.Select(Function(r) CSng(r("TC"))))
     End Sub
 
-    ''' <summary>The run described above, with the creep temperature creepF in °F.</summary>
-    Private Function Run(creepF As Single) As StressStrain.clsLoadAndCalc
+    ''' <summary>
+    ''' A second initial line, as the limits grid adds it, with more wind than the first (10.5
+    ''' against 4 lb/ft²): the report's loaded lines run by wind, most first.
+    ''' </summary>
+    <Fact>
+    Public Sub LoadedLinesRunByWindMostFirst()
+        Dim winds = Run(59, Sub() StressStrain.modClsCT.dtLoadings.Rows.Add(True, "initial", 59, 0, 10.5, 0, 30, True)) _
+            .TotalReport.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("Wind"))).Where(Function(w) w > 0).ToList
+        Assert.Equal(2, winds.Count)
+        Assert.Equal(10.5, winds(0))
+    End Sub
+
+    ''' <summary>The run described above, with the creep temperature creepF in °F and the load case changed by edit.</summary>
+    Private Function Run(creepF As Single, Optional edit As Action = Nothing) As StressStrain.clsLoadAndCalc
         SagTensionSetup.Api()
         Dim calc As New StressStrain.clsLoadAndCalc
         Using mc As New ModalCloser
@@ -46,6 +58,7 @@ Public Class StressStrainTests
             StressStrain.modClsCT.SetUpDTs()
             StressStrain.modMisc.GetaLoadCaseEX("heavy")
             StressStrain.modMisc.ChooseCondEX(Cond, False)
+            If edit IsNot Nothing Then edit()
             calc.CreepIsTicked = True
             calc.CreepTemperature = creepF
             calc.IceDens = 56.6563
