@@ -114,7 +114,7 @@ Public Module Util
         Dim Fsize As Single
         For Each ctrl In Parental.Controls
             If TypeOf ctrl Is System.Windows.Forms.GroupBox Or TypeOf ctrl Is System.Windows.Forms.Panel Or TypeOf ctrl Is System.Windows.Forms.TabControl Then
-                SetFonts(ctrl)
+                SetFonts(ctrl, Fontsz)
             Else
                 Try
                     ' Zero, which Nothing becomes for a Single, keeps each control's own size and
