@@ -221,8 +221,8 @@ Class ProcessBatchFile
 
 #Region "Save to db"
     ''' <summary>
-    ''' Exceptions here are caught with no message. The row still gets its PDF and is not listed as
-    ''' failed.
+    ''' An exception here is shown in a message box. The row still gets its PDF and is not listed
+    ''' as failed.
     ''' </summary>
     Private Sub SaveApoleToDB(ByVal WhichCheckToSave As Short, ByVal _Remark As Object)
         Try
@@ -241,6 +241,7 @@ Class ProcessBatchFile
             _api.AddPole2DB(ThePole, PermTemp, aSp.StrengthGroup)
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
     End Sub
     Private Sub GetPoleDetails(ByVal dicRes As Dictionary(Of String, String), ByVal _Rem As Object)
