@@ -492,6 +492,12 @@ Partial Class DrawSegments
 
   End Sub
 
+  ''' <summary>
+  ''' Held by GetCCTInfo while it fills in clearances, and by frmProfile.DrawPic while it redraws,
+  ''' so a redraw waits for the previous draw's worker and the two never share the collections.
+  ''' </summary>
+  Friend Shared ReadOnly CCTInfoLock As New Object
+
   Private Sub LoadInCCTInfo()
     Dim BW As New System.ComponentModel.BackgroundWorker
     AddHandler BW.DoWork, AddressOf GetCCTInfo
@@ -503,34 +509,36 @@ Partial Class DrawSegments
 
   Private Sub GetCCTInfo()
     Try
-      Dim Seg As CCTDetails
-      Dim a As Short
-      ' CCTSegs is indexed from 1.
-      For a = 1 To CCTSegs.Count
-        Seg = CCTSegs(a)
-        ' Circuits drawn only for the uplift check get no clearance.
-        If Not Seg.UpliftCheckonly Then
-          Dim Handle As Integer = Seg.Handle
-          Dim msg As String = collEnt.Item(Handle)
-          ' This skips entries already given a clearance, so running again does not append the
-          ' line twice.
-          If Not msg.Contains("Min Clearance: ") Then
-            Try
-              Seg.GetMinimumClearance()
-              Dim XY = Seg.MinClearanceXY
-              collEnt.Remove(Handle)
+      SyncLock CCTInfoLock
+        Dim Seg As CCTDetails
+        Dim a As Short
+        ' CCTSegs is indexed from 1.
+        For a = 1 To CCTSegs.Count
+          Seg = CCTSegs(a)
+          ' Circuits drawn only for the uplift check get no clearance.
+          If Not Seg.UpliftCheckonly Then
+            Dim Handle As Integer = Seg.Handle
+            Dim msg As String = collEnt.Item(Handle)
+            ' This skips entries already given a clearance, so running again does not append the
+            ' line twice.
+            If Not msg.Contains("Min Clearance: ") Then
               Try
-                collEnt.Add(Handle, msg & vbCrLf & "Min Clearance: " & XY.Y.ToString)
-              Catch
-                collEnt.Add(Handle, msg)
-                Throw
-              End Try
-            Catch ex As Exception
+                Seg.GetMinimumClearance()
+                Dim XY = Seg.MinClearanceXY
+                collEnt.Remove(Handle)
+                Try
+                  collEnt.Add(Handle, msg & vbCrLf & "Min Clearance: " & XY.Y.ToString)
+                Catch
+                  collEnt.Add(Handle, msg)
+                  Throw
+                End Try
+              Catch ex As Exception
 
-            End Try
+              End Try
+            End If
           End If
-        End If
-      Next
+        Next
+      End SyncLock
     Catch ex As Exception
 
     End Try

@@ -474,39 +474,41 @@ Partial Public Class frmProfile
 
     Public Sub DrawPic(Optional ByVal StrSect() As String = Nothing, Optional ByVal PoleID As String = "") 'redraw groundline and all ccts
         Try
+            SyncLock DrawSegments.CCTInfoLock
 
-            ProfileFunctions.modProfile.JustDrawing = True
-            ' GlTable is set before UpdateclsProfileCommon, which copies it into
-            ' ProfileCommon.dt_gnd.
-            GroundLine.GlTable = dt_ground 'put the datatable dt_ground in class variable ground table
-            UpdateclsProfileCommon()
-            ' Whole redraw only when neither segments nor a pole are given. A pole ID alone
-            ' reaches Segment_DrawOneOnly with Nothing, which draws no segment, then draws only
-            ' that pole.
-            If IsNothing(StrSect) AndAlso PoleID.Length = 0 Then 'erases all cct/poles from the drawing and arraylists and redraws them with the new Vs
-                Profile_DrawWhole()
-            Else 'draw just these segments
-                Segment_DrawOneOnly(StrSect)
-                If PoleID.Length > 0 Then
-                    DrawPoles(PoleID)
+                ProfileFunctions.modProfile.JustDrawing = True
+                ' GlTable is set before UpdateclsProfileCommon, which copies it into
+                ' ProfileCommon.dt_gnd.
+                GroundLine.GlTable = dt_ground 'put the datatable dt_ground in class variable ground table
+                UpdateclsProfileCommon()
+                ' Whole redraw only when neither segments nor a pole are given. A pole ID alone
+                ' reaches Segment_DrawOneOnly with Nothing, which draws no segment, then draws only
+                ' that pole.
+                If IsNothing(StrSect) AndAlso PoleID.Length = 0 Then 'erases all cct/poles from the drawing and arraylists and redraws them with the new Vs
+                    Profile_DrawWhole()
+                Else 'draw just these segments
+                    Segment_DrawOneOnly(StrSect)
+                    If PoleID.Length > 0 Then
+                        DrawPoles(PoleID)
+                    End If
                 End If
-            End If
-            CreateUndoData()
-            Lcad.DrwRegenViews(HLcDrw, 0)
-            hView = Lcad.PropGetHandle(HLcDrw, Lcad.acProp.LC_DRW_PROP_HND_ACTIVEVIEW) 'get the view handle in LC_DRW_PROP_HND_ACTIVEVIEW
-            ' Zoom extents first, then the rectangle held in lastleft, lastbottom, lastRight and
-            ' lasttop is applied over it.
-            Lcad.WndExeCommand(HLcWnd, LcadConstants.AutoCADCommands.acZoomAll, 0) ' zoom so the whole drawing fits the view size, ie not out of the frame
-            Lcad.WndZoomRect(HLcWnd, lastleft, lastbottom, lastRight, lasttop)
-            ProfileFunctions.modProfile.JustDrawing = False
-            ' Snapshot taken only after drawing finishes and JustDrawing is back to False.
-            ProfileAsLastDrawn = SaveProfileFileAsXMLDocument
+                CreateUndoData()
+                Lcad.DrwRegenViews(HLcDrw, 0)
+                hView = Lcad.PropGetHandle(HLcDrw, Lcad.acProp.LC_DRW_PROP_HND_ACTIVEVIEW) 'get the view handle in LC_DRW_PROP_HND_ACTIVEVIEW
+                ' Zoom extents first, then the rectangle held in lastleft, lastbottom, lastRight and
+                ' lasttop is applied over it.
+                Lcad.WndExeCommand(HLcWnd, LcadConstants.AutoCADCommands.acZoomAll, 0) ' zoom so the whole drawing fits the view size, ie not out of the frame
+                Lcad.WndZoomRect(HLcWnd, lastleft, lastbottom, lastRight, lasttop)
+                ProfileFunctions.modProfile.JustDrawing = False
+                ' Snapshot taken only after drawing finishes and JustDrawing is back to False.
+                ProfileAsLastDrawn = SaveProfileFileAsXMLDocument
 
-            ' The attachment heights window is refreshed only once it has been created.
-            If Not IsNothing(frmAttHts) Then
-                frmAttHts.InsertData()
-            End If
+                ' The attachment heights window is refreshed only once it has been created.
+                If Not IsNothing(frmAttHts) Then
+                    frmAttHts.InsertData()
+                End If
 
+            End SyncLock
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
         End Try
