@@ -1304,7 +1304,8 @@ Public Module modProfile
             Dim fmrn As New frmPolesInOrder
             ' Lets the WPF window receive keyboard input when it is opened from Windows Forms.
             System.Windows.Forms.Integration.ElementHost.EnableModelessKeyboardInterop(fmrn)
-            fmrn.ShowDialog()
+            ' Closing the window without OK renames nothing.
+            If fmrn.ShowDialog() = False Then Exit Sub
             Dim s As String = fmrn.Prefix
             Dim StNum As Long = fmrn.StartNumber
 

@@ -91,7 +91,8 @@ Public Class clsProfileFunctions
             'change names
             Dim allnames(0 To -1) As String
             Dim frmPolesInOForder As New frmPolesInOrder
-            frmPolesInOForder.ShowDialog()
+            ' Closing the window without OK renames nothing.
+            If frmPolesInOForder.ShowDialog() = False Then Exit Sub
             Dim polefrst As String = frmPolesInOForder.Prefix
             Dim polesequence As Long = frmPolesInOForder.StartNumber
 

@@ -8,7 +8,7 @@ Public Class frmPolesInOrder
         Title = "Rename poles in sequence"
         SizeToContent = SizeToContent.WidthAndHeight
         Dim ok As New Button With {.Content = "OK", .Margin = New Thickness(5), .MinWidth = 75, .HorizontalAlignment = HorizontalAlignment.Right}
-        AddHandler ok.Click, Sub() Close()
+        AddHandler ok.Click, Sub() DialogResult = True
         Dim panel As New StackPanel With {.Margin = New Thickness(10)}
         For Each c As UIElement In {New TextBlock With {.Text = "Prefix"}, txtPrefix, New TextBlock With {.Text = "Start number"}, txtStart, ok}
             panel.Children.Add(c)
