@@ -230,11 +230,11 @@ Public Class frmSagTenAlone
             txtCode.Text = txtCode.Text.ToUpper
             txtCode.SelectionStart = txtCode.Text.Length
 
-            If CondNames.Contains(txtCode.Text) Then
-                lblName1.Text = "Name 1: " & CondNames.Item(txtCode.Text)
+            If _CondsDB.Contains(txtCode.Text) Then
+                lblName1.Text = "Name 1: " & _CondsDB.Item(txtCode.Text).name1
 
-                ' thisCond changes only when the code matches a loaded conductor. Otherwise it
-                ' keeps the previous conductor, and later %CBL figures use that conductor's CBL.
+                ' thisCond changes when the code matches any conductor, in the working set or
+                ' not, so %CBL figures use the CBL of the conductor the calculation uses.
                 thisCond = _CondsDB.Item(txtCode.Text)
                 If Not String.IsNullOrWhiteSpace(txtPerCBL.Text) Then
                     txtkN.Text = Math.Round(CDbl(txtPerCBL.Text) / 100 * thisCond.CBL, 2)
