@@ -489,12 +489,14 @@ Public Class frmSagTenAlone
             ' every path that detaches them.
             RemoveHandler txtkN.TextChanged, AddressOf txtkN_TextChanged
             RemoveHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
-            ' For example, 25 %CBL on a conductor with a CBL of 80 gives 20.00 kN.
-            txtkN.Text = Math.Round(txtPerCBL.ToSingle / 100 * thisCond.CBL, 2).ToString
-            txtTable.Text = api.kN2Table(txtkN.ToSingle, txtCode.Text)
-
-            AddHandler txtkN.TextChanged, AddressOf txtkN_TextChanged
-            AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+            Try
+                ' For example, 25 %CBL on a conductor with a CBL of 80 gives 20.00 kN.
+                txtkN.Text = Math.Round(txtPerCBL.ToSingle / 100 * thisCond.CBL, 2).ToString
+                txtTable.Text = api.kN2Table(txtkN.ToSingle, txtCode.Text)
+            Finally
+                AddHandler txtkN.TextChanged, AddressOf txtkN_TextChanged
+                AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+            End Try
         End If
     End Sub
 
@@ -543,13 +545,16 @@ Public Class frmSagTenAlone
             If txtkN.ValidSingle Then
                 RemoveHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
                 RemoveHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
-                Dim dec = CInt(api.GetPnWOpt("sagten", "percblplaces", "0"))
-                ' The number of decimals comes from "percblplaces", default 0, so 20 kN on a CBL
-                ' of 80 shows as 25.
-                txtPerCBL.Text = Math.Round(txtkN.ToSingle / thisCond.CBL * 100, dec).ToString
-                txtTable.Text = api.kN2Table(txtkN.ToSingle, txtCode.Text)
-                AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
-                AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                Try
+                    Dim dec = CInt(api.GetPnWOpt("sagten", "percblplaces", "0"))
+                    ' The number of decimals comes from "percblplaces", default 0, so 20 kN on a CBL
+                    ' of 80 shows as 25.
+                    txtPerCBL.Text = Math.Round(txtkN.ToSingle / thisCond.CBL * 100, dec).ToString
+                    txtTable.Text = api.kN2Table(txtkN.ToSingle, txtCode.Text)
+                Finally
+                    AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
+                    AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                End Try
             End If
 
         Catch ex As Exception
@@ -570,12 +575,15 @@ Public Class frmSagTenAlone
                 ' from the table value, and %CBL from that kN.
                 RemoveHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
                 RemoveHandler txtkN.TextChanged, AddressOf txtkN_TextChanged
-                Dim newkN = api.TabletokN(txtTable.Text, txtCode.Text)
-                txtkN.Text = newkN.ToString
-                Dim dec = CInt(api.GetPnWOpt("sagten", "percblplaces", "0"))
-                txtPerCBL.Text = Math.Round(newkN / thisCond.CBL * 100, dec).ToString
-                AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
-                AddHandler txtkN.TextChanged, AddressOf txtkN_TextChanged
+                Try
+                    Dim newkN = api.TabletokN(txtTable.Text, txtCode.Text)
+                    txtkN.Text = newkN.ToString
+                    Dim dec = CInt(api.GetPnWOpt("sagten", "percblplaces", "0"))
+                    txtPerCBL.Text = Math.Round(newkN / thisCond.CBL * 100, dec).ToString
+                Finally
+                    AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
+                    AddHandler txtkN.TextChanged, AddressOf txtkN_TextChanged
+                End Try
             End If
 
         Catch ex As Exception
