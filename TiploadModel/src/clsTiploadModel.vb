@@ -1350,17 +1350,42 @@ Public Class clsTiploadModel
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A delete cannot be stopped while RowDeleting runs, so on No the row's values are kept here
+    ''' and RowDeleted puts the row back.
+    ''' </summary>
+    Private KeptRow() As Object
+
     Private Sub dt_Tip_RowDeleting(sender As Object, e As DataRowChangeEventArgs) Handles dt_Tip.RowDeleting
         Try
             Select Case MsgBox("Are you sure you want to delete this row?", MsgBoxStyle.YesNo, "Delete row")
                 Case MsgBoxResult.No
-                    e.Row.RejectChanges()
+                    KeptRow = e.Row.ItemArray
                 Case MsgBoxResult.Yes
 
             End Select
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" &
              System.Reflection.MethodInfo.GetCurrentMethod().Name)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A row that was saved or opened is only marked deleted, and comes back with its edits. A row
+    ''' added since the last save has already left the table, as RejectChanges would take it out.
+    ''' </summary>
+    Private Sub dt_Tip_RowDeleted(sender As Object, e As DataRowChangeEventArgs) Handles dt_Tip.RowDeleted
+        If KeptRow Is Nothing Then Exit Sub
+        Try
+            If e.Row.RowState = DataRowState.Deleted Then
+                e.Row.RejectChanges()
+                If Not KeptRow.SequenceEqual(e.Row.ItemArray) Then e.Row.ItemArray = KeptRow
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly.GetName.Name & ":" &
+             System.Reflection.MethodInfo.GetCurrentMethod().Name)
+        Finally
+            KeptRow = Nothing
         End Try
     End Sub
 

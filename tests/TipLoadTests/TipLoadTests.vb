@@ -219,6 +219,29 @@ Public Class TipLoadWindowTests
         End Using
     End Sub
 
+    ' The delete's question answered No keeps the saved circuit, with the edit made since.
+    <Fact>
+    Public Sub DeleteAnsweredNoKeepsTheCircuit()
+        Dim titles As New List(Of String)
+        Using no As New Timer With {.Interval = 100}, f = TipSetup.Window()
+            AddHandler no.Tick, Sub()
+                                    For Each b In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                        titles.Add(b.Text) : b.DialogResult = DialogResult.No : b.Close()
+                                    Next
+                                End Sub
+            no.Start()
+            TipSetup.Fill(f, 0, 90)
+            GetType(frmTipLoad).GetMethod("SavetoXML", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {IO.Path.GetTempFileName & ".pnwx"})
+            modMiscTipLd.dt_Tip.Rows(0)("tensvalue") = 6
+            f.dgCcts.Rows(0).Selected = True
+            GetType(DataGridView).GetMethod("ProcessDeleteKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgCcts, {Keys.Delete})
+            Assert.Equal("Delete row", titles(0))
+            Dim kept = modMiscTipLd.dt_Tip.Select("[Circuit ID] IS NOT NULL")
+            Assert.Equal({"C0", "C90"}, kept.Select(Function(r) CStr(r("Circuit ID"))))
+            Assert.Equal(6.0F, CSng(kept(0)("tensvalue")))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PdfReportsAreWritten()
         Dim pdf1 = IO.Path.GetTempFileName & ".pdf", pdf2 = IO.Path.GetTempFileName & ".pdf"
