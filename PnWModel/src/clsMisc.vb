@@ -215,9 +215,9 @@ Public Class clsMisc
 
         For Each F As Object In Parental.Controls
             If TypeOf F Is GroupBox Or TypeOf F Is Panel Or TypeOf F Is TabControl Then
-                ' Containers are recursed without Fontsz, so their children keep their current
-                ' size and get a new Font of the same family.
-                SetFonts(F)
+                ' Containers are recursed with the same Fontsz, so their children get the same
+                ' size as the form's other controls.
+                SetFonts(F, Fontsz)
             Else
                 Try
                     If Fontsz > 0 Then
