@@ -324,6 +324,13 @@ Partial Public MustInherit Class DrawSegments
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
         End Try
     End Sub
+    ''' <summary>
+    ''' Held by GetCCTInfo while it fills in clearances, and by the profiler's DrawPic while it
+    ''' redraws, so a redraw waits for the previous draw's worker and the two never share the
+    ''' collections.
+    ''' </summary>
+    Public Shared ReadOnly CCTInfoLock As New Object
+
     Protected Sub LoadInCCTInfo()
         Dim worker As New System.ComponentModel.BackgroundWorker()
         AddHandler worker.DoWork, AddressOf GetCCTInfo
@@ -335,34 +342,36 @@ Partial Public MustInherit Class DrawSegments
     ''' </summary>
     Private Sub GetCCTInfo()
         Try
-            Do
-                System.Threading.Thread.Sleep(200)
-            Loop While JustDrawing
-            Dim CCT As CCTDetails
-            ' Collection indexes start at 1.
-            For i As Short = 1 To CShort(CCTsegs.Count)
-                Try
-                CCT = CType(CCTsegs.Item(i), CCTDetails)
-                If CCT.UpliftCheckonly = False Then
-                    Dim Hnde As Integer = CCT.Handle
-                    Dim Annotation As String = collEnt.Item(Hnde)
-                    ' Circuits that already carry a clearance line are skipped, so running this
-                    ' again does not append a second one.
-                    If Annotation.Contains("Min Clearance: ") = False Then
-                        collEnt.Remove(Hnde)
-                        CCT.GetMinimumClearance()
-                        Dim XY As XYs = CCT.MinClearanceXY
-                        Annotation &= vbCrLf & "Min Clearance: " & XY.Y.ToString
-                        Try
-                            collEnt.Add(Hnde, Annotation)
-                        Catch
-                        End Try
+            SyncLock CCTInfoLock
+                Do
+                    System.Threading.Thread.Sleep(200)
+                Loop While JustDrawing
+                Dim CCT As CCTDetails
+                ' Collection indexes start at 1.
+                For i As Short = 1 To CShort(CCTsegs.Count)
+                    Try
+                    CCT = CType(CCTsegs.Item(i), CCTDetails)
+                    If CCT.UpliftCheckonly = False Then
+                        Dim Hnde As Integer = CCT.Handle
+                        Dim Annotation As String = collEnt.Item(Hnde)
+                        ' Circuits that already carry a clearance line are skipped, so running this
+                        ' again does not append a second one.
+                        If Annotation.Contains("Min Clearance: ") = False Then
+                            collEnt.Remove(Hnde)
+                            CCT.GetMinimumClearance()
+                            Dim XY As XYs = CCT.MinClearanceXY
+                            Annotation &= vbCrLf & "Min Clearance: " & XY.Y.ToString
+                            Try
+                                collEnt.Add(Hnde, Annotation)
+                            Catch
+                            End Try
+                        End If
                     End If
-                End If
-                Catch ex As Exception
-                    MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
-                End Try
-            Next
+                    Catch ex As Exception
+                        MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
+                    End Try
+                Next
+            End SyncLock
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodBase.GetCurrentMethod().Name)
         End Try

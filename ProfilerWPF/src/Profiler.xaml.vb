@@ -642,30 +642,32 @@ Partial Public Class Profiler
         ' if you specify the StrSect then only this section will be redrawn.
         ' if you specify the PoleID then only that pole will be redrawn
         Try
-            ' The current view is saved and restored around the draw so the user's zoom and pan
-            ' survive it.
-            GUI.SaveCurrentWindow()
-            JustDrawing = True
-            ' The table is reassigned on every draw so the ground line follows whichever dt_ground
-            ' is current after a file open or a dsTables set.
-            GroundLine.GlTable = dt_ground
-            Call ProfilerClass.UpdateclsProfileCommon()
-            If IsNothing(StrSect) And PoleID.Length = 0 Then
-                Profile_DrawWhole()
-            Else
-                ' A call with only PoleID passes Nothing here, which draws no segment.
-                Segment_DrawOneOnly(StrSect)
-                If PoleID.Length > 0 Then DrawPoles(PoleID)
-            End If
-            Call ProfileFunctions.modDatatablesStuff.CreateUndoData()
+            SyncLock ProfileFunctions.DrawSegments.CCTInfoLock
+                ' The current view is saved and restored around the draw so the user's zoom and pan
+                ' survive it.
+                GUI.SaveCurrentWindow()
+                JustDrawing = True
+                ' The table is reassigned on every draw so the ground line follows whichever dt_ground
+                ' is current after a file open or a dsTables set.
+                GroundLine.GlTable = dt_ground
+                Call ProfilerClass.UpdateclsProfileCommon()
+                If IsNothing(StrSect) And PoleID.Length = 0 Then
+                    Profile_DrawWhole()
+                Else
+                    ' A call with only PoleID passes Nothing here, which draws no segment.
+                    Segment_DrawOneOnly(StrSect)
+                    If PoleID.Length > 0 Then DrawPoles(PoleID)
+                End If
+                Call ProfileFunctions.modDatatablesStuff.CreateUndoData()
 
-            GUI.UpdateGUI()
-            GUI.RestoreWindow()
-            JustDrawing = False
-            ProfileAsLastDrawn = ProfileFunctions.modOpenandSave.SaveProfileFileAsXMLDocument()
-            ' The summary form is refilled after every draw so it matches the profile.
-            If Not IsNothing(frmAttHts) Then frmAttHts.InsertData()
-            '....added so that the data in the profile attachheights form is always in sync
+                GUI.UpdateGUI()
+                GUI.RestoreWindow()
+                JustDrawing = False
+                ProfileAsLastDrawn = ProfileFunctions.modOpenandSave.SaveProfileFileAsXMLDocument()
+                ' The summary form is refilled after every draw so it matches the profile.
+                If Not IsNothing(frmAttHts) Then frmAttHts.InsertData()
+                '....added so that the data in the profile attachheights form is always in sync
+            End SyncLock
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, System.Reflection.MethodInfo.GetCurrentMethod.Name)
         End Try
