@@ -266,25 +266,28 @@ Public Class SagTension
                 'Remove the 2 other textchangedhandlers to avoid conflict
                 RemoveHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
                 RemoveHandler txtTension.TextChanged, AddressOf txtkN_TextChanged
+                Try
 
-                'Find the tension
-                sglTension = TabletokN(txtTable.Text, txtCode.Text)
+                    'Find the tension
+                    sglTension = TabletokN(txtTable.Text, txtCode.Text)
 
-                'And update textboxes
+                    'And update textboxes
 
-                txtTension.Text = sglTension.ToString
+                    txtTension.Text = sglTension.ToString
 
-                'Find the % of CBL
-                Dim places As Integer = CInt(GetPnWOpt("sagten", "percblplaces", "0"))  'Round to zero decimal places
+                    'Find the % of CBL
+                    Dim places As Integer = CInt(GetPnWOpt("sagten", "percblplaces", "0"))  'Round to zero decimal places
 
-                ' Example: a tension of 20 kN on a conductor with a CBL of 80 kN gives 20 / 80 *
-                ' 100 = 25 %. The result is rounded to the "percblplaces" setting, which defaults
-                ' to 0 places.
-                txtPerCBL.Text = Math.Round(CSng(sglTension / thisCond.CBL * 100), places).ToString
+                    ' Example: a tension of 20 kN on a conductor with a CBL of 80 kN gives 20 / 80 *
+                    ' 100 = 25 %. The result is rounded to the "percblplaces" setting, which defaults
+                    ' to 0 places.
+                    txtPerCBL.Text = Math.Round(CSng(sglTension / thisCond.CBL * 100), places).ToString
 
-                'Restore handlers
-                AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
-                AddHandler txtTension.TextChanged, AddressOf txtkN_TextChanged
+                Finally
+                    'Restore handlers
+                    AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
+                    AddHandler txtTension.TextChanged, AddressOf txtkN_TextChanged
+                End Try
 
             End If
 
@@ -304,17 +307,20 @@ Public Class SagTension
                 'Stop other handler stomping.
                 RemoveHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
                 RemoveHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                Try
 
-                'Find the % of CBL
-                places = CInt(GetPnWOpt("sagten", "percblplaces", "0"))  'Round to zero decimal places
+                    'Find the % of CBL
+                    places = CInt(GetPnWOpt("sagten", "percblplaces", "0"))  'Round to zero decimal places
 
-                txtPerCBL.Text = Math.Round(CSng(txtTension.ToSingle / thisCond.CBL * 100), places).ToString
+                    txtPerCBL.Text = Math.Round(CSng(txtTension.ToSingle / thisCond.CBL * 100), places).ToString
 
-                txtTable.Text = api.kN2Table(txtTension.ToSingle, txtCode.Text)
+                    txtTable.Text = api.kN2Table(txtTension.ToSingle, txtCode.Text)
 
-                'Restore handler
-                AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
-                AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                Finally
+                    'Restore handler
+                    AddHandler txtPerCBL.TextChanged, AddressOf txtPerCBL_TextChanged
+                    AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                End Try
 
             End If
 
@@ -336,16 +342,19 @@ Public Class SagTension
                     'Ignore the other handler
                     RemoveHandler txtTension.TextChanged, AddressOf txtkN_TextChanged
                     RemoveHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                    Try
 
-                    ' Example: 25 %CBL of a conductor with a CBL of 80 kN gives 25 / 100 * 80 = 20
-                    ' kN, rounded to 2 places.
-                    txtTension.Text = Math.Round(txtPerCBL.ToSingle / 100 * thisCond.CBL, 2).ToString
+                        ' Example: 25 %CBL of a conductor with a CBL of 80 kN gives 25 / 100 * 80 = 20
+                        ' kN, rounded to 2 places.
+                        txtTension.Text = Math.Round(txtPerCBL.ToSingle / 100 * thisCond.CBL, 2).ToString
 
-                    txtTable.Text = api.kN2Table(txtTension.ToSingle, txtCode.Text)
+                        txtTable.Text = api.kN2Table(txtTension.ToSingle, txtCode.Text)
 
-                    'Restore handlers
-                    AddHandler txtTension.TextChanged, AddressOf txtkN_TextChanged
-                    AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                    Finally
+                        'Restore handlers
+                        AddHandler txtTension.TextChanged, AddressOf txtkN_TextChanged
+                        AddHandler txtTable.TextChanged, AddressOf txtTable_TextChanged
+                    End Try
 
                 End If
 
