@@ -42,14 +42,33 @@ Public Class StressStrainTests
     ''' </summary>
     <Fact>
     Public Sub LoadedLinesRunByWindMostFirst()
-        Dim winds = Run(59, Sub() StressStrain.modClsCT.dtLoadings.Rows.Add(True, "initial", 59, 0, 10.5, 0, 30, True)) _
+        Dim winds = Run(59, Sub(c) StressStrain.modClsCT.dtLoadings.Rows.Add(True, "initial", 59, 0, 10.5, 0, 30, True)) _
             .TotalReport.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("Wind"))).Where(Function(w) w > 0).ToList
         Assert.Equal(2, winds.Count)
         Assert.Equal(10.5, winds(0))
     End Sub
 
-    ''' <summary>The run described above, with the creep temperature creepF in °F and the load case changed by edit.</summary>
-    Private Function Run(creepF As Single, Optional edit As Action = Nothing) As StressStrain.clsLoadAndCalc
+    ''' <summary>
+    ''' A messenger (one extra wire) with metric units: the metric report's loaded table starts with
+    ''' the line saved from the bare run, as the results' metric extra-wires table does.
+    ''' </summary>
+    <Fact>
+    Public Sub MessengerMetricReportStartsWithTheSavedLine()
+        Try
+            Dim calc = Run(59, Sub(c)
+                                   StressStrain.modClsCT.IsMessenger = True
+                                   StressStrain.modVars.InterfaceIsMetric = True
+                                   c.NumExtraWires = 1 : c.DiamExtraWires = 0.5 : c.WtExtraWires = 0.3 : c.DatabaseFile = StressStrain.modVars.dbName
+                               End Sub)
+            Assert.Equal(calc.tblReportWithExtraWires_metric.Rows(0).ItemArray, StressStrain.modClsCT.dtTotalReport_metric.Rows(0).ItemArray)
+        Finally
+            StressStrain.modClsCT.IsMessenger = False
+            StressStrain.modVars.InterfaceIsMetric = False
+        End Try
+    End Sub
+
+    ''' <summary>The run described above, with the creep temperature creepF in °F and the run changed by edit.</summary>
+    Private Function Run(creepF As Single, Optional edit As Action(Of StressStrain.clsLoadAndCalc) = Nothing) As StressStrain.clsLoadAndCalc
         SagTensionSetup.Api()
         Dim calc As New StressStrain.clsLoadAndCalc
         Using mc As New ModalCloser
@@ -58,7 +77,7 @@ Public Class StressStrainTests
             StressStrain.modClsCT.SetUpDTs()
             StressStrain.modMisc.GetaLoadCaseEX("heavy")
             StressStrain.modMisc.ChooseCondEX(Cond, False)
-            If edit IsNot Nothing Then edit()
+            If edit IsNot Nothing Then edit(calc)
             calc.CreepIsTicked = True
             calc.CreepTemperature = creepF
             calc.IceDens = 56.6563
