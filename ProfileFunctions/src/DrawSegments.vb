@@ -342,10 +342,10 @@ Partial Public MustInherit Class DrawSegments
     ''' </summary>
     Private Sub GetCCTInfo()
         Try
+            Do
+                System.Threading.Thread.Sleep(200)
+            Loop While JustDrawing
             SyncLock CCTInfoLock
-                Do
-                    System.Threading.Thread.Sleep(200)
-                Loop While JustDrawing
                 Dim CCT As CCTDetails
                 ' Collection indexes start at 1.
                 For i As Short = 1 To CShort(CCTsegs.Count)
